@@ -1,0 +1,34 @@
+Module Module1
+    Private Function UseXPControls() As Boolean
+
+        ' Both parts must pass: version 5.1 gives True, 5.0 and 6.0 give False.
+        If Environment.OSVersion.Version.Major > 4 And Environment.OSVersion.Version.Minor > 0 Then
+            Return True
+        Else
+            Return False
+        End If
+
+    End Function
+    Friend Sub SetControlStyles(ByVal obj As Control)
+
+        If UseXPControls() Then
+            SetControlStylesR(obj)
+        End If
+
+    End Sub
+    Private Sub SetControlStylesR(ByVal obj As Control)
+
+        ' Only types deriving directly from ButtonBase match; a class derived from Button keeps
+        ' its own FlatStyle.
+        If obj.GetType.BaseType Is GetType(ButtonBase) Then
+            DirectCast(obj, ButtonBase).FlatStyle = FlatStyle.System
+        End If
+
+        Dim i As Integer
+
+        For i = 0 To obj.Controls.Count - 1
+            SetControlStylesR(obj.Controls(i))
+        Next
+
+    End Sub
+End Module

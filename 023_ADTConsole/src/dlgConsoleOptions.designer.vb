@@ -1,0 +1,142 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class dlgConsoleOptions
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel
+        Me.OK_Button = New System.Windows.Forms.Button
+        Me.Cancel_Button = New System.Windows.Forms.Button
+        Me.btnHelp = New System.Windows.Forms.Button
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.autoRefreshInterval = New System.Windows.Forms.NumericUpDown
+        Me.lnkResetHiddenMessages = New System.Windows.Forms.LinkLabel
+        Me.HelpProvider1 = New System.Windows.Forms.HelpProvider
+        Me.TableLayoutPanel1.SuspendLayout()
+        CType(Me.autoRefreshInterval, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'TableLayoutPanel1
+        '
+        Me.TableLayoutPanel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.TableLayoutPanel1.AutoSize = True
+        Me.TableLayoutPanel1.ColumnCount = 3
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.33333!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.33333!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.33333!))
+        Me.TableLayoutPanel1.Controls.Add(Me.OK_Button, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.Cancel_Button, 1, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.btnHelp, 2, 0)
+        Me.TableLayoutPanel1.Location = New System.Drawing.Point(249, 145)
+        Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+        Me.TableLayoutPanel1.RowCount = 1
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
+        Me.TableLayoutPanel1.Size = New System.Drawing.Size(189, 29)
+        Me.TableLayoutPanel1.TabIndex = 0
+        '
+        'OK_Button
+        '
+        Me.OK_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.OK_Button.Location = New System.Drawing.Point(3, 3)
+        Me.OK_Button.Name = "OK_Button"
+        Me.OK_Button.Size = New System.Drawing.Size(56, 23)
+        Me.OK_Button.TabIndex = 0
+        Me.OK_Button.Text = "OK"
+        '
+        'Cancel_Button
+        '
+        Me.Cancel_Button.Anchor = System.Windows.Forms.AnchorStyles.None
+        Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Cancel_Button.Location = New System.Drawing.Point(66, 3)
+        Me.Cancel_Button.Name = "Cancel_Button"
+        Me.Cancel_Button.Size = New System.Drawing.Size(56, 23)
+        Me.Cancel_Button.TabIndex = 1
+        Me.Cancel_Button.Text = "Cancel"
+        '
+        'btnHelp
+        '
+        Me.btnHelp.Location = New System.Drawing.Point(129, 3)
+        Me.btnHelp.Name = "btnHelp"
+        Me.btnHelp.Size = New System.Drawing.Size(57, 23)
+        Me.btnHelp.TabIndex = 2
+        Me.btnHelp.Text = "Help"
+        Me.btnHelp.UseVisualStyleBackColor = True
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(12, 25)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(202, 13)
+        Me.Label1.TabIndex = 1
+        Me.Label1.Text = "Console Auto-Refresh Interval (Seconds):"
+        '
+        'autoRefreshInterval
+        '
+        Me.autoRefreshInterval.Location = New System.Drawing.Point(220, 23)
+        Me.autoRefreshInterval.Minimum = New Decimal(New Integer() {5, 0, 0, 0})
+        Me.autoRefreshInterval.Name = "autoRefreshInterval"
+        Me.autoRefreshInterval.Size = New System.Drawing.Size(51, 20)
+        Me.autoRefreshInterval.TabIndex = 2
+        Me.autoRefreshInterval.Value = New Decimal(New Integer() {5, 0, 0, 0})
+        '
+        'lnkResetHiddenMessages
+        '
+        Me.lnkResetHiddenMessages.AutoSize = True
+        Me.lnkResetHiddenMessages.Location = New System.Drawing.Point(12, 120)
+        Me.lnkResetHiddenMessages.Name = "lnkResetHiddenMessages"
+        Me.lnkResetHiddenMessages.Size = New System.Drawing.Size(133, 13)
+        Me.lnkResetHiddenMessages.TabIndex = 3
+        Me.lnkResetHiddenMessages.TabStop = True
+        Me.lnkResetHiddenMessages.Text = "Reset all hidden messages"
+        '
+        'dlgConsoleOptions
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(435, 186)
+        Me.Controls.Add(Me.lnkResetHiddenMessages)
+        Me.Controls.Add(Me.autoRefreshInterval)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.TableLayoutPanel1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "dlgConsoleOptions"
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Console Options"
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        CType(Me.autoRefreshInterval, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents OK_Button As System.Windows.Forms.Button
+    Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents autoRefreshInterval As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lnkResetHiddenMessages As System.Windows.Forms.LinkLabel
+    Friend WithEvents btnHelp As System.Windows.Forms.Button
+    Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
+
+End Class

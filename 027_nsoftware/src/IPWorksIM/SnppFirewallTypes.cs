@@ -1,0 +1,11 @@
+namespace nsoftware.IPWorksIM {
+	/// <summary>
+	/// Same numbering as the other firewall enums.
+	/// </summary>
+	public enum SnppFirewallTypes {
+		fwNone = 0,
+		fwTunnel,
+		fwSOCKS4,
+		fwSOCKS5,
+	}
+}
