@@ -53,6 +53,19 @@ Public Class Token
 	''' </remarks>
 	Public str As String
 
+	''' <summary>The token under the names that the parser and the arguments read it by.</summary>
+	Public ReadOnly Property sVal() As String
+		Get
+			Return str
+		End Get
+	End Property
+
+	Public ReadOnly Property a() As String
+		Get
+			Return str
+		End Get
+	End Property
+
 	''' <summary>
 	''' Creates a Token object with the specified information
 	''' </summary>
