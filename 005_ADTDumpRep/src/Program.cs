@@ -186,6 +186,8 @@ namespace ADTDumpRep
             ServiceController srv;
             try {
                 srv = new ServiceController("adTempus");
+                // Status throws when the service is missing or no service controller runs, as on Mono.
+                ServiceControllerStatus status = srv.Status;
                 if (srv == null) {
                     lastError = "Service not found";
                     return false;
