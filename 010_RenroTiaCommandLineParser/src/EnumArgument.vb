@@ -198,7 +198,7 @@ Public Class EnumArgument
         Dim matches As MatchCollection = Regex.Matches(str, sb.ToString(), RegexOptions.IgnoreCase)
         Dim m As Match
         For Each m In matches
-            Me.matched = True
+            isValid = True
             newValue = GetValueForFlag(m.Value)
             If Not newValue Is Nothing Then
                 If MatchedValue Is Nothing Then
@@ -209,9 +209,8 @@ Public Class EnumArgument
             End If
         Next
 
-        ' This is the matched field, not a local result. When called from MatchTokens it is
-        ' already True before parsing starts.
-        Return Me.matched
+        ' True only when some flag was found in the text, so an unknown value is reported.
+        Return isValid
         
     End Function
 
