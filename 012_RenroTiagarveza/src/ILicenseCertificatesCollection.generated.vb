@@ -24,7 +24,7 @@ Public Class LicenseCertificatesCollection
 		InnerList.Remove(item)
 	End Sub
 
-	Public ReadOnly Property Item(ByVal index As Integer) As ILicenseCertificate
+	Public ReadOnly Property Item(ByVal index As Integer) As ILicenseCertificate Implements ILicenseCertificatesCollection.Item
 		Get
 			Return DirectCast(InnerList.Item(index), LicenseCertificate)
 		End Get

@@ -2,5 +2,6 @@
 Public Interface ILicenseCertificatesCollection
 
     ReadOnly Property Count() As Integer
+    ReadOnly Property Item(ByVal index As Integer) As ILicenseCertificate
 
 End Interface

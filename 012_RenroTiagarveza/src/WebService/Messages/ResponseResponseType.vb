@@ -10,6 +10,9 @@ Namespace WebService.Messages
         SystemError=3
         PasswordRequired=4
         OEMCanceled = 5
+        Canceled
+        [Error]
+        Warning
     End Enum
 
 
