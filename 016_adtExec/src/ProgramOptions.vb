@@ -48,7 +48,7 @@ Public Class ProgramOptions
     ''' </summary>
     <CommandLineRepeatableStringArgument("variables", _
         False, """name=value""", "Overrides for job variables defined for the job." _
-        )> Public jobVariables As New StringCollection
+        )> Public jobVariables As New List(Of String)
 
     ''' <summary>
     ''' Starts True, as do forceNewInstance, ignoreHeld and ignoreHeldQueue, while
@@ -91,7 +91,7 @@ Public Class ProgramOptions
     <CommandLineRepeatableStringArgument("agents", False, _
         "agentName", _
         "Runs the job on the specified agent(s) only." _
-        )> Public selectedAgents As New StringCollection
+        )> Public selectedAgents As New List(Of String)
 
     <CommandLineBooleanArgument("verbose", False, _
         "Display verbose messages.")> Public verbose As Boolean = False

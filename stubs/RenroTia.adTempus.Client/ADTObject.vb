@@ -1,0 +1,233 @@
+' Stand-in for the scheduler service's client library: the base of every scheduler object.
+' An object's state is an element of the store's format (see SchedulerStore in the Server stand-in): its
+' properties are attributes, its dependent objects (steps, tasks, triggers...) nest inside it and are saved
+' with it. GetObject hands out a copy of the stored record; Save writes the copy back whole, Revert reloads it.
+Imports System.Globalization
+
+Public Interface IADTObject
+    ReadOnly Property OID As String
+    ReadOnly Property CID As ClassIDEnum
+    ReadOnly Property ClassName As String
+    ReadOnly Property ParentObject As IADTObject
+    ReadOnly Property IsDirty As Boolean
+    ReadOnly Property IsNew As Boolean
+    Function CanPerform(action As SecurityActionsEnum) As Boolean
+    Function GetDescription() As String
+    Function Duplicate() As IADTObject
+    Sub Save()
+    Sub Delete()
+    Sub Revert()
+End Interface
+
+''' <summary>An object that the store keeps as a record of its own (job, group, queue...).</summary>
+Public Interface IADTIndependentObject
+    Inherits IADTObject
+End Interface
+
+Public Class ADTObject
+    Implements IADTObject
+
+    Friend m_Scheduler As Scheduler
+    Friend m_Element As XElement
+    Friend m_Parent As ADTObject
+    Private m_IsNew As Boolean
+    Private m_IsDirty As Boolean
+    ' The wrappers of the dependent objects handed out so far, by the owner's property name.
+    Private ReadOnly children As New Dictionary(Of String, Object)
+
+    Friend Shared Function Wrap(scheduler As Scheduler, element As XElement, parent As ADTObject, isNew As Boolean) As ADTObject
+        Dim obj As ADTObject = CType(Activator.CreateInstance(ClassTable.TypeOfClass(element.@Class), True), ADTObject)
+        obj.m_Scheduler = scheduler
+        obj.m_Element = element
+        obj.m_Parent = parent
+        obj.m_IsNew = isNew
+        Return obj
+    End Function
+
+    ''' <summary>Sets what a newly created object of the class starts with.</summary>
+    Friend Overridable Sub InitializeNew()
+    End Sub
+
+    Public ReadOnly Property OID As String Implements IADTObject.OID
+        Get
+            Return m_Element.@OID
+        End Get
+    End Property
+
+    Public ReadOnly Property CID As ClassIDEnum Implements IADTObject.CID
+        Get
+            Return ClassTable.ClassID(Me.GetType)
+        End Get
+    End Property
+
+    Public ReadOnly Property ClassName As String Implements IADTObject.ClassName
+        Get
+            Return m_Element.@Class
+        End Get
+    End Property
+
+    Public ReadOnly Property ParentObject As IADTObject Implements IADTObject.ParentObject
+        Get
+            Return m_Parent
+        End Get
+    End Property
+
+    Public ReadOnly Property IsDirty As Boolean Implements IADTObject.IsDirty
+        Get
+            Return Root.m_IsDirty
+        End Get
+    End Property
+
+    Public ReadOnly Property IsNew As Boolean Implements IADTObject.IsNew
+        Get
+            Return Root.m_IsNew
+        End Get
+    End Property
+
+    ''' <summary>Sign-in is a plain stand-in: the local user may do everything.</summary>
+    Public Function CanPerform(action As SecurityActionsEnum) As Boolean Implements IADTObject.CanPerform
+        Return True
+    End Function
+
+    Public Overridable Function GetDescription() As String Implements IADTObject.GetDescription
+        Return If(m_Element.@Name, ClassName)
+    End Function
+
+    ''' <summary>An unsaved copy, with its dependent objects, under new OIDs.</summary>
+    Public Function Duplicate() As IADTObject Implements IADTObject.Duplicate
+        Dim copy As New XElement(m_Element)
+        For Each record As XElement In copy.DescendantsAndSelf("Object")
+            record.@OID = ClassTable.NewOID(ClassTable.TypeOfClass(record.@Class))
+        Next
+        Return Wrap(m_Scheduler, copy, Nothing, True)
+    End Function
+
+    ''' <summary>Saves the object; a dependent object is saved with the object that holds it.</summary>
+    Public Sub Save() Implements IADTObject.Save
+        If m_Parent IsNot Nothing Then
+            Root.Save()
+            Return
+        End If
+        Dim record As New XElement(m_Element)
+        m_Scheduler.Store.Update(
+            Sub(store)
+                Dim stored As XElement = m_Scheduler.Store.Find(OID)
+                If stored Is Nothing Then store.Add(record) Else stored.ReplaceWith(record)
+            End Sub)
+        m_IsNew = False
+        m_IsDirty = False
+    End Sub
+
+    Public Sub Delete() Implements IADTObject.Delete
+        If m_Parent IsNot Nothing Then
+            m_Element.Remove()
+            m_Parent.children.Clear()
+            MarkDirty()
+            Return
+        End If
+        m_Scheduler.Store.Update(
+            Sub(store)
+                Dim stored As XElement = m_Scheduler.Store.Find(OID)
+                If stored IsNot Nothing Then stored.Remove()
+            End Sub)
+        m_IsNew = True
+    End Sub
+
+    ''' <summary>Drops unsaved changes: the object (with its dependent objects) is as last saved.</summary>
+    Public Sub Revert() Implements IADTObject.Revert
+        If m_Parent IsNot Nothing Then
+            Root.Revert()
+            Return
+        End If
+        Dim stored As XElement = If(m_IsNew, Nothing, m_Scheduler.Store.Find(OID))
+        If stored Is Nothing Then
+            m_Element.ReplaceAll(m_Element.Attribute("Class"), m_Element.Attribute("OID"))
+            InitializeNew()
+        Else
+            m_Element.ReplaceAll(stored.Attributes(), stored.Nodes())
+        End If
+        children.Clear()
+        m_IsDirty = False
+    End Sub
+
+    Private ReadOnly Property Root As ADTObject
+        Get
+            Return If(m_Parent Is Nothing, Me, m_Parent.Root)
+        End Get
+    End Property
+
+    Friend Sub MarkDirty()
+        Root.m_IsDirty = True
+    End Sub
+
+    ' ---- storage of properties ----
+
+    ''' <summary>The text form in which the store keeps a value.</summary>
+    Friend Shared Function FormatValue(value As Object) As String
+        If TypeOf value Is Date Then Return CDate(value).ToString("o", CultureInfo.InvariantCulture)
+        If TypeOf value Is [Enum] Then Return Convert.ToInt64(value).ToString(CultureInfo.InvariantCulture)
+        Return Convert.ToString(value, CultureInfo.InvariantCulture)
+    End Function
+
+    Protected Function GetValue(Of T)(name As String, defaultValue As T) As T
+        Dim text As String = m_Element.Attribute(name)?.Value
+        If text Is Nothing Then Return defaultValue
+        If GetType(T).IsEnum Then Return CType([Enum].ToObject(GetType(T), Long.Parse(text, CultureInfo.InvariantCulture)), T)
+        If GetType(T) Is GetType(Date) Then Return CType(CObj(Date.Parse(text, CultureInfo.InvariantCulture, DateTimeStyles.RoundtripKind)), T)
+        Return CType(Convert.ChangeType(text, GetType(T), CultureInfo.InvariantCulture), T)
+    End Function
+
+    Protected Sub SetValue(name As String, value As Object)
+        Dim text As String = FormatValue(value)
+        If m_Element.Attribute(name)?.Value <> text Then
+            m_Element.SetAttributeValue(name, text)
+            MarkDirty()
+        End If
+    End Sub
+
+    ''' <summary>A date the way the callers take it: a Date, or DBNull where there is none.</summary>
+    Protected Function GetDate(name As String) As Object
+        If m_Element.Attribute(name) Is Nothing Then Return DBNull.Value
+        Return GetValue(name, Date.MinValue)
+    End Function
+
+    ''' <summary>An independent object that this one names by OID (a job's group...), or Nothing.</summary>
+    Protected Function GetReference(name As String) As ADTObject
+        Return m_Scheduler.Load(m_Element.Attribute(name)?.Value)
+    End Function
+
+    Protected Sub SetReference(name As String, obj As IADTObject)
+        SetValue(name, If(obj Is Nothing, "", obj.OID))
+    End Sub
+
+    ''' <summary>The collection of dependent objects held under the property name.</summary>
+    Protected Function GetChildren(Of T As {ADTObjects, New})(name As String) As T
+        If Not children.ContainsKey(name) Then
+            Dim list As New T
+            list.Bind(Me, name)
+            children(name) = list
+        End If
+        Return CType(children(name), T)
+    End Function
+
+    ''' <summary>The single dependent object held under the property name (a step's task), or Nothing.</summary>
+    Protected Function GetChild(name As String) As ADTObject
+        If Not children.ContainsKey(name) Then
+            Dim record As XElement = m_Element.Element(name)?.Element("Object")
+            children(name) = If(record Is Nothing, Nothing, Wrap(m_Scheduler, record, Me, False))
+        End If
+        Return CType(children(name), ADTObject)
+    End Function
+
+    Protected Sub SetChild(name As String, obj As IADTObject)
+        m_Element.Element(name)?.Remove()
+        Dim child As ADTObject = CType(obj, ADTObject)
+        If child IsNot Nothing Then
+            If child.m_Element.Parent IsNot Nothing Then child.m_Element.Remove()
+            m_Element.Add(New XElement(name, child.m_Element))
+            child.m_Parent = Me
+        End If
+        children(name) = child
+        MarkDirty()
+    End Sub
+End Class
