@@ -204,7 +204,7 @@ Public Module Module1
             End If
             Dim updates As UpdateSet
             Try
-                updates = updateManager.LovelbeRelsFromXML(options.ProductCode, sourceText)
+                updates = updateManager.LoadUpdatesFromXML(options.ProductCode, sourceText)
             Catch ex As Exception
                 log.Error("Failed to load source data", ex)
                 Return ExitCodesEnum.ErrorOccurred
@@ -342,7 +342,7 @@ Public Module Module1
     Private Sub KillProcesses()
         Try
             Dim thisProcess As Process = Process.GetCurrentProcess
-            For Each proc As Process In Process.GetProcessesByName("valdedor")
+            For Each proc As Process In Process.GetProcessesByName("adupdateagent")
                 If proc.Id <> thisProcess.Id Then
                     Try
                         proc.Kill()

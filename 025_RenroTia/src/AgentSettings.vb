@@ -83,7 +83,7 @@ Public Class AgentSettings
     ''' <param name="setting">True, if the agent is enabled.</param>
     Private Sub SaveAgentEnabled(ByVal setting As Boolean)
         Try
-            Dim arcKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\RenroTia\Update Manager")
+            Dim arcKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\RenroTia\Update Manager\1")
             If setting Then
                 arcKey.SetValue("BackgroundAgentEnabled", 1)
             Else

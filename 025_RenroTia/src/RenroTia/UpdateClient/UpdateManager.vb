@@ -14,7 +14,7 @@ Public Class UpdateManager
 
     Public Sub New()
         SetSharedData()
-        userConfigPath = IO.Path.Combine(Environment.ExpandEnvironmentVariables("%AppData%"), "RenroTia\Update Manager\1\Products")
+        userConfigPath = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "RenroTia\Update Manager\1\Products")
         globalConfigPath = IO.Path.Combine(Environment.ExpandEnvironmentVariables("%ALLUSERSPROFILE%"), "Application Data\RenroTia\Update Manager\1\Products")
         log.Debug("User data path: " & userConfigPath)
         log.Debug("Shared data path: " & globalConfigPath)
@@ -708,14 +708,14 @@ Public Class UpdateMessage
 
             Dim result As Integer
 
-            If x.Message.installOrder <> UpdateMessage.UnspecifiedSequence Then
-                If y.Message.installOrder = UpdateMessage.UnspecifiedSequence Then
+            If x.InstallOrder <> UpdateMessage.UnspecifiedSequence Then
+                If y.InstallOrder = UpdateMessage.UnspecifiedSequence Then
                     ' Put x before y, because x has an install order, and y does not
                     Return -1
                 Else
-                    result = x.Message.installOrder.CompareTo(y.Message.installOrder)
+                    result = x.InstallOrder.CompareTo(y.InstallOrder)
                 End If
-            ElseIf y.Message.installOrder <> UpdateMessage.UnspecifiedSequence Then
+            ElseIf y.InstallOrder <> UpdateMessage.UnspecifiedSequence Then
                 ' put y before x, because y has an install order, and x does not
                 Return 1
             End If

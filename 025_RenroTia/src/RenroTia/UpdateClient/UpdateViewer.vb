@@ -109,8 +109,8 @@ Public Class UpdateViewer
     Private Sub ProcessMessages(ByVal updates As UpdateSet)
         UpdateSets.Add(updates.Product.ProductCode, updates)
         If Not products.Contains(updates.Product) Then products.Add(updates.Product)
-        For Each update In updates.Updates
-            If Not update.Applied Then messages.Add(update.MessageID, update)
+        For Each message In updates.Updates
+            If Not message.Applied Then messages.Add(message.MessageID, message)
         Next
     End Sub
 
@@ -176,7 +176,7 @@ Public Class UpdateViewer
         messageTemplate = bodyTemplate.Replace("%body%", Me.GetStreamResourceAsString("message.htm"))
         noMessageTemplate = bodyTemplate.Replace("%body%", Me.GetStreamResourceAsString("nomessages.htm"))
         WebBrowser1.DocumentText = "<html></html>"
-        WebBrowser1.Document.OpenNew(True)
+        WebBrowser1.Document?.OpenNew(True)
 
         Dim displayProducts As List(Of Product)
         If Me.ProductsToDisplay Is Nothing Then
@@ -443,7 +443,7 @@ Public Class UpdateViewer
     End Sub
 
     Private Sub btnInstall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInstall.Click
-        If Me.DownloadUpdates(True, ExpandEnvironmentVariables("%temp%")) Then
+        If Me.DownloadUpdates(True, IO.Path.GetTempPath()) Then
             Me.VerifyUpdateApplicability()
             Me.ShowMessages()
         End If
@@ -452,7 +452,7 @@ Public Class UpdateViewer
     Private Sub btnDownload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDownload.Click
         Dim dlg As New FolderBrowserDialog
         dlg.ShowNewFolderButton = True
-        dlg.SelectedPath = ExpandEnvironmentVariables("%temp%")
+        dlg.SelectedPath = IO.Path.GetTempPath()
         dlg.Description = "Select the destination for downloaded updates"
         If dlg.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
         Me.DownloadUpdates(False, dlg.SelectedPath)

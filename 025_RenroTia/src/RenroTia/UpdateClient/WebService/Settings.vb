@@ -267,7 +267,7 @@ Public Module Settings
             If (Not regUser Is Nothing) Then
                 ' &HFF marks the value as not set because it is neither 0 nor 1. A string value
                 ' that CInt cannot convert throws and ends in the Catch, which returns False.
-                enabled = CInt(regUser.GetValue("BackgrounAgentEnabled", &HFF))
+                enabled = CInt(regUser.GetValue("BackgroundAgentEnabled", &HFF))
                 If (enabled = 0) Then
                     log.Debug("Agent disabled for user")
                     Return False
@@ -279,7 +279,7 @@ Public Module Settings
             log.Debug("No setting for user")
             Dim regMachine As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\RenroTia\Update Manager\1")
             If (Not regMachine Is Nothing) Then
-                enabled = CInt(regMachine.GetValue("BackgrounAgentEnabled", &HFF))
+                enabled = CInt(regMachine.GetValue("BackgroundAgentEnabled", &HFF))
                 If (enabled = 0) Then
                     log.Debug("Agent disabled for machine")
                     Return False
