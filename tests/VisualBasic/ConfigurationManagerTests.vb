@@ -1,5 +1,5 @@
 Imports System.Xml
-Imports Settings = RenroTia.ConfigurationManager.ConfigurationManager
+Imports LayeredSettings = RenroTia.ConfigurationManager.ConfigurationManager
 
 Public Class ConfigurationManagerTests
     Implements IDisposable
@@ -29,7 +29,7 @@ Public Class ConfigurationManagerTests
         Dim baseFile = Write("base.xml", "<s><a>1</a><m>zero</m>" &
             "<include file=""" & Path.Combine(dir, "missing.xml") & """ alternatefile=""" & alt & """ xpath=""/x/keep""/>" &
             "<include file=""" & more & """/></s>")
-        Dim c As New Settings(Doc("<s><a>0</a><c>3</c></s>"))
+        Dim c As New LayeredSettings(Doc("<s><a>0</a><c>3</c></s>"))
         c.AddSettingLayer(baseFile)
         c.AddSettingLayer(Write("user.xml", "<s><a>9</a></s>"))
         Assert.Equal("9", c.GetOption("a"))
@@ -45,13 +45,13 @@ Public Class ConfigurationManagerTests
     <InlineData("<include/>", "no ""file"" attribute")>
     <InlineData("<include file=""/no/a.xml"" alternatefile=""/no/b.xml""/>", "Failed to load alternate file ""/no/b.xml""")>
     Public Sub BadIncludeThrows(include As String, message As String)
-        Dim ex = Assert.Throws(Of Exception)(Function() New Settings(Doc("<s>" & include & "</s>")))
+        Dim ex = Assert.Throws(Of Exception)(Function() New LayeredSettings(Doc("<s>" & include & "</s>")))
         Assert.Contains(message, ex.Message)
     End Sub
 
     <Fact>
     Public Sub TypedGettersReadWhatSetterWrites()
-        Dim c As New Settings(Doc("<s><on>true</on><n>12</n><bad>x</bad><m>a</m><m>b</m></s>").DocumentElement)
+        Dim c As New LayeredSettings(Doc("<s><on>true</on><n>12</n><bad>x</bad><m>a</m><m>b</m></s>").DocumentElement)
         Assert.True(c.GetBooleanOption("on", False))
         Assert.Equal(12L, c.GetLongOption("n", 0))
         Assert.Equal(7L, c.GetLongOption("bad", 7))
@@ -66,13 +66,13 @@ Public Class ConfigurationManagerTests
 
     <Fact>
     Public Sub SaveUserSettingsWritesOnlyTheTopLayer()
-        Dim c As New Settings(Doc("<s><a>1</a><w>5</w></s>"))
+        Dim c As New LayeredSettings(Doc("<s><a>1</a><w>5</w></s>"))
         c.AddEmptySettingLayer("s")
         c.SetOption("ui/width", 300L)
         c.SetOption("w", 6L)
         Dim f = Path.Combine(dir, "user.config")
         c.SaveUserSettings(f)
-        Dim again As New Settings(Doc("<s><a>1</a><w>5</w></s>"))
+        Dim again As New LayeredSettings(Doc("<s><a>1</a><w>5</w></s>"))
         again.AddSettingLayer(f)
         Assert.Equal(300L, again.GetLongOption("ui/width", 0))
         Assert.Equal(6L, again.GetLongOption("w", 0))
@@ -81,7 +81,7 @@ Public Class ConfigurationManagerTests
 
     ' Runs in an application domain whose .config declares the section with the library's handler.
     Private Shared Sub ReadAppConfig()
-        Dim c As New Settings("TestSettings")
+        Dim c As New LayeredSettings("TestSettings")
         AppDomain.CurrentDomain.SetData("server", c.GetOption("server"))
         AppDomain.CurrentDomain.SetData("retries", RenroTia.ConfigurationManager.AppSettings.GetLongOption("Retries", 0))
     End Sub
@@ -89,7 +89,7 @@ Public Class ConfigurationManagerTests
     <Fact>
     Public Sub SectionHandlerAndAppSettingsReadTheAppConfig()
         Dim setup As New AppDomainSetup With {
-            .ApplicationBase = Path.GetDirectoryName(New Uri(GetType(Settings).Assembly.CodeBase).LocalPath),
+            .ApplicationBase = Path.GetDirectoryName(New Uri(GetType(LayeredSettings).Assembly.CodeBase).LocalPath),
             .ConfigurationFile = Write("app.config",
                 "<configuration><configSections><section name=""TestSettings"" type=""RenroTia.ConfigurationManager.ConfigurationManagerSectionHandler, RenroTia.ConfigurationManager""/></configSections>" &
                 "<appSettings><add key=""Retries"" value=""3""/></appSettings><TestSettings><server>alpha</server></TestSettings></configuration>")}
