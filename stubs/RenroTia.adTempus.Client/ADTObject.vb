@@ -17,6 +17,25 @@ Public Interface IADTObject
     Sub Save()
     Sub Delete()
     Sub Revert()
+    Sub Refresh(flags As Integer)
+    Function Freeze() As ILock
+    Sub BeginEdit()
+    Sub CommitEdit()
+    Sub CancelEdit()
+End Interface
+
+''' <summary>What Freeze hands out. The stand-in's store takes its own lock for each write, so this one holds
+''' nothing and never blocks; the callers only let go of it.</summary>
+Public Interface ILock
+End Interface
+
+Friend NotInheritable Class StoreLock
+    Implements ILock
+End Class
+
+''' <summary>An object that has security settings: every scheduler object here.</summary>
+Public Interface IADTSecuredObject
+    Inherits IADTObject
 End Interface
 
 ''' <summary>An object that the store keeps as a record of its own (job, group, queue...).</summary>
@@ -25,7 +44,7 @@ Public Interface IADTIndependentObject
 End Interface
 
 Public Class ADTObject
-    Implements IADTObject
+    Implements IADTSecuredObject, IProvideValidation
 
     Friend m_Scheduler As Scheduler
     Friend m_Element As XElement
@@ -150,6 +169,76 @@ Public Class ADTObject
         m_IsDirty = False
     End Sub
 
+    ''' <summary>Reads the object again from the store, unless it has unsaved changes.</summary>
+    Public Sub Refresh(flags As Integer) Implements IADTObject.Refresh
+        If Not IsDirty AndAlso Not IsNew Then Revert()
+    End Sub
+
+    Public Function Freeze() As ILock Implements IADTObject.Freeze
+        Return New StoreLock
+    End Function
+
+    ' An edit that can be cancelled: the state at BeginEdit comes back on CancelEdit.
+    Private editCopy As XElement
+
+    Public Sub BeginEdit() Implements IADTObject.BeginEdit
+        editCopy = New XElement(m_Element)
+    End Sub
+
+    Public Sub CommitEdit() Implements IADTObject.CommitEdit
+        editCopy = Nothing
+    End Sub
+
+    Public Sub CancelEdit() Implements IADTObject.CancelEdit
+        If editCopy Is Nothing Then Return
+        m_Element.ReplaceAll(editCopy.Attributes(), editCopy.Nodes())
+        editCopy = Nothing
+        children.Clear()
+    End Sub
+
+    ''' <summary>Sets fields (name, value, name, value...) of the object's stored record at once (an instance's
+    ''' acknowledgement...), and of this copy.</summary>
+    Friend Sub UpdateRecord(ParamArray fields As Object())
+        m_Scheduler.Store.Update(
+            Sub(root)
+                Dim stored As XElement = m_Scheduler.Store.Find(OID)
+                For i As Integer = 0 To fields.Length - 1 Step 2
+                    stored?.SetAttributeValue(CStr(fields(i)), FormatValue(fields(i + 1)))
+                    m_Element.SetAttributeValue(CStr(fields(i)), FormatValue(fields(i + 1)))
+                Next
+            End Sub)
+    End Sub
+
+    ''' <summary>Whether others name the object by OID rather than hold a copy of it (a script or a date schedule
+    ''' may be either).</summary>
+    Friend Overridable ReadOnly Property IsShared As Boolean
+        Get
+            Return TypeOf Me Is IADTIndependentObject
+        End Get
+    End Property
+
+    ''' <summary>Checks the object: one that has a name needs one, and an independent object's name is its own
+    ''' among the objects of its class in the same group. Returns the gravest severity found.</summary>
+    Public Function Validate(errors As ADErrors) As ADErrorSeverity Implements IProvideValidation.Validate
+        If Me.GetType().GetProperty("Name") Is Nothing Then Return ADErrorSeverity.adSeveritySuccess
+        Dim name As String = If(m_Element.@Name, "")
+        If name.Trim() = "" Then
+            errors.Add(ADErrorSeverity.adSeverityError, "The " & ClassName & " needs a name.")
+        ElseIf m_Parent Is Nothing AndAlso m_Scheduler.Store.Read().Elements("Object").Any(
+                Function(r) r.@Class = ClassName AndAlso r.@OID <> OID AndAlso String.Equals(r.@Name, name, StringComparison.OrdinalIgnoreCase) AndAlso
+                    r.@Group = m_Element.@Group AndAlso r.@ParentGroup = m_Element.@ParentGroup) Then
+            errors.Add(ADErrorSeverity.adSeverityError, "Another " & ClassName & " is named """ & name & """.")
+        Else
+            Return ADErrorSeverity.adSeveritySuccess
+        End If
+        Return ADErrorSeverity.adSeverityError
+    End Function
+
+    ''' <summary>Whether a date criterion (days, an interval of days...) holds on the date, in the schedule's range.</summary>
+    Friend Overridable Function IncludesDate(d As Date, schedule As DateSchedule) As Boolean
+        Return True
+    End Function
+
     Private ReadOnly Property Root As ADTObject
         Get
             Return If(m_Parent Is Nothing, Me, m_Parent.Root)
@@ -209,6 +298,33 @@ Public Class ADTObject
         End If
         Return CType(children(name), T)
     End Function
+
+    ''' <summary>The objects, saved on their own, that the collection under the property name refers to by OID.</summary>
+    Protected Function GetReferences(Of T As {ADTObjects, New})(name As String) As T
+        If Not children.ContainsKey(name) Then
+            Dim list As New T
+            list.Bind(Me, name, True)
+            children(name) = list
+        End If
+        Return CType(children(name), T)
+    End Function
+
+    ''' <summary>An object that this one holds under the property name: a shared one by its OID, another nested in it.</summary>
+    Protected Function GetLinked(name As String) As ADTObject
+        If m_Element.Attribute(name) IsNot Nothing Then Return GetReference(name)
+        Return GetChild(name)
+    End Function
+
+    Protected Sub SetLinked(name As String, obj As IADTObject)
+        Dim linked As ADTObject = CType(obj, ADTObject)
+        m_Element.Attribute(name)?.Remove()
+        If linked IsNot Nothing AndAlso linked.IsShared Then
+            SetChild(name, Nothing)
+            SetReference(name, linked)
+        Else
+            SetChild(name, linked)
+        End If
+    End Sub
 
     ''' <summary>The single dependent object held under the property name (a step's task), or Nothing.</summary>
     Protected Function GetChild(name As String) As ADTObject

@@ -1,29 +1,49 @@
 ' Stand-in for the scheduler service's client library: collections of scheduler objects. A collection that
 ' an object holds its dependent objects in (a job's steps) is bound to that object: what is added to or
-' removed from it is saved with the object. Others (query results, execution options) are plain lists.
+' removed from it is saved with the object. One that refers to objects saved on their own (a notification's
+' recipients) keeps their OIDs. Others (query results, execution options) are plain lists.
 
 Public Interface IADTObjects
     Inherits IEnumerable
     ReadOnly Property Count As Integer
     ''' <summary>By position (from 0) or by OID.</summary>
     Default ReadOnly Property Item(index As Object) As IADTObject
+    ReadOnly Property [Object](index As Object) As IADTObject
     Function Contains(key As Object) As Boolean
+    Function Exists(key As Object) As Boolean
     Sub Add(obj As Object)
+    Sub Insert(index As Integer, obj As Object)
     Sub Remove(key As Object)
+    Sub RemoveAll()
+    Sub Clear()
+    Function GetContentsOfClass(classID As ClassIDEnum) As ObjectCollection
+End Interface
+
+Public Interface IADTObjectCollection
+    Inherits IADTObjects
 End Interface
 
 Public Class ADTObjects
-    Implements IADTObjects
+    Implements IADTObjectCollection
 
     Friend ReadOnly Items As New List(Of IADTObject)
     Private owner As ADTObject
     Private containerName As String
+    Private byReference As Boolean
 
-    Friend Sub Bind(owner As ADTObject, containerName As String)
+    Friend Sub Bind(owner As ADTObject, containerName As String, Optional byReference As Boolean = False)
         Me.owner = owner
         Me.containerName = containerName
+        Me.byReference = byReference
         Dim container As XElement = owner.m_Element.Element(containerName)
         If container Is Nothing Then Return
+        If byReference Then
+            For Each reference As XElement In container.Elements("Ref")
+                Dim obj As ADTObject = owner.m_Scheduler.Load(reference.@OID)
+                If obj IsNot Nothing Then Items.Add(obj)
+            Next
+            Return
+        End If
         For Each record As XElement In container.Elements("Object")
             Items.Add(ADTObject.Wrap(owner.m_Scheduler, record, owner, False))
         Next
@@ -37,7 +57,15 @@ Public Class ADTObjects
 
     Default Public ReadOnly Property Item(index As Object) As IADTObject Implements IADTObjects.Item
         Get
-            Return Items(IndexOf(index))
+            Dim position As Integer = IndexOf(index)
+            If position < 0 Then Throw Scheduler.Failure(ADTError.ADT_E_OBJ_NOT_FOUND, "Object " & index.ToString & " is not in the collection.")
+            Return Items(position)
+        End Get
+    End Property
+
+    Public ReadOnly Property [Object](index As Object) As IADTObject Implements IADTObjects.Object
+        Get
+            Return Item(index)
         End Get
     End Property
 
@@ -45,31 +73,64 @@ Public Class ADTObjects
         Return IndexOf(key) >= 0
     End Function
 
+    Public Function Exists(key As Object) As Boolean Implements IADTObjects.Exists
+        Return Contains(key)
+    End Function
+
     Public Sub Add(obj As Object) Implements IADTObjects.Add
+        Insert(Items.Count, obj)
+    End Sub
+
+    Public Sub Insert(index As Integer, obj As Object) Implements IADTObjects.Insert
         If owner IsNot Nothing Then
             Dim child As ADTObject = CType(obj, ADTObject)
-            If child.m_Element.Parent IsNot Nothing Then child.m_Element.Remove()
             Dim container As XElement = owner.m_Element.Element(containerName)
             If container Is Nothing Then
                 container = New XElement(containerName)
                 owner.m_Element.Add(container)
             End If
-            container.Add(child.m_Element)
-            child.m_Parent = owner
+            Dim record As XElement = If(byReference, New XElement("Ref", New XAttribute("OID", child.OID)), child.m_Element)
+            If Not byReference Then
+                If child.m_Element.Parent IsNot Nothing Then child.m_Element.Remove()
+                child.m_Parent = owner
+            End If
+            Dim after As XElement = container.Elements().ElementAtOrDefault(index)
+            If after Is Nothing Then container.Add(record) Else after.AddBeforeSelf(record)
             owner.MarkDirty()
         End If
-        Items.Add(CType(obj, IADTObject))
+        Items.Insert(index, CType(obj, IADTObject))
     End Sub
 
     Public Sub Remove(key As Object) Implements IADTObjects.Remove
         Dim position As Integer = IndexOf(key)
         If position < 0 Then Throw Scheduler.Failure(ADTError.ADT_E_OBJ_NOT_FOUND, "Object " & key.ToString & " is not in the collection.")
         If owner IsNot Nothing Then
-            CType(Items(position), ADTObject).m_Element.Remove()
+            If byReference Then
+                owner.m_Element.Element(containerName).Elements("Ref").First(Function(r) r.@OID = Items(position).OID).Remove()
+            Else
+                CType(Items(position), ADTObject).m_Element.Remove()
+            End If
             owner.MarkDirty()
         End If
         Items.RemoveAt(position)
     End Sub
+
+    Public Sub RemoveAll() Implements IADTObjects.RemoveAll
+        Do While Items.Count > 0
+            Remove(0)
+        Loop
+    End Sub
+
+    Public Sub Clear() Implements IADTObjects.Clear
+        RemoveAll()
+    End Sub
+
+    ''' <summary>The members of the collection that are of the class.</summary>
+    Public Function GetContentsOfClass(classID As ClassIDEnum) As ObjectCollection Implements IADTObjects.GetContentsOfClass
+        Dim found As New ObjectCollection
+        found.Items.AddRange(Items.Where(Function(o) o.CID = classID))
+        Return found
+    End Function
 
     Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
         Return Items.GetEnumerator()
@@ -80,8 +141,17 @@ Public Class ADTObjects
         If TypeOf key Is IADTObject Then key = CType(key, IADTObject).OID
         If TypeOf key Is String Then Return Items.FindIndex(Function(o) o.OID = CStr(key))
         Dim position As Integer = CInt(key)
-        Return If(position < Items.Count, position, -1)
+        Return If(position >= 0 AndAlso position < Items.Count, position, -1)
     End Function
+End Class
+
+''' <summary>A plain list of objects (a queue's jobs, a query's results).</summary>
+Public Class ObjectCollection
+    Inherits ADTObjects
+End Class
+
+Public Class ADTObjectsClass
+    Inherits ADTObjects
 End Class
 
 ''' <summary>A job's steps.</summary>
@@ -98,4 +168,113 @@ End Class
 ''' <summary>A job's execution instances, newest first.</summary>
 Public Class ExecutionHistoryItems
     Inherits ADTObjects
+End Class
+
+Public Class Triggers
+    Inherits ADTObjects
+
+    Default Public Shadows ReadOnly Property Item(index As Object) As ITrigger
+        Get
+            Return CType(MyBase.Item(index), ITrigger)
+        End Get
+    End Property
+End Class
+
+Public Interface IConditions
+    Inherits IADTObjects
+    Default Shadows ReadOnly Property Item(index As Object) As ICondition
+End Interface
+
+Public Class Conditions
+    Inherits ADTObjects
+    Implements IConditions
+
+    Default Public Shadows ReadOnly Property Item(index As Object) As ICondition Implements IConditions.Item
+        Get
+            Return CType(MyBase.Item(index), ICondition)
+        End Get
+    End Property
+End Class
+
+Public Interface IResponses
+    Inherits IADTObjects
+    Default Shadows ReadOnly Property Item(index As Object) As IResponse
+End Interface
+
+Public Class Responses
+    Inherits ADTObjects
+    Implements IResponses
+
+    Default Public Shadows ReadOnly Property Item(index As Object) As IResponse Implements IResponses.Item
+        Get
+            Return CType(MyBase.Item(index), IResponse)
+        End Get
+    End Property
+End Class
+
+Public Interface ISchedules
+    Inherits IADTObjects
+End Interface
+
+Public Class Schedules
+    Inherits ADTObjects
+    Implements ISchedules
+End Class
+
+''' <summary>What a response does.</summary>
+Public Class Actions
+    Inherits ADTObjects
+
+    Default Public Shadows ReadOnly Property Item(index As Object) As IAction
+        Get
+            Return CType(MyBase.Item(index), IAction)
+        End Get
+    End Property
+End Class
+
+Public Class JobEventFilters
+    Inherits ADTObjects
+
+    Default Public Shadows ReadOnly Property Item(index As Object) As IJobEventFilter
+        Get
+            Return CType(MyBase.Item(index), IJobEventFilter)
+        End Get
+    End Property
+End Class
+
+''' <summary>The agents a job runs on.</summary>
+Public Class JobAgents
+    Inherits ADTObjects
+
+    Default Public Shadows ReadOnly Property Item(index As Object) As JobAgentJoin
+        Get
+            Return CType(MyBase.Item(index), JobAgentJoin)
+        End Get
+    End Property
+
+    Public Shadows ReadOnly Property [Object](index As Object) As JobAgentJoin
+        Get
+            Return Item(index)
+        End Get
+    End Property
+End Class
+
+Public Class JobGroups
+    Inherits ADTObjects
+
+    Default Public Shadows ReadOnly Property Item(index As Object) As JobGroup
+        Get
+            Return CType(MyBase.Item(index), JobGroup)
+        End Get
+    End Property
+End Class
+
+Public Class Jobs
+    Inherits ADTObjects
+
+    Default Public Shadows ReadOnly Property Item(index As Object) As IJob
+        Get
+            Return CType(MyBase.Item(index), IJob)
+        End Get
+    End Property
 End Class

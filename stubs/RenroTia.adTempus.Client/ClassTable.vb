@@ -44,7 +44,7 @@ Friend NotInheritable Class ClassTable
     End Function
 
     Friend Shared Function ClassID(type As Type) As ClassIDEnum
-        Return Types.First(Function(entry) entry.Value Is type).Key
+        Return Types.FirstOrDefault(Function(entry) entry.Value Is type).Key
     End Function
 
     Friend Shared Function NewOID(type As Type) As String

@@ -1,21 +1,42 @@
-' Stand-in for the scheduler service's client library: jobs, their status and their runs (see JobRunner).
+' Stand-in for the scheduler service's client library: jobs, the agents they run on, and their runs (see JobRunner).
 
 Public Interface IJob
     Inherits IADTIndependentObject
     Property Name As String
+    Property Description As String
     Property Group As JobGroup
     Property JobQueue As JobQueue
     Property Held As Boolean
-    Property StepExecutionRule As Integer
-    ReadOnly Property FullyQualifiedName As String
     ReadOnly Property Steps As JobSteps
-    ReadOnly Property Triggers As ADTObjects
-    ReadOnly Property Conditions As ADTObjects
-    ReadOnly Property Responses As ADTObjects
+    ReadOnly Property Triggers As Triggers
+    ReadOnly Property Conditions As IConditions
+    ReadOnly Property Responses As IResponses
+    ReadOnly Property RemoteAgents As JobAgents
+    Property Credentials As CredentialProfile
+    Property StepExecutionRule As Integer
+    Property AllowJobTrigger As Boolean
+    Property AlreadyRunningBehavior As Integer
+    Property ConditionFailureAction As Integer
+    Property ConditionRule As Integer
+    Property HistoryRetentionLimit As Integer
+    Property HistoryRetentionOptions As Integer
+    Property ResourceFailureAction As Integer
+    Property ResourceWaitLimit As Integer
+    Property RestartOptions As Integer
+    Property UseLocalSystemAccount As Boolean
+    Property WaitStartLimit As Integer
+    Property AgentType As Integer
     Function GetStatus(refresh As Boolean) As JobStatus
     Sub ExecuteJob(options As JobExecutionOptions)
-    Sub Terminate(options As Integer, Optional instanceID As Integer = 0)
+    Sub HoldJob()
+    Sub ReleaseJob()
+    Sub Terminate(options As Integer, Optional instanceID As Integer = Nothing)
+    Sub ClearHistory(options As Integer)
     Function GetExecutionHistory(limit As Integer, ByRef found As Integer) As ExecutionHistoryItems
+    Property ConditionScript As Script
+    ReadOnly Property FullyQualifiedName As String
+    Property RunElevated As Boolean
+    Property LogonSessionOptions As Integer
 End Interface
 
 Public Class Job
@@ -36,25 +57,33 @@ Public Class Job
         End Set
     End Property
 
+    Public Property Description As String Implements IJob.Description
+        Get
+            Return GetValue("Description", "")
+        End Get
+        Set(value As String)
+            SetValue("Description", value)
+        End Set
+    End Property
+
     Public Property Group As JobGroup Implements IJob.Group
         Get
-            Return CType(GetReference("Group"), JobGroup)
+            Return CType(GetLinked("Group"), JobGroup)
         End Get
         Set(value As JobGroup)
-            SetReference("Group", value)
+            SetLinked("Group", value)
         End Set
     End Property
 
     Public Property JobQueue As JobQueue Implements IJob.JobQueue
         Get
-            Return CType(GetReference("JobQueue"), JobQueue)
+            Return CType(GetLinked("JobQueue"), JobQueue)
         End Get
         Set(value As JobQueue)
-            SetReference("JobQueue", value)
+            SetLinked("JobQueue", value)
         End Set
     End Property
 
-    ''' <summary>A held job does not run unless the execution options force it.</summary>
     Public Property Held As Boolean Implements IJob.Held
         Get
             Return GetValue("Held", False)
@@ -64,17 +93,213 @@ Public Class Job
         End Set
     End Property
 
-    ''' <summary>A StepExecutionSequenceEnum value.</summary>
+    Public ReadOnly Property Steps As JobSteps Implements IJob.Steps
+        Get
+            Return GetChildren(Of JobSteps)("Steps")
+        End Get
+    End Property
+
+    Public ReadOnly Property Triggers As Triggers Implements IJob.Triggers
+        Get
+            Return GetChildren(Of Triggers)("Triggers")
+        End Get
+    End Property
+
+    Public ReadOnly Property Conditions As IConditions Implements IJob.Conditions
+        Get
+            Return GetChildren(Of Conditions)("Conditions")
+        End Get
+    End Property
+
+    Public ReadOnly Property Responses As IResponses Implements IJob.Responses
+        Get
+            Return GetChildren(Of Responses)("Responses")
+        End Get
+    End Property
+
+    Public ReadOnly Property RemoteAgents As JobAgents Implements IJob.RemoteAgents
+        Get
+            Return GetChildren(Of JobAgents)("RemoteAgents")
+        End Get
+    End Property
+
+    Public Property Credentials As CredentialProfile Implements IJob.Credentials
+        Get
+            Return CType(GetLinked("Credentials"), CredentialProfile)
+        End Get
+        Set(value As CredentialProfile)
+            SetLinked("Credentials", value)
+        End Set
+    End Property
+
     Public Property StepExecutionRule As Integer Implements IJob.StepExecutionRule
         Get
-            Return GetValue("StepExecutionRule", StepExecutionSequenceEnum.seqStopOnFailure)
+            Return GetValue("StepExecutionRule", 0)
         End Get
         Set(value As Integer)
             SetValue("StepExecutionRule", value)
         End Set
     End Property
 
-    ''' <summary>The group path and name, "\Group\Job" (the root group adds nothing).</summary>
+    Public Property AllowJobTrigger As Boolean Implements IJob.AllowJobTrigger
+        Get
+            Return GetValue("AllowJobTrigger", False)
+        End Get
+        Set(value As Boolean)
+            SetValue("AllowJobTrigger", value)
+        End Set
+    End Property
+
+    Public Property AlreadyRunningBehavior As Integer Implements IJob.AlreadyRunningBehavior
+        Get
+            Return GetValue("AlreadyRunningBehavior", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("AlreadyRunningBehavior", value)
+        End Set
+    End Property
+
+    Public Property ConditionFailureAction As Integer Implements IJob.ConditionFailureAction
+        Get
+            Return GetValue("ConditionFailureAction", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("ConditionFailureAction", value)
+        End Set
+    End Property
+
+    Public Property ConditionRule As Integer Implements IJob.ConditionRule
+        Get
+            Return GetValue("ConditionRule", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("ConditionRule", value)
+        End Set
+    End Property
+
+    Public Property HistoryRetentionLimit As Integer Implements IJob.HistoryRetentionLimit
+        Get
+            Return GetValue("HistoryRetentionLimit", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("HistoryRetentionLimit", value)
+        End Set
+    End Property
+
+    Public Property HistoryRetentionOptions As Integer Implements IJob.HistoryRetentionOptions
+        Get
+            Return GetValue("HistoryRetentionOptions", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("HistoryRetentionOptions", value)
+        End Set
+    End Property
+
+    Public Property ResourceFailureAction As Integer Implements IJob.ResourceFailureAction
+        Get
+            Return GetValue("ResourceFailureAction", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("ResourceFailureAction", value)
+        End Set
+    End Property
+
+    Public Property ResourceWaitLimit As Integer Implements IJob.ResourceWaitLimit
+        Get
+            Return GetValue("ResourceWaitLimit", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("ResourceWaitLimit", value)
+        End Set
+    End Property
+
+    Public Property RestartOptions As Integer Implements IJob.RestartOptions
+        Get
+            Return GetValue("RestartOptions", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("RestartOptions", value)
+        End Set
+    End Property
+
+    Public Property UseLocalSystemAccount As Boolean Implements IJob.UseLocalSystemAccount
+        Get
+            Return GetValue("UseLocalSystemAccount", False)
+        End Get
+        Set(value As Boolean)
+            SetValue("UseLocalSystemAccount", value)
+        End Set
+    End Property
+
+    Public Property WaitStartLimit As Integer Implements IJob.WaitStartLimit
+        Get
+            Return GetValue("WaitStartLimit", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("WaitStartLimit", value)
+        End Set
+    End Property
+
+    Public Property AgentType As Integer Implements IJob.AgentType
+        Get
+            Return GetValue("AgentType", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("AgentType", value)
+        End Set
+    End Property
+
+    Public Function GetStatus(refresh As Boolean) As JobStatus Implements IJob.GetStatus
+        Return New JobStatus(Me)
+    End Function
+
+    Public Sub ExecuteJob(options As JobExecutionOptions) Implements IJob.ExecuteJob
+        JobRunner.Start(m_Scheduler, OID, options)
+    End Sub
+
+    Public Sub HoldJob() Implements IJob.HoldJob
+        Held = True
+        Save()
+    End Sub
+
+    Public Sub ReleaseJob() Implements IJob.ReleaseJob
+        Held = False
+        Save()
+    End Sub
+
+    Public Sub Terminate(options As Integer, Optional instanceID As Integer = Nothing) Implements IJob.Terminate
+        For Each instance As ExecutionHistoryItem In Instances()
+            If instance.IsRunning AndAlso (instanceID = 0 OrElse instance.instanceID = instanceID) Then
+                m_Scheduler.Store.Update(Sub(root) m_Scheduler.Store.Find(instance.OID).SetAttributeValue("TerminateRequested", True))
+            End If
+        Next
+    End Sub
+
+    Public Sub ClearHistory(options As Integer) Implements IJob.ClearHistory
+        m_Scheduler.Store.Update(
+            Sub(root)
+                For Each record As XElement In root.Elements("Object").Where(Function(r) (r.@Class = "ExecutionHistoryItem" AndAlso r.@Job = OID AndAlso r.@ExecutionFinish IsNot Nothing) OrElse (r.@Class = "LogEvent" AndAlso r.@JobOID = OID)).ToList()
+                    record.Remove()
+                Next
+            End Sub)
+    End Sub
+
+    Public Function GetExecutionHistory(limit As Integer, ByRef found As Integer) As ExecutionHistoryItems Implements IJob.GetExecutionHistory
+        Dim history As ExecutionHistoryItems = Instances()
+        found = history.Count
+        If limit > 0 AndAlso history.Count > limit Then history.Items.RemoveRange(limit, history.Count - limit)
+        Return history
+    End Function
+
+    Public Property ConditionScript As Script Implements IJob.ConditionScript
+        Get
+            Return CType(GetLinked("ConditionScript"), Script)
+        End Get
+        Set(value As Script)
+            SetLinked("ConditionScript", value)
+        End Set
+    End Property
+
     Public ReadOnly Property FullyQualifiedName As String Implements IJob.FullyQualifiedName
         Get
             Dim path As String = "\" & Name
@@ -87,55 +312,23 @@ Public Class Job
         End Get
     End Property
 
-    Public ReadOnly Property Steps As JobSteps Implements IJob.Steps
+    Public Property RunElevated As Boolean Implements IJob.RunElevated
         Get
-            Return GetChildren(Of JobSteps)("Steps")
+            Return GetValue("RunElevated", False)
         End Get
+        Set(value As Boolean)
+            SetValue("RunElevated", value)
+        End Set
     End Property
 
-    Public ReadOnly Property Triggers As ADTObjects Implements IJob.Triggers
+    Public Property LogonSessionOptions As Integer Implements IJob.LogonSessionOptions
         Get
-            Return GetChildren(Of ADTObjects)("Triggers")
+            Return GetValue("LogonSessionOptions", 0)
         End Get
+        Set(value As Integer)
+            SetValue("LogonSessionOptions", value)
+        End Set
     End Property
-
-    Public ReadOnly Property Conditions As ADTObjects Implements IJob.Conditions
-        Get
-            Return GetChildren(Of ADTObjects)("Conditions")
-        End Get
-    End Property
-
-    Public ReadOnly Property Responses As ADTObjects Implements IJob.Responses
-        Get
-            Return GetChildren(Of ADTObjects)("Responses")
-        End Get
-    End Property
-
-    Public Function GetStatus(refresh As Boolean) As JobStatus Implements IJob.GetStatus
-        Return New JobStatus(Me)
-    End Function
-
-    ''' <summary>Starts an instance of the saved job; options.ExecutionRequestID names the request.</summary>
-    Public Sub ExecuteJob(options As JobExecutionOptions) Implements IJob.ExecuteJob
-        JobRunner.Start(m_Scheduler, OID, options)
-    End Sub
-
-    ''' <summary>Ends the running instance with the ID, or all of them (instanceID 0), and their programs.</summary>
-    Public Sub Terminate(options As Integer, Optional instanceID As Integer = 0) Implements IJob.Terminate
-        For Each instance As ExecutionHistoryItem In Instances()
-            If instance.IsRunning AndAlso (instanceID = 0 OrElse instance.instanceID = instanceID) Then
-                m_Scheduler.Store.Update(Sub(root) m_Scheduler.Store.Find(instance.OID).SetAttributeValue("TerminateRequested", True))
-            End If
-        Next
-    End Sub
-
-    ''' <summary>The job's instances, newest first: limit of them (0 = all); found gives how many there are.</summary>
-    Public Function GetExecutionHistory(limit As Integer, ByRef found As Integer) As ExecutionHistoryItems Implements IJob.GetExecutionHistory
-        Dim history As ExecutionHistoryItems = Instances()
-        found = history.Count
-        If limit > 0 AndAlso history.Count > limit Then history.Items.RemoveRange(limit, history.Count - limit)
-        Return history
-    End Function
 
     Friend Function Instances() As ExecutionHistoryItems
         Dim history As ExecutionHistoryItems = m_Scheduler.Query(Of ExecutionHistoryItems)("ExecutionHistoryItem", Function(record) record.@Job = OID)
@@ -144,66 +337,142 @@ Public Class Job
     End Function
 End Class
 
-''' <summary>A job's status, as its recorded instances and log events give it.</summary>
-Public Class JobStatus
-    Friend Sub New(job As Job)
-        Dim history As ExecutionHistoryItems = job.Instances()
-        Status = JobStatusEnum.ADT_STATUS_UNKNOWN
-        ExecutionStart = DBNull.Value
-        ExecutionFinish = DBNull.Value
-        If history.Count > 0 Then
-            Dim latest As ExecutionHistoryItem = CType(history(0), ExecutionHistoryItem)
-            Status = latest.Status
-            ExecutionStart = latest.ExecutionStart
-            ExecutionFinish = latest.ExecutionFinish
-        End If
-        For Each instance As ExecutionHistoryItem In history
-            If instance.IsRunning Then
-                ActiveInstances += 1
-            ElseIf Not IsDBNull(instance.ExecutionFinish) Then
-                TotalExecutions += 1
-                TotalTime += (CDate(instance.ExecutionFinish) - CDate(instance.ExecutionStart)).TotalSeconds
-            End If
-        Next
-        For Each record As XElement In job.m_Scheduler.Store.Read().Elements("Object")
-            If record.@Class = "LogEvent" AndAlso record.@JobOID = job.OID Then
-                If record.@MessageType = ADTObject.FormatValue(MessageTypeEnum.Error) Then ErrorCount += 1
-                If record.@MessageType = ADTObject.FormatValue(MessageTypeEnum.Warning) Then WarningCount += 1
-            End If
-        Next
+Public Interface IJobAgentJoin
+    Inherits IADTObject
+    Property Agent As RemoteAgent
+    Property Status As JobStatusEnum
+    Property ActiveInstances As Integer
+    Property Enabled As Boolean
+    Property NextStart As Object
+    Property ExecutionStart As Object
+    Property ExecutionFinish As Object
+    Sub ExecuteJob(options As JobExecutionOptions)
+    Sub Terminate(options As Integer, Optional instanceID As Integer = Nothing)
+End Interface
+
+Public Class JobAgentJoin
+    Inherits ADTObject
+    Implements IJobAgentJoin
+
+    Public Property Agent As RemoteAgent Implements IJobAgentJoin.Agent
+        Get
+            Return CType(GetLinked("Agent"), RemoteAgent)
+        End Get
+        Set(value As RemoteAgent)
+            SetLinked("Agent", value)
+        End Set
+    End Property
+
+    Public Property Status As JobStatusEnum Implements IJobAgentJoin.Status
+        Get
+            Return GetValue("Status", CType(0, JobStatusEnum))
+        End Get
+        Set(value As JobStatusEnum)
+            SetValue("Status", value)
+        End Set
+    End Property
+
+    Public Property ActiveInstances As Integer Implements IJobAgentJoin.ActiveInstances
+        Get
+            Return GetValue("ActiveInstances", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("ActiveInstances", value)
+        End Set
+    End Property
+
+    Public Property Enabled As Boolean Implements IJobAgentJoin.Enabled
+        Get
+            Return GetValue("Enabled", True)
+        End Get
+        Set(value As Boolean)
+            SetValue("Enabled", value)
+        End Set
+    End Property
+
+    Public Property NextStart As Object Implements IJobAgentJoin.NextStart
+        Get
+            Return GetDate("NextStart")
+        End Get
+        Set(value As Object)
+            SetValue("NextStart", value)
+        End Set
+    End Property
+
+    Public Property ExecutionStart As Object Implements IJobAgentJoin.ExecutionStart
+        Get
+            Return GetDate("ExecutionStart")
+        End Get
+        Set(value As Object)
+            SetValue("ExecutionStart", value)
+        End Set
+    End Property
+
+    Public Property ExecutionFinish As Object Implements IJobAgentJoin.ExecutionFinish
+        Get
+            Return GetDate("ExecutionFinish")
+        End Get
+        Set(value As Object)
+            SetValue("ExecutionFinish", value)
+        End Set
+    End Property
+
+    Public Sub ExecuteJob(options As JobExecutionOptions) Implements IJobAgentJoin.ExecuteJob
+        ' The agents are this machine: the job runs here.
+        CType(ParentObject, Job).ExecuteJob(options)
     End Sub
 
-    Public ReadOnly Property Status As JobStatusEnum
-    Public ReadOnly Property ActiveInstances As Integer
-    Public ReadOnly Property TotalExecutions As Integer
-    ''' <summary>Seconds.</summary>
-    Public ReadOnly Property TotalTime As Double
-    Public ReadOnly Property ExecutionStart As Object
-    Public ReadOnly Property ExecutionFinish As Object
-    Public ReadOnly Property ErrorCount As Integer
-    Public ReadOnly Property WarningCount As Integer
+    Public Sub Terminate(options As Integer, Optional instanceID As Integer = Nothing) Implements IJobAgentJoin.Terminate
+        ' A non-zero options ends all of the job's instances.
+        CType(ParentObject, Job).Terminate(0, If(options <> 0, 0, instanceID))
+    End Sub
 End Class
 
-''' <summary>What ExecuteJob is asked to do.</summary>
-Public Class JobExecutionOptions
-    Private m_ExecutionRequestID As String
+Public Interface IRemoteAgent
+    Inherits IADTIndependentObject
+    Property Name As String
+    Property Enabled As Boolean
+    Property IsConnected As Boolean
+    Property LastErrorMessage As String
+End Interface
 
-    ''' <summary>The checkpoint the instance starts with.</summary>
-    Public Property checkpoint As String = ""
-    ''' <summary>ADTJobExecutionOptionsType flags.</summary>
-    Public Property options As Integer
-    ''' <summary>Overrides of job variables (JobVariable objects).</summary>
-    Public ReadOnly Property JobVariables As New ADTObjects
-    ''' <summary>The steps to run instead of the enabled ones.</summary>
-    Public ReadOnly Property StepsToExecute As New ADTObjects
+Public Class RemoteAgent
+    Inherits ADTObject
+    Implements IRemoteAgent
 
-    ''' <summary>Set by ExecuteJob: the request that GetInstancesForRequest finds the instances of.</summary>
-    Public Property ExecutionRequestID As String
+    Public Property Name As String Implements IRemoteAgent.Name
         Get
-            Return m_ExecutionRequestID
+            Return GetValue("Name", "")
         End Get
-        Friend Set(value As String)
-            m_ExecutionRequestID = value
+        Set(value As String)
+            SetValue("Name", value)
+        End Set
+    End Property
+
+    Public Property Enabled As Boolean Implements IRemoteAgent.Enabled
+        Get
+            Return GetValue("Enabled", True)
+        End Get
+        Set(value As Boolean)
+            SetValue("Enabled", value)
+        End Set
+    End Property
+
+    Public Property IsConnected As Boolean Implements IRemoteAgent.IsConnected
+        Get
+            Return GetValue("IsConnected", False)
+        End Get
+        Set(value As Boolean)
+            SetValue("IsConnected", value)
+        End Set
+    End Property
+
+    Public Property LastErrorMessage As String Implements IRemoteAgent.LastErrorMessage
+        Get
+            Return GetValue("LastErrorMessage", "")
+        End Get
+        Set(value As String)
+            SetValue("LastErrorMessage", value)
         End Set
     End Property
 End Class

@@ -1,12 +1,12 @@
-' Stand-in for the scheduler service's client library: job groups and job queues.
+' Stand-in for the scheduler service's client library: job groups, job queues and security templates.
 
 Public Interface IJobGroup
     Inherits IADTIndependentObject
     Property Name As String
     Property ParentGroup As JobGroup
+    ReadOnly Property Groups As JobGroups
+    ReadOnly Property Jobs As Jobs
     ReadOnly Property IsRootGroup As Boolean
-    ReadOnly Property Groups As ADTObjects
-    ReadOnly Property Jobs As ADTObjects
     ReadOnly Property JobVariables As ADTObjects
 End Interface
 
@@ -27,14 +27,25 @@ Public Class JobGroup
         End Set
     End Property
 
-    ''' <summary>Nothing for the root group.</summary>
     Public Property ParentGroup As JobGroup Implements IJobGroup.ParentGroup
         Get
-            Return CType(GetReference("ParentGroup"), JobGroup)
+            Return CType(GetLinked("ParentGroup"), JobGroup)
         End Get
         Set(value As JobGroup)
-            SetReference("ParentGroup", value)
+            SetLinked("ParentGroup", value)
         End Set
+    End Property
+
+    Public ReadOnly Property Groups As JobGroups Implements IJobGroup.Groups
+        Get
+            Return m_Scheduler.Query(Of JobGroups)("JobGroup", Function(record) record.@ParentGroup = OID)
+        End Get
+    End Property
+
+    Public ReadOnly Property Jobs As Jobs Implements IJobGroup.Jobs
+        Get
+            Return m_Scheduler.Query(Of Jobs)("Job", Function(record) record.@Group = OID)
+        End Get
     End Property
 
     Public ReadOnly Property IsRootGroup As Boolean Implements IJobGroup.IsRootGroup
@@ -43,19 +54,6 @@ Public Class JobGroup
         End Get
     End Property
 
-    Public ReadOnly Property Groups As ADTObjects Implements IJobGroup.Groups
-        Get
-            Return m_Scheduler.Query(Of ADTObjects)("JobGroup", Function(record) record.@ParentGroup = OID)
-        End Get
-    End Property
-
-    Public ReadOnly Property Jobs As ADTObjects Implements IJobGroup.Jobs
-        Get
-            Return m_Scheduler.Query(Of ADTObjects)("Job", Function(record) record.@Group = OID)
-        End Get
-    End Property
-
-    ''' <summary>The variables that the group's jobs (and those of its subgroups) run with.</summary>
     Public ReadOnly Property JobVariables As ADTObjects Implements IJobGroup.JobVariables
         Get
             Return GetChildren(Of ADTObjects)("JobVariables")
@@ -63,18 +61,36 @@ Public Class JobGroup
     End Property
 End Class
 
+Public Interface IJobQueue
+    Inherits IADTIndependentObject
+    Property Name As String
+    ReadOnly Property Jobs As ObjectCollection
+    Property Enabled As Boolean
+    Property AgentOptions As Integer
+    Property RunOnMaster As Boolean
+    ReadOnly Property Agents As ADTObjects
+End Interface
+
 Public Class JobQueue
     Inherits ADTObject
-    Implements IADTIndependentObject
+    Implements IJobQueue
 
-    Public ReadOnly Property Name As String
+    Public Property Name As String Implements IJobQueue.Name
         Get
             Return GetValue("Name", "")
         End Get
+        Set(value As String)
+            SetValue("Name", value)
+        End Set
     End Property
 
-    ''' <summary>A queue that is not enabled is held: its jobs do not run unless the execution options say so.</summary>
-    Public Property Enabled As Boolean
+    Public ReadOnly Property Jobs As ObjectCollection Implements IJobQueue.Jobs
+        Get
+            Return m_Scheduler.Query(Of ObjectCollection)("Job", Function(record) record.@JobQueue = OID)
+        End Get
+    End Property
+
+    Public Property Enabled As Boolean Implements IJobQueue.Enabled
         Get
             Return GetValue("Enabled", True)
         End Get
@@ -83,10 +99,41 @@ Public Class JobQueue
         End Set
     End Property
 
-    Public ReadOnly Property Jobs As ADTObjects
+    Public Property AgentOptions As Integer Implements IJobQueue.AgentOptions
         Get
-            Return m_Scheduler.Query(Of ADTObjects)("Job", Function(record) record.@JobQueue = OID)
+            Return GetValue("AgentOptions", 0)
         End Get
+        Set(value As Integer)
+            SetValue("AgentOptions", value)
+        End Set
+    End Property
+
+    Public Property RunOnMaster As Boolean Implements IJobQueue.RunOnMaster
+        Get
+            Return GetValue("RunOnMaster", False)
+        End Get
+        Set(value As Boolean)
+            SetValue("RunOnMaster", value)
+        End Set
+    End Property
+
+    Public ReadOnly Property Agents As ADTObjects Implements IJobQueue.Agents
+        Get
+            Return GetChildren(Of ADTObjects)("Agents")
+        End Get
+    End Property
+End Class
+
+Public Class QueueAgentJoin
+    Inherits ADTObject
+
+    Public Property Agent As RemoteAgent
+        Get
+            Return CType(GetLinked("Agent"), RemoteAgent)
+        End Get
+        Set(value As RemoteAgent)
+            SetLinked("Agent", value)
+        End Set
     End Property
 End Class
 

@@ -2,9 +2,23 @@
 ' (see SchedulerStore in the Server stand-in). The well-known objects exist from the start: the first
 ' connection to an empty store writes them.
 
+''' <summary>A scheduler as the job diagram and the wizard ask of it.</summary>
+Public Interface IScheduler
+    ReadOnly Property HostComputer As String
+    ReadOnly Property EngineMode As EngineModeEnum
+    Function GetObject(oid As String) As IADTObject
+    Function GetObjectsForClass(classID As ClassIDEnum) As IADTObjects
+    Function CreateObject(classID As ClassIDEnum) As IADTObject
+    Function FeatureAvailable(feature As String) As Boolean
+    Function CanPerform(action As SecurityActionsEnum) As Boolean
+    Function Freeze() As ILock
+End Interface
+
 Public Class Scheduler
+    Implements IScheduler
     Friend Const RootGroupOID As String = "{2C13CBB7-57D7-44A7-A74C-92B9F92A2A01}:{9A3EA996-9137-4EA7-8CAC-55E70695B473}"
     Friend Const DefaultQueueOID As String = "{87B298FE-71CE-4540-805C-A1F56582BBDD}:{8BBDEEAF-7398-459B-B3FC-5957E08B7FFC}"
+    Friend Const NotificationOptionsOID As String = "NotificationOptions"
     Private Const TemplateClass As String = "{75A43987-AB5A-4740-8867-2BFB8E7BDD60}:"
 
     ' OID, class and name of each well-known object.
@@ -50,23 +64,23 @@ Public Class Scheduler
         Return If(record Is Nothing, Nothing, ADTObject.Wrap(Me, New XElement(record), Nothing, False))
     End Function
 
-    ''' <summary>The stored objects of a class (by class name) that pass the test.</summary>
+    ''' <summary>The stored objects of a class (by class name; Nothing for all) that pass the test.</summary>
     Friend Function Query(Of T As {ADTObjects, New})(className As String, test As Func(Of XElement, Boolean)) As T
         Dim found As New T
         For Each record As XElement In Store.Read().Elements("Object")
-            If record.@Class = className AndAlso test(record) Then found.Add(ADTObject.Wrap(Me, New XElement(record), Nothing, False))
+            If (className Is Nothing OrElse record.@Class = className) AndAlso test(record) Then found.Add(ADTObject.Wrap(Me, New XElement(record), Nothing, False))
         Next
         Return found
     End Function
 
-    Public Function GetObject(oid As String) As IADTObject
+    Public Function GetObject(oid As String) As IADTObject Implements IScheduler.GetObject
         Dim obj As ADTObject = Load(oid)
         If obj Is Nothing Then Throw Failure(ADTError.ADT_E_OBJ_NOT_FOUND, "Object " & oid & " was not found.")
         Return obj
     End Function
 
     ''' <summary>A new, unsaved object of the class.</summary>
-    Public Function CreateObject(classID As ClassIDEnum) As IADTObject
+    Public Function CreateObject(classID As ClassIDEnum) As IADTObject Implements IScheduler.CreateObject
         Dim type As Type = ClassTable.TypeOfClass(classID)
         Dim element As New XElement("Object", New XAttribute("Class", type.Name), New XAttribute("OID", ClassTable.NewOID(type)))
         Dim obj As ADTObject = ADTObject.Wrap(Me, element, Nothing, True)
@@ -74,7 +88,7 @@ Public Class Scheduler
         Return obj
     End Function
 
-    Public Function GetObjectsForClass(classID As ClassIDEnum) As IADTObjects
+    Public Function GetObjectsForClass(classID As ClassIDEnum) As IADTObjects Implements IScheduler.GetObjectsForClass
         Return Query(Of ADTObjects)(ClassTable.TypeOfClass(classID).Name, Function(record) True)
     End Function
 
@@ -83,12 +97,19 @@ Public Class Scheduler
         Return GetObjectsForClass(classID)
     End Function
 
-    ''' <summary>The objects that a filter selects; maxRecords 0 returns all, numTotal gives how many matched.</summary>
+    ''' <summary>The objects that a filter selects, in its order; maxRecords 0 returns all, numTotal gives how many
+    ''' matched. The filter's table is a class of the store, its where clause is read by WhereClause.</summary>
     Public Function GetObjectsWhere(filter As IObjectRequestFilter, maxRecords As Integer, fullObjects As Boolean, ByRef numTotal As Integer) As ADTObjects
+        Dim found As ADTObjects
         Dim selector As JobByNameSelector = TryCast(filter, JobByNameSelector)
-        If selector Is Nothing Then Throw New NotSupportedException("The stand-in scheduler does not evaluate filters on table " & filter.GetTableName())
-        Dim found As ADTObjects = Query(Of ADTObjects)("Job", Function(record) True)
-        found.Items.RemoveAll(Function(job) Not selector.Matches(CType(job, Job)))
+        If selector IsNot Nothing Then
+            found = Query(Of ADTObjects)("Job", Function(record) True)
+            found.Items.RemoveAll(Function(job) Not selector.Matches(CType(job, Job)))
+        Else
+            Dim where As New WhereClause(filter.GetWhereClause())
+            found = Query(Of ADTObjects)(ClassTable.TypeOfClass(filter.GetTableName()).Name, AddressOf where.Matches)
+            where.Sort(found.Items, filter.GetOrderClause())
+        End If
         numTotal = found.Count
         If maxRecords > 0 AndAlso found.Count > maxRecords Then found.Items.RemoveRange(maxRecords, found.Count - maxRecords)
         Return found
@@ -100,7 +121,7 @@ Public Class Scheduler
     End Function
 
     ''' <summary>Sign-in is a plain stand-in: the local user may do everything.</summary>
-    Public Function CanPerform(action As SecurityActionsEnum) As Boolean
+    Public Function CanPerform(action As SecurityActionsEnum) As Boolean Implements IScheduler.CanPerform
         Return True
     End Function
 
@@ -111,7 +132,194 @@ Public Class Scheduler
         End Get
     End Property
 
-    Public Function FeatureAvailable(feature As String) As Boolean
+    Public Function FeatureAvailable(feature As String) As Boolean Implements IScheduler.FeatureAvailable
         Return False
+    End Function
+
+    ' ---- the server and the connection ----
+
+    ''' <summary>The stand-in is the master scheduler of this machine.</summary>
+    Public ReadOnly Property EngineMode As EngineModeEnum Implements IScheduler.EngineMode
+        Get
+            Return EngineModeEnum.em_Master
+        End Get
+    End Property
+
+    Public ReadOnly Property HostComputer As String Implements IScheduler.HostComputer
+        Get
+            Return Environment.MachineName
+        End Get
+    End Property
+
+    Public ReadOnly Property ServerAddress As String
+        Get
+            Return Environment.MachineName
+        End Get
+    End Property
+
+    Public ReadOnly Property ServerTime As Date
+        Get
+            Return Date.Now
+        End Get
+    End Property
+
+    ''' <summary>Minutes to add to the server's local time to get UTC.</summary>
+    Public ReadOnly Property ServerTZBias As Integer
+        Get
+            Return -CInt(TimeZoneInfo.Local.GetUtcOffset(Date.Now).TotalMinutes)
+        End Get
+    End Property
+
+    Public ReadOnly Property ConnectionStatus As ConnectionStatusEnum
+        Get
+            Return ConnectionStatusEnum.csConnected
+        End Get
+    End Property
+
+    Public ReadOnly Property ClientUser As String
+        Get
+            Return Environment.UserName
+        End Get
+    End Property
+
+    Public ReadOnly Property ClientDomain As String
+        Get
+            Return Environment.UserDomainName
+        End Get
+    End Property
+
+    Public Function GetClientVersion() As String
+        Return GetType(Scheduler).Assembly.GetName().Version.ToString()
+    End Function
+
+    Public Function GetServerVersion() As String
+        Return GetType(SchedulerStore).Assembly.GetName().Version.ToString()
+    End Function
+
+    Public ReadOnly Property LicenseInfo As String
+        Get
+            Return "Not licensed"
+        End Get
+    End Property
+
+    ''' <summary>Every read goes to the store as it stands, so there is no cache to prime, refresh or stop.</summary>
+    Public Sub PrimeCache()
+    End Sub
+
+    Public Sub RefreshObjects(flags As Integer)
+    End Sub
+
+    Public Sub StopAutoRefresh()
+    End Sub
+
+    ''' <summary>The store takes its own lock for each write, so this lock holds nothing and never blocks.</summary>
+    Public Function Freeze() As ILock Implements IScheduler.Freeze
+        Return New StoreLock
+    End Function
+
+    Public Function IsFrozen() As Boolean
+        Return False
+    End Function
+
+    ' ---- queries ----
+
+    Public Function GetObjectsOfClassWhere(classID As ClassIDEnum, selector As IObjectSelector) As IADTObjects
+        Dim found As ADTObjects = CType(GetObjectsForClass(classID), ADTObjects)
+        found.Items.RemoveAll(Function(obj) Not selector.SelectObject(obj))
+        Return found
+    End Function
+
+    Public Function GetObjectsOfClassFromCacheWhere(classID As ClassIDEnum, selector As IObjectSelector) As IADTObjects
+        Return GetObjectsOfClassWhere(classID, selector)
+    End Function
+
+    Public Function CountObjectsWhere(filter As IObjectRequestFilter) As Integer
+        Dim total As Integer
+        GetObjectsWhere(filter, 0, False, total)
+        Return total
+    End Function
+
+    ''' <summary>The objects that hold the target or name it (its OID stands in one of their fields); a job's runs
+    ''' and log events are its history, not references.</summary>
+    Public Function GetObjectReferences(target As IADTObject, flags As Integer) As IADTObjects
+        Return Query(Of ADTObjects)(Nothing, Function(record) record.@OID <> target.OID AndAlso record.@Class <> "ExecutionHistoryItem" AndAlso record.@Class <> "LogEvent" AndAlso
+            record.DescendantsAndSelf().Attributes().Any(Function(a) a.Value = target.OID AndAlso Not (a.Name = "OID" AndAlso a.Parent.Name = "Object")))
+    End Function
+
+    Public Function GetDescriptionForObject(oid As String, serverName As String) As String
+        Return GetObject(oid).GetDescription()
+    End Function
+
+    ''' <summary>The store's records: "DebugDumpServerCache" all of them, "DataFetch" those of each
+    ''' "select * from Class" source in the request.</summary>
+    Public Function GetData(command As String, data As String) As String
+        If command <> "DataFetch" Then Return Store.Read().ToString()
+        Dim reply As New XElement("Data")
+        For Each source As XElement In XElement.Parse(data).Elements("source")
+            Dim table As String = Text.RegularExpressions.Regex.Match(source.Value, "from\s+(\w+)", Text.RegularExpressions.RegexOptions.IgnoreCase).Groups(1).Value
+            reply.Add(New XElement("source", New XAttribute("name", If(source.@name, table)),
+                Store.Read().Elements("Object").Where(Function(r) String.Equals(r.@Class, table, StringComparison.OrdinalIgnoreCase))))
+        Next
+        Return reply.ToString()
+    End Function
+
+    Public Function DebugCommand(code As Integer, data As String) As String
+        Return Store.Read().ToString()
+    End Function
+
+    ' ---- the server machine ----
+
+    ''' <summary>A folder of the server machine: its drives when path is "", else its folders and files.</summary>
+    Public Function FileBrowse(path As String, a1 As Integer, a2 As Integer, a3 As String) As String
+        Dim reply As New XElement("FileBrowse")
+        If String.IsNullOrEmpty(path) Then
+            For Each drive As String In Directory.GetLogicalDrives()
+                reply.Add(New XElement("drive", New XAttribute("name", drive), New XAttribute("processed", "false")))
+            Next
+            Return reply.ToString()
+        End If
+        Dim folder As New DirectoryInfo(path.Replace("\"c, IO.Path.DirectorySeparatorChar))
+        For Each subfolder As DirectoryInfo In folder.GetDirectories()
+            reply.Add(New XElement("folder", New XAttribute("name", subfolder.Name), New XAttribute("processed", "false")))
+        Next
+        For Each file As FileInfo In folder.GetFiles()
+            reply.Add(New XElement("file", New XAttribute("name", file.Name), New XAttribute("size", file.Length), New XAttribute("modified", ADTObject.FormatValue(file.LastWriteTime))))
+        Next
+        Return reply.ToString()
+    End Function
+
+    Public Function GetServices() As Services
+        Return New Services
+    End Function
+
+    Public Function GetEventLogs() As eventLogs
+        Return New eventLogs
+    End Function
+
+    ''' <summary>An account of the server machine (one that /etc/passwd or the running user names).</summary>
+    Public Function LookupAccount(computer As String, name As String) As ISecEntity
+        Dim account As String = name.Substring(name.LastIndexOf("\"c) + 1)
+        If Not SecEntity.Exists(account) Then Throw Failure(ADTError.ADT_E_OBJ_NOT_FOUND, "The account """ & name & """ was not found.")
+        Return New SecEntity(account, If(String.IsNullOrEmpty(computer), HostComputer, computer))
+    End Function
+
+    ''' <summary>Sign-in is a plain stand-in: an account of this machine is accepted with any password.</summary>
+    Public Sub ValidateLoginCredentials(user As String, password As String)
+        LookupAccount("", user)
+    End Sub
+
+    ''' <summary>The server's options, a record of the store; the database is the store itself.</summary>
+    Public Function GetServerOptions(flags As Integer) As ServerOptions
+        Return New ServerOptions(Me)
+    End Function
+
+    Public Function GetNotificationOptions() As NotificationOptions
+        Dim options As NotificationOptions = CType(Load(NotificationOptionsOID), NotificationOptions)
+        If options IsNot Nothing Then Return options
+        Return CType(ADTObject.Wrap(Me, New XElement("Object", New XAttribute("Class", "NotificationOptions"), New XAttribute("OID", NotificationOptionsOID)), Nothing, True), NotificationOptions)
+    End Function
+
+    Public Function GetImportExportFacility() As ImportExportFacility
+        Return New ImportExportFacility(Me)
     End Function
 End Class
