@@ -10,6 +10,15 @@ Public Interface ClientContext
     ReadOnly Property GlobalSettings() As ISettingsManager
     ReadOnly Property ConnectionSettings() As SettingsContainer
     ReadOnly Property HostApplication() As Host
+    ReadOnly Property Settings() As ISettingsManager
+    ReadOnly Property Scheduler() As RenroTia.adTempus.Client.Scheduler
+    ReadOnly Property HostName() As String
+    ReadOnly Property LocalizeTimes() As Boolean
+    ''' <summary>
+    ''' The console's RenroTia.adTempus.AddinManager.AddinManager. That class lives in the UI library, which
+    ''' references this one, so it is typed Object here and its callers bind to it late.
+    ''' </summary>
+    ReadOnly Property AddinManager() As Object
 
     Function ApplicationIcon() As System.Drawing.Icon
     Function GetWindowTitle(title As String) As String

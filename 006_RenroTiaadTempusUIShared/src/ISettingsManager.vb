@@ -12,6 +12,7 @@ Public Interface ISettingsManager
     Function GetOption(ByVal OptionName As String) As String
     Function GetBooleanOption(ByVal OptionName As String, ByVal DefaultValue As Boolean) As Boolean
     Function GetIntegerOption(ByVal OptionName As String, ByVal DefaultValue As Integer) As Integer
+    Function GetLongOption(ByVal OptionName As String, ByVal DefaultValue As Long) As Long
     Function GetDoubleOption(ByVal OptionName As String, ByVal DefaultValue As Double) As Double
     Function GetStringOption(ByVal OptionName As String, ByVal DefaultValue As String) As String
 
@@ -20,8 +21,16 @@ Public Interface ISettingsManager
     Function OptionSpecified(ByVal OptionName As String) As Boolean
     Function GetDateTimeOption(ByVal OptionName As String) As Nullable(Of Date)
 
+    Sub SetOption(ByVal OptionName As String, ByVal newValue As Boolean)
+    Sub SetOption(ByVal OptionName As String, ByVal newValue As Double)
+    Sub SetOption(ByVal OptionName As String, ByVal newValue As Long)
+    Sub SetOption(ByVal OptionName As String, ByVal newValue As String)
+    Sub SetOption(ByVal OptionName As String, ByVal newValue As Nullable(Of Date))
+    Sub SaveSettings(ByVal OptionName As String, ByVal obj As System.Windows.Forms.Control)
+
     Function IsMessageHidden(ByVal messageID As String) As Boolean
     Sub HideMessage(ByVal messageID As String, Optional ByVal isHidden As Boolean = True)
+    Property MessageHidden(ByVal messageID As String) As Boolean
     Sub ResetHiddenMessages()
     ReadOnly Property HiddenMessages() As List(Of String)
 

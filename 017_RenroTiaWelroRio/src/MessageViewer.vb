@@ -99,6 +99,46 @@ Public Class MessageViewer
         messageLookupInfo = lookupInfo
     End Sub
 
+    ''' <summary>
+    ''' The client's errors, each shown as a message.
+    ''' </summary>
+    Public Sub New(ByVal errors As RenroTia.adTempus.Client.IADErrors, Optional ByVal anIcon As System.Drawing.Icon = Nothing, Optional ByVal lookupInfo As MessageLookupInfo = Nothing)
+        Me.New(ToMessages(errors), anIcon, lookupInfo)
+    End Sub
+
+    Public Sub New(ByVal err As RenroTia.adTempus.Client.IADError, Optional ByVal anIcon As System.Drawing.Icon = Nothing, Optional ByVal lookupInfo As MessageLookupInfo = Nothing)
+        Me.New(ToMessage(err), anIcon, lookupInfo)
+    End Sub
+
+    Private Shared Function ToMessages(ByVal errors As RenroTia.adTempus.Client.IADErrors) As MessageCollection
+        Dim result As New MessageCollection
+        For Each err As RenroTia.adTempus.Client.IADError In errors
+            result.Add(ToMessage(err))
+        Next
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' The error's description, code, severity and additional information as a message.
+    ''' </summary>
+    Private Shared Function ToMessage(ByVal err As RenroTia.adTempus.Client.IADError) As Message
+        Dim m As New Message()
+        m.Text = err.Description
+        If err.Code <> 0 Then m.MessageCode = err.Code
+        Select Case err.Severity
+            Case RenroTia.adTempus.Client.ADErrorSeverity.adSeverityCritical
+                m.MessageType = MessageType.Critical
+            Case RenroTia.adTempus.Client.ADErrorSeverity.adSeverityError
+                m.MessageType = MessageType.Error
+            Case RenroTia.adTempus.Client.ADErrorSeverity.adSeverityWarning
+                m.MessageType = MessageType.Warning
+            Case Else
+                m.MessageType = MessageType.Information
+        End Select
+        If Not String.IsNullOrEmpty(err.AdditionalInformation) Then m.AdditionalProperties.Add("Additional Information", err.AdditionalInformation)
+        Return m
+    End Function
+
     Private Sub MessageViewer_Load(ByVal sender As Object, ByVal args As System.EventArgs) Handles MyBase.Load
         ' With no messages the upper bound is -1, which gives an empty array rather than an error.
         Dim capturedMessages(Me.messages.Count - 1) As MessageHolder

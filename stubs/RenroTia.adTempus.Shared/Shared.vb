@@ -60,7 +60,8 @@ End Enum
 ''' <summary>A message to the user: its text, its number, how grave it is, and what belongs with it.</summary>
 Public Class Message
     Public Property Text As String = ""
-    Public Property MessageCode As Integer
+    ''' <summary>The message number, such as "ADT000068"; empty when the message has none.</summary>
+    Public Property MessageCode As String = ""
     Public Property MessageType As MessageType
     ''' <summary>The help topic that explains the message, if any.</summary>
     Public Property HelpContext As String = ""
@@ -70,10 +71,10 @@ Public Class Message
     Public ReadOnly Property AdditionalMessages As New MessageCollection
     Public ReadOnly Property AdditionalProperties As New Dictionary(Of String, String)
 
-    ''' <summary>The message number as it is shown: eight hexadecimal digits.</summary>
+    ''' <summary>The message number as it is shown.</summary>
     Public ReadOnly Property FormattedMessageCode As String
         Get
-            Return MessageCode.ToString("X8")
+            Return MessageCode
         End Get
     End Property
 

@@ -5,6 +5,8 @@ Imports System.IO
 Imports System.Xml
 Imports System.Text
 
+Namespace Global.RenroTia.adTempus.UI
+
 Public Class SettingsManager
     Implements UIShared.ISettingsManager
 
@@ -13,14 +15,15 @@ Public Class SettingsManager
     Private config As ConfigurationManager.ConfigurationManager
     Private userConfigFileName As String
 
-    Private containers As New List(Of SettingsContainer)
+    Private containers As New UIShared.SettingsContainerList
+    Private sessionOptions As New Dictionary(Of String, Object)
 
     Friend Shared TheInstance As SettingsManager = Nothing
 
     Public Sub New()
         Try
             config = New ConfigurationManager.ConfigurationManager("ADTConsoleSettings")
-            userConfigFileName = Path.Combine(System.Environment.ExpandEnvironmentVariables("%AppData%"), "RenroTia\adTempus\console.config")
+            userConfigFileName = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "RenroTia\adTempus\console.config")
             If File.Exists(userConfigFileName) Then
                 log.Debug("Loading user settings from " & userConfigFileName)
                 Try
@@ -40,7 +43,7 @@ Public Class SettingsManager
         End Try
     End Sub
 
-    Public Sub AddContainer(container As SettingsContainer)
+    Public Sub AddContainer(container As SettingsContainer) Implements UIShared.ISettingsManager.AddSettingsContainer
         If Not Me.containers.Contains(container) Then
             Me.containers.Add(container)
         End If
@@ -50,6 +53,25 @@ Public Class SettingsManager
         If Me.containers.Contains(container) Then
             Me.containers.Remove(container)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The registered container of that name, or Nothing: a container is a MustInherit class, so there is none to create.
+    ''' </summary>
+    Public Function GetSettingsContainer(containerName As String, Optional create As Boolean = True) As SettingsContainer Implements UIShared.ISettingsManager.GetSettingsContainer
+        Dim found As SettingsContainer = Nothing
+        containers.TryGetSettings(containerName, found)
+        Return found
+    End Function
+
+    Public Function GetSessionOption(optionName As String) As Object Implements UIShared.ISettingsManager.GetSessionOption
+        Dim value As Object = Nothing
+        sessionOptions.TryGetValue(optionName, value)
+        Return value
+    End Function
+
+    Public Sub SetSessionOption(optionName As String, optionValue As Object) Implements UIShared.ISettingsManager.SetSessionOption
+        sessionOptions(optionName) = optionValue
     End Sub
 
     Private Sub SaveContainers()
@@ -88,6 +110,10 @@ Public Class SettingsManager
 
     Public Function GetLongOption(OptionName As String, DefaultValue As Long) As Long Implements UIShared.ISettingsManager.GetLongOption
         Return config.GetLongOption(OptionName, DefaultValue)
+    End Function
+
+    Public Function GetIntegerOption(OptionName As String, DefaultValue As Integer) As Integer Implements UIShared.ISettingsManager.GetIntegerOption
+        Return CInt(config.GetLongOption(OptionName, DefaultValue))
     End Function
 
     Public Function GetMultiStringOption(OptionName As String) As System.Collections.Generic.List(Of String) Implements UIShared.ISettingsManager.GetMultiStringOption
@@ -164,7 +190,7 @@ Public Class SettingsManager
         End If
     End Sub
 
-    Public Sub SaveSettings(OptionName As String, obj As System.Windows.Forms.Control)
+    Public Sub SaveSettings(OptionName As String, obj As System.Windows.Forms.Control) Implements UIShared.ISettingsManager.SaveSettings
         Dim container As XmlElement
         container = config.GetNode(OptionName, True, True)
         If TypeOf obj Is Form Then
@@ -257,13 +283,21 @@ Public Class SettingsManager
         Me.SetOption("HiddenMessages", sb.ToString)
     End Sub
 
-    Public Sub ResetHiddenMessages()
+    Public Function IsMessageHidden(messageID As String) As Boolean Implements UIShared.ISettingsManager.IsMessageHidden
+        Return MessageHidden(messageID)
+    End Function
+
+    Public Sub HideMessage(messageID As String, Optional isHidden As Boolean = True) Implements UIShared.ISettingsManager.HideMessage
+        MessageHidden(messageID) = isHidden
+    End Sub
+
+    Public Sub ResetHiddenMessages() Implements UIShared.ISettingsManager.ResetHiddenMessages
         Me.HiddenMessages.Clear()
         SaveHiddenMessages()
     End Sub
 
     Private m_hiddenMessages As New List(Of String)
-    Public Property HiddenMessages() As List(Of String)
+    Public Property HiddenMessages() As List(Of String) Implements UIShared.ISettingsManager.HiddenMessages
         Get
             Return Me.m_hiddenMessages
         End Get
@@ -291,6 +325,8 @@ Public MustInherit Class SettingsContainer
     End Property
 
     Public MustOverride Sub Save()
+
+    Public Property ContainerName As String = ""
 
 End Class
 
@@ -364,3 +400,5 @@ Public MustInherit Class SettingsContainerWithColumns
         Next
     End Sub
 End Class
+
+End Namespace

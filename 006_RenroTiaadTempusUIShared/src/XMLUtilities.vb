@@ -1,6 +1,8 @@
 Imports System.Xml
 Imports System.Xml.XPath
 
+Namespace Global.RenroTia.adTempus.UI
+
 Public Module XMLUtilities
     Public Function SetTextElement(ByVal parent As XmlElement, ByVal name As String, ByVal value As Object) As XmlElement
         ' name is an XPath relative to parent. The first match is reused, so repeated calls
@@ -116,3 +118,5 @@ Public Module XMLUtilities
     End Function
 
 End Module
+
+End Namespace
