@@ -1,14 +1,11 @@
 Option Strict On
 Option Explicit On 
-Public Class DateTimeFunctions
-
-    Private Sub New()
-    End Sub
+Public Partial Module DateTimeFunctions
 
     ''' <summary>
     ''' A missing value sorts before any present one, and two missing values compare equal.
     ''' </summary>
-    Public Shared Function CompareDateTime(ByVal datetime1 As Nullable(Of DateTime), ByVal datetime2 As Nullable(Of DateTime)) As Integer
+    Public Function CompareDateTime(ByVal datetime1 As Nullable(Of DateTime), ByVal datetime2 As Nullable(Of DateTime)) As Integer
         If Not datetime1.HasValue And Not datetime2.HasValue Then
             Return 0
         ElseIf datetime1.HasValue And Not datetime2.HasValue Then
@@ -20,4 +17,4 @@ Public Class DateTimeFunctions
         End If
     End Function
 
-End Class
+End Module

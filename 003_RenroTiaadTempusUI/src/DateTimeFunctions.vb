@@ -3,7 +3,7 @@ Imports System.Text.RegularExpressions
 Imports RenroTia.adTempus.UIShared
 Imports RenroTia.adTempus.Client
 
-Module DateTimeFunctions
+Partial Module DateTimeFunctions
   Private localTZBias As Integer = &HFFFF
 
   Public Function GetShortDateFormat() As String

@@ -223,9 +223,9 @@ Public Module ErrorHandling
 
         ' An ADError passed as ErrObject is shown as it stands; anything else is copied into a new
         ' error with its number as the code.
-        If (TypeOf eo Is ADError) Then
+        If (TypeOf CObj(eo) Is ADError) Then
 
-            ShowADError(DirectCast(eo, ADError))
+            ShowADError(DirectCast(CObj(eo), ADError))
 
         Else
 
@@ -355,7 +355,7 @@ Public Module ErrorHandling
     End Sub
 
     Public Sub ShowError(ByVal msg As String, ByVal additionalInfo As String, _
-        Optional ByVal parent As Control = Nothing)
+        ByVal parent As Control)
 
         Dim err As ADError = New ADErrorClass()
 

@@ -414,7 +414,7 @@ Public Class JobHistoryList
             ' through the job itself.
             If instance.AgentOID.Length = 0 Then
 
-                instance.Job.Terminate(terminateAll, CType(existingItem.instance, IExecutionHistoryItem).instanceID)
+                instance.Job.Terminate(TerminateOptionsEnum.adtTerminateOptions_AllAction, CType(existingItem.instance, IExecutionHistoryItem).instanceID)
 
                 ' Exit Sub inside Try still runs Finally, so the lock is released.
                 Exit Sub
@@ -436,7 +436,7 @@ Public Class JobHistoryList
             Else
 
 
-                CType(agent, IJobAgentJoin).Terminate(terminateAll, CType(existingItem.instance, IExecutionHistoryItem).instanceID)
+                CType(agent, IJobAgentJoin).Terminate(TerminateOptionsEnum.adtTerminateOptions_AllAction, CType(existingItem.instance, IExecutionHistoryItem).instanceID)
 
             End If
 
@@ -692,7 +692,7 @@ Public Class JobHistoryList
             For Each existingItem As ListViewJobHistoryItem In historyList.SelectedItems
                 If existingItem.instance.CanPerform(SecurityActionsEnum.acknowledgeStatus) Or existingItem.instance.CanPerform(SecurityActionsEnum.overrideStatus) Then
                     Try
-                        existingItem.instance.OverrideStatus(RunSucceeded)
+                        existingItem.instance.OverrideStatus(JobStatusEnum.ADT_STATUS_SUCCESS)
                     Catch ex As Exception
                         errors.Add(ErrorHandling.CreateADError("Could not override status for instance " & CStr(existingItem.instance.instanceID) & " for job " & Chr(34) & existingItem.instance.Job.Name & Chr(34), ex, ADErrorSeverity.Error))
                     End Try
@@ -723,7 +723,7 @@ Public Class JobHistoryList
             For Each existingItem As ListViewJobHistoryItem In historyList.SelectedItems
                 If existingItem.instance.CanPerform(SecurityActionsEnum.acknowledgeStatus) Or existingItem.instance.CanPerform(SecurityActionsEnum.overrideStatus) Then
                     Try
-                        existingItem.instance.OverrideStatus(RunFailed)
+                        existingItem.instance.OverrideStatus(JobStatusEnum.ManuallyFailed)
                     Catch ex As Exception
                         errors.Add(ErrorHandling.CreateADError("Could not override status for instance " & CStr(existingItem.instance.instanceID) & " for job " & Chr(34) & existingItem.instance.Job.Name & Chr(34), ex, ADErrorSeverity.Error))
                     End Try

@@ -17,6 +17,7 @@ Public Class HistoryListSorter
         endDate
         status
         agentName
+        begin_time = startDate
     End Enum
 
     Protected isortType As HLSortTypeEnum = HLSortTypeEnum.startDate

@@ -5,6 +5,8 @@ Public Module MiscUtils
         AllDeleted
         SomeDeleted
         OperationAborted
+        OKAndDeleted = AllDeleted
+        Cancel = OperationAborted
     End Enum
     ''' <summary>
     ''' Deletes subgroups first, then jobs. When deleteJobs is False the group must already be

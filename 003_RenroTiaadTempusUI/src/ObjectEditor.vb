@@ -210,7 +210,7 @@ Public Module ObjectEditor
             ' returns.
             schedulerLock = connection.Scheduler.Freeze
 
-            UI_Utilities.ShowHourglass()
+            UI_Utilities.ShowHourglass(True)
 
             Dim refCol As RenroTia.adTempus.Client.IADTObjects
 
@@ -246,7 +246,7 @@ Public Module ObjectEditor
 
             schedulerLock = connection.Scheduler.Freeze
 
-            UI_Utilities.ShowHourglass()
+            UI_Utilities.ShowHourglass(True)
 
             Dim refCol As RenroTia.adTempus.Client.IADTObjects
 
@@ -335,7 +335,7 @@ Public Module ObjectEditor
 
             schedulerLock = connection.Scheduler.Freeze
 
-            UI_Utilities.ShowHourglass()
+            UI_Utilities.ShowHourglass(True)
 
             Dim refCol As RenroTia.adTempus.Client.IADTObjects
 

@@ -51,6 +51,11 @@ Public Class StandardObjectProvider
 		Agent = 6
 		MessagingServiceProvider = 7
 		Script = 8
+		Holidays = Holiday
+		RemoteAgents = Agent
+		Schedules = SharedSchedule
+		ScriptLibraries = Scriptlibrary
+		Scripts = SharedScript
 	End Enum
 
 	Private providerType As ProviderTypeEnum

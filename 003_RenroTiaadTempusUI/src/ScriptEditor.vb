@@ -35,7 +35,7 @@ Public Class ScriptEditor
         ' Add any initialization after the InitializeComponent() call.
         netProjectResolver = New Addons.DotNet.Dom.DotNetProjectResolver()
         ' Resolver cache files go in an EditorCache folder beside the executable.
-        netProjectResolver.CachePath = IO.Path.Combine(IO.Path.GetDirectoryName(Application.ExecutablePath), "EditorCache\")
+        netProjectResolver.CachePath = IO.Path.Combine(IO.Path.GetDirectoryName(Windows.Forms.Application.ExecutablePath), "EditorCache\")
         ' Resolver failures are swallowed so the control still constructs. Completion then lacks
         ' mscorlib or the ScriptEngine types.
         Try

@@ -149,7 +149,7 @@ Public Class WizardManager
 
         ' Only types implementing the interface with this full name are created. Any other type
         ' yields Nothing.
-        Dim inter As Type = t.GetInterface("RenroTia.adTempus.UIClasses.JobWizard")
+        Dim inter As Type = t.GetInterface("RenroTia.adTempus.UI.JobWizard")
         If Not inter Is Nothing Then
             Return LoadWizard(t)
         End If

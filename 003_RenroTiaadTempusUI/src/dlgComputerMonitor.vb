@@ -23,7 +23,7 @@ Public Class dlgComputerMonitor
         HelpProvider1.HelpNamespace = settings.GetSettings().HelpFileName
 
         'Set help for the form and its child controls
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
         help.SetHelpForControlAndChildren(TabGeneral, HelpProvider1, Me)
         help.SetHelpForControlAndChildren(TabTarget, HelpProvider1, Me)
 

@@ -31,7 +31,7 @@ Public Class dlgCredentialProfile
         Me.credentialAction = action
         Me.credentials = credentialProfile
         Me.connection = ClientContext
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
         help.SetHelpForControlAndChildren(Me.tabCredentials, HelpProvider1, Me)
         help.SetHelpForControlAndChildren(Me.tabSecurity, HelpProvider1, Me)
     End Sub

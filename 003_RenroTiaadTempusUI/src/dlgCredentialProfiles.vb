@@ -17,7 +17,7 @@ Public Class dlgCredentialProfiles
     If (Not utils.CanMakeChanges(server.Scheduler)) Then
       isReadOnly = True
     End If
-    help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+    help.SetHelpForControlAndChildren(Me, HelpProvider1)
   End Sub
 
   Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click

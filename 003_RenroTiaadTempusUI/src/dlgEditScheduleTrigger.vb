@@ -25,7 +25,7 @@ Public Class dlgEditScheduleTrigger
 
         HelpProvider1.HelpNamespace = settings.GetSettings.HelpFileName
 
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
 
         help.SetHelpForControlAndChildren(Me.TabSchedules, Me.HelpProvider1, Me)
         help.SetHelpForControlAndChildren(Me.TabOptions, Me.HelpProvider1, Me)

@@ -26,8 +26,8 @@ Public Class dlgEventLogMonitor
         trigger = t
         isReadOnly = False
 
-        HelpProvider1.HelpNamespace = ADT.settings.GetSettings.HelpFileName
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        HelpProvider1.HelpNamespace = ADT.UI.settings.GetSettings.HelpFileName
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
 		ScriptSelector1.CodeTemplateID = "elmonitor"
     End Sub
 

@@ -19,7 +19,7 @@ Public Class dlgFileCondition
         condition = a
         isReadOnly = False
         HelpProvider1.HelpNamespace = settings.GetSettings.HelpFileName
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
         ' File-system autocomplete suggests local paths, which do not apply when the connection is
         ' to another computer.
         If Not Connection.IsLocalComputer Then

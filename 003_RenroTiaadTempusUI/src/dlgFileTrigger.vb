@@ -20,7 +20,7 @@ Public Class dlgFileTrigger
         isReadOnly = False
 
         HelpProvider1.HelpNamespace = settings.GetSettings.HelpFileName
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
         fileDialogHelpTopic = "dialogs/FileTrigger/details/File_Specification_Properties.htm"
 
         ScriptSelector1.CodeTemplateID = "filetrigger"

@@ -215,7 +215,7 @@ Public Class dlgImportWizard
         Me.Icon = context.ApplicationIcon()
         Me.directImportPanel.Visible = False
 
-        help.SetHelpForControlAndChildren(Me, Me.HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, Me.HelpProvider1)
         help.SetHelpForControlAndChildren(Me.PageSelectSource, Me.HelpProvider1, Me)
         help.SetHelpForControlAndChildren(Me.PageSelectObjects, Me.HelpProvider1, Me)
         help.SetHelpForControlAndChildren(Me.PageImportResults, Me.HelpProvider1, Me)

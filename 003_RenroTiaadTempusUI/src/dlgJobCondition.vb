@@ -24,7 +24,7 @@ Public Class dlgJobCondition
         jciAnySinceLastExecution.Text = jciAnySinceLastExecution.Text.Replace("%1", j.Name)
 
         HelpProvider1.HelpNamespace = settings.GetSettings.HelpFileName
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
 
         JobSelector.Initialize(Connection, SecurityActionsEnum.ReadActions)
         ' The job being edited is excluded so it cannot depend on itself.

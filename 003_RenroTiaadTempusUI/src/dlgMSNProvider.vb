@@ -31,7 +31,7 @@ Public Class dlgMSNProvider
 
         HelpProvider1.HelpNamespace = settings.GetSettings.HelpFileName
 
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
         help.SetHelpForControlAndChildren(TabGeneral, HelpProvider1, Me)
         help.SetHelpForControlAndChildren(TabSecurity, HelpProvider1, Me)
 

@@ -28,7 +28,7 @@ Public Class dlgNotificationTask
 
         isReadOnly = False
 
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
         help.SetHelpForControlAndChildren(Me.TabNotification, HelpProvider1, Me)
         help.SetHelpForControlAndChildren(Me.TabAttachments, HelpProvider1, Me)
         help.SetHelpForControlAndChildren(Me.TabRecipients, HelpProvider1, Me)

@@ -26,7 +26,7 @@ Public Class dlgProcessTerminateTask
         Me.isReadOnly = False
 
         Me.HelpProvider1.HelpNamespace = settings.GetSettings.HelpFileName
-        help.SetHelpForControlAndChildren(Me, Me.HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, Me.HelpProvider1)
         help.SetHelpForControlAndChildren(TabOptions, Me.HelpProvider1, Me)
         help.SetHelpForControlAndChildren(TabConditions, Me.HelpProvider1, Me)
         help.SetHelpForControlAndChildren(TabResponses, Me.HelpProvider1, Me)

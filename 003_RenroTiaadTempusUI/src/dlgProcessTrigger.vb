@@ -28,7 +28,7 @@ Public Class dlgProcessTrigger
         trigger = t
         isReadOnly = False
         HelpProvider1.HelpNamespace = settings.GetSettings.HelpFileName
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
         ScriptSelector1.CodeTemplateID = "processtrigger"
     End Sub
 

@@ -31,7 +31,7 @@ Public Class dlgProgramExecutionTask
             target.AutoCompleteMode = AutoCompleteMode.None
         End If
 
-        Help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        Help.SetHelpForControlAndChildren(Me, HelpProvider1)
         Help.SetHelpForControlAndChildren(TabGeneral, HelpProvider1, Me)
         Help.SetHelpForControlAndChildren(TabConditions, HelpProvider1, Me)
         Help.SetHelpForControlAndChildren(TabAdvanced, HelpProvider1, Me)

@@ -229,7 +229,7 @@ Public Class dlgRemoteFileBrowse
                 list.Add(New DirectoryNode(node))
             Next
             For Each e As DirectoryNode In list
-                Nodes.Add(e)
+                Me.Nodes.Add(e)
             Next
         End Sub
 

@@ -23,7 +23,7 @@ Partial Public Class dlgRestartTask
         Me.isReadOnly = False
 
         HelpProvider1.HelpNamespace = adTempus.UI.settings.GetSettings.HelpFileName
-        adTempus.UI.help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        adTempus.UI.help.SetHelpForControlAndChildren(Me, HelpProvider1)
         adTempus.UI.help.SetHelpForControlAndChildren(Me.TabOptions, HelpProvider1, Me)
         adTempus.UI.help.SetHelpForControlAndChildren(Me.TabConditions, HelpProvider1, Me)
         adTempus.UI.help.SetHelpForControlAndChildren(Me.TabResponses, HelpProvider1, Me)

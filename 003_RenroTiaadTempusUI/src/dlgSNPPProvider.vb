@@ -34,7 +34,7 @@ Partial Public Class dlgSNPPProvider
         End If
 
         HelpProvider1.HelpNamespace = settings.GetSettings.HelpFileName
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
         help.SetHelpForControlAndChildren(TabGeneral, HelpProvider1, Me)
         help.SetHelpForControlAndChildren(TabFirewall, HelpProvider1, Me)
         help.SetHelpForControlAndChildren(TabSecurity, HelpProvider1, Me)

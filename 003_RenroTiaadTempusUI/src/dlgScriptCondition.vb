@@ -28,7 +28,7 @@ Public Class dlgScriptCondition
         isReadOnly = False
         ScriptSelector1.CodeTemplateID = "condition"
         HelpProvider1.HelpNamespace = settings.GetSettings().HelpFileName
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click

@@ -38,7 +38,7 @@ Public Class dlgScriptExecutionTask
 
         HelpProvider1.HelpNamespace = settings.GetSettings.HelpFileName
 
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
         help.SetHelpForControlAndChildren(TabScript, HelpProvider1, Me)
         help.SetHelpForControlAndChildren(TabOptions, HelpProvider1, Me)
         help.SetHelpForControlAndChildren(TabConditions, HelpProvider1, Me)

@@ -31,7 +31,7 @@ Public Class dlgServiceControlTask
 
         Me.HelpProvider1.HelpNamespace = settings.GetSettings().HelpFileName
 
-        help.SetHelpForControlAndChildren(Me, Me.HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, Me.HelpProvider1)
         help.SetHelpForControlAndChildren(Me.TabOptions, Me.HelpProvider1, Me)
         help.SetHelpForControlAndChildren(Me.TabConditions, Me.HelpProvider1, Me)
         help.SetHelpForControlAndChildren(Me.TabResponses, Me.HelpProvider1, Me)

@@ -20,7 +20,7 @@ Public Class dlgWMITrigger
         isReadOnly = False
 
         HelpProvider1.HelpNamespace = settings.GetSettings().HelpFileName
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
         ScriptSelector1.CodeTemplateID = "wmitrigger"
     End Sub
 

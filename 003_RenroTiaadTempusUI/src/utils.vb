@@ -131,6 +131,8 @@ Public Module utils
         Ctrl = &H8
         MiddleMouse = &H10
         Alt = &H20
+        ShiftPressed = Shift
+        CtrlPressed = Ctrl
     End Enum
 
     Public Sub ReleaseCOMObject(ByVal obj As Object)

@@ -39,6 +39,12 @@ Public Class adWizardForm
         Wizard.SelectedPage = p
     End Sub
 
+    ' Go to a page that takes the place of the current one, so that Back skips the current one
+    Protected Sub ReplacePage(ByVal p As WizardPage)
+        previousPage = Nothing
+        Wizard.SelectedPage = p
+    End Sub
+
     ' Process response to Back button
     Protected Overrides Sub _
        OnBackButtonClick(ByVal e As ActiproSoftware.Wizard.WizardPageCancelEventArgs)
@@ -46,6 +52,11 @@ Public Class adWizardForm
         ' The built-in Back step is always cancelled, and an empty history leaves the current page
         ' unchanged.
         e.Cancel = True
+        GoBack()
+    End Sub
+
+    ' Return to the page visited before the current one
+    Protected Sub GoBack()
         If pageHistory.Count = 0 Then Return
         ' The flag stays set during the selection change so that OnSelectionChanged does not push
         ' the page being left.

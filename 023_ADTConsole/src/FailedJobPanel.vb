@@ -183,15 +183,15 @@ Public Class FailedJobPanel
     ''' </summary>
     Private Sub ShowErrorIcons(ByVal setting As Boolean)
         If setting Then
-            ServerNode.FailedJobNode.ImageIndex = ADTImageIndexEnum.ImageJobError
-            ServerNode.FailedJobNode.SelectedImageIndex = ADTImageIndexEnum.ImageJobError
-            ServerNode.ImageIndex = ADTImageIndexEnum.Error
-            ServerNode.SelectedImageIndex = ADTImageIndexEnum.Error
+            ServerNode.FailedJobNode.ImageIndex = MainConsoleTree.ImageIndexes.FailedJobPanelActive
+            ServerNode.FailedJobNode.SelectedImageIndex = MainConsoleTree.ImageIndexes.FailedJobPanelActive
+            ServerNode.ImageIndex = MainConsoleTree.ImageIndexes.ServerWithErrors
+            ServerNode.SelectedImageIndex = MainConsoleTree.ImageIndexes.ServerWithErrors
         Else
-            ServerNode.FailedJobNode.ImageIndex = ADTImageIndexEnum.ImageJobErrorAcknowledged
-            ServerNode.FailedJobNode.SelectedImageIndex = ADTImageIndexEnum.ImageJobErrorAcknowledged
-            ServerNode.ImageIndex = ADTImageIndexEnum.Server
-            ServerNode.SelectedImageIndex = ADTImageIndexEnum.Server
+            ServerNode.FailedJobNode.ImageIndex = MainConsoleTree.ImageIndexes.FailedJobPanelInactive
+            ServerNode.FailedJobNode.SelectedImageIndex = MainConsoleTree.ImageIndexes.FailedJobPanelInactive
+            ServerNode.ImageIndex = MainConsoleTree.ImageIndexes.ConnectedServer
+            ServerNode.SelectedImageIndex = MainConsoleTree.ImageIndexes.ConnectedServer
         End If
     End Sub
 

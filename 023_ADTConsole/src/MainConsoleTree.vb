@@ -230,7 +230,7 @@ Public Class MainConsoleTree
                 Dim jln As JobListNode = DirectCast(tvn, JobListNode)
 
                 If Not jln.Group Is Nothing AndAlso Not jln.Group.CanPerform(SecurityActionsEnum.Create_In) Then
-                    ErrorHandling.ShowError("You do not have permission to assign jobs or groups to group """ & jln.Group.Name & """", Nothing)
+                    ErrorHandling.ShowError("You do not have permission to assign jobs or groups to group """ & jln.Group.Name & """")
                     Return
                 End If
 
@@ -250,7 +250,7 @@ Public Class MainConsoleTree
                 Dim qn As QueueNode = DirectCast(tvn, QueueNode)
 
                 If Not qn.Queue.CanPerform(SecurityActionsEnum.Create_In) Then
-                    ErrorHandling.ShowError("You do not have permission to assign jobs to queue """ & qn.Queue.Name & """", Nothing)
+                    ErrorHandling.ShowError("You do not have permission to assign jobs to queue """ & qn.Queue.Name & """")
                     Return
                 End If
 

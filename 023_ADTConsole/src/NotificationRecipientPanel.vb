@@ -346,7 +346,7 @@ Public Class NotificationRecipientPanel
         Dim obj As IADTObject = item.Object
 
         If obj.CanPerform(SecurityActionsEnum.Duplicate) = False Then
-            ErrorHandling.ShowError("You do not have permission to duplicate this item", Nothing)
+            ErrorHandling.ShowError("You do not have permission to duplicate this item")
             Exit Sub
         End If
 

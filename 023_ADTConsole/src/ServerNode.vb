@@ -30,7 +30,7 @@ Public Class ServerNode
         ' The placeholder child gives the node an expand glyph before any connection exists, and
         ' OnConnect clears it.
         Me.Nodes.Add(New Windows.Forms.TreeNode("Placeholder"))
-        ImageIndex = consoleImageIndexes.imageDisconnected
+        ImageIndex = MainConsoleTree.ImageIndexes.DisconnectedServer
         ' The delegate is created once here and reused by every ServerConnected event.
         DoOnConnect = New OnConnectDelegate(AddressOf OnConnect)
     End Sub
@@ -63,27 +63,27 @@ Public Class ServerNode
             ' The context menu comes from the recipient panel's own action menu, not from a
             ' console-wide menu.
             pn.ContextMenu = CType(pn.AssociatedPanel, NotificationRecipientPanel).ActionMenu
-            pn.ImageIndex = consoleImageIndexes.imageRecipients
+            pn.ImageIndex = MainConsoleTree.ImageIndexes.Notification
             Nodes.Add(pn)
 
             'Create Shared Schedules node
             pn = New PanelNode(Me, "Shared Schedules", New consoleGenericObjectList(Server, New StandardObjectProvider(Server.Context, StandardObjectProvider.ProviderTypeEnum.Schedules, False)))
             pn.HelpKeyword = ">Nodes/SharedSchedules"
             pn.ContextMenu = TheConsole.cmSchedulesNode
-            pn.ImageIndex = consoleImageIndexes.imageSchedule
+            pn.ImageIndex = MainConsoleTree.ImageIndexes.Calendar
             Nodes.Add(pn)
 
             ' Create Holiday Definitions node
             pn = New PanelNode(Me, "Holiday Definitions", New consoleGenericObjectList(Server, New StandardObjectProvider(Server.Context, StandardObjectProvider.ProviderTypeEnum.Holidays, False)))
             pn.HelpKeyword = ">Nodes/Holidays"
             pn.ContextMenu = TheConsole.cmHolidaysNode
-            pn.ImageIndex = consoleImageIndexes.imageHolidays
+            pn.ImageIndex = MainConsoleTree.ImageIndexes.Holidays
             Nodes.Add(pn)
 
             ' Create Scripts node
             pn = New PanelNode(Me, "Scripts", New BrowserPanel(Server, TheConsole.HTMLFileURI("scripts.htm"), ""))
             pn.HelpKeyword = ">Nodes/Scripts"
-            pn.ImageIndex = consoleImageIndexes.imageScript
+            pn.ImageIndex = MainConsoleTree.ImageIndexes.Script
             pn.ContextMenu = TheConsole.cmScriptsNode
             Nodes.Add(pn)
 
@@ -93,13 +93,13 @@ Public Class ServerNode
             script = New PanelNode(pn, "Shared Scripts", New consoleGenericObjectList(Server, New StandardObjectProvider(Server.Context, StandardObjectProvider.ProviderTypeEnum.Scripts, False)))
             script.HelpKeyword = ">Nodes/Scripts/SharedScripts"
             script.ContextMenu = TheConsole.cmScriptNode
-            script.ImageIndex = consoleImageIndexes.imageScript
+            script.ImageIndex = MainConsoleTree.ImageIndexes.Script
             pn.Nodes.Add(script)
 
             script = New PanelNode(pn, "Script Libraries", New consoleGenericObjectList(Server, New StandardObjectProvider(Server.Context, StandardObjectProvider.ProviderTypeEnum.ScriptLibraries, False)))
             script.HelpKeyword = ">Nodes/Scripts/ScriptLibraries"
             script.ContextMenu = TheConsole.cmScriptLibraryNode
-            script.ImageIndex = consoleImageIndexes.imageLibrary
+            script.ImageIndex = MainConsoleTree.ImageIndexes.ScriptLibrary
             pn.Nodes.Add(script)
 
             ' The Remote Agents node is added only for a master server.
@@ -108,21 +108,21 @@ Public Class ServerNode
                 pn = New PanelNode(Me, "Remote Agents", New RemoteAgentPanel(Server, New StandardObjectProvider(Server.Context, StandardObjectProvider.ProviderTypeEnum.RemoteAgents, False)))
                 pn.HelpKeyword = ">Nodes/RemoteAgents"
                 pn.ContextMenu = TheConsole.cmRemoteAgentsNode
-                pn.ImageIndex = consoleImageIndexes.imageLocation
+                pn.ImageIndex = MainConsoleTree.ImageIndexes.Agents
 
                 Nodes.Add(pn)
             End If
             ' Create Failed Jobs node
             pn = New PanelNode(Me, "Failed Jobs", New FailedJobPanel(Me, Server), "views/history/Failed_Jobs_Query.htm")
             pn.HelpKeyword = ">Nodes/FailedJobs"
-            pn.ImageIndex = consoleImageIndexes.imageFailedJobs
+            pn.ImageIndex = MainConsoleTree.ImageIndexes.FailedJobPanelInactive
             Me.Nodes.Add(pn)
             FailedJobNode = pn
 
             ' Create Alerts node
             pn = New PanelNode(Me, "Alerts", New Alerts(Me, Server), "views/history/alerts.htm")
             pn.HelpKeyword = ">Nodes/Alerts"
-            pn.ImageIndex = consoleImageIndexes.imageAlert
+            pn.ImageIndex = MainConsoleTree.ImageIndexes.Alerts
             Me.Nodes.Add(pn)
             AlertsNode = pn
 
@@ -130,14 +130,14 @@ Public Class ServerNode
             ' Create History Node
             pn = New PanelNode(Me, "Execution History Query", New HistoryQueryPanel(Server), "views/history/Job_History_Query.htm")
             pn.HelpKeyword = ">Nodes/ExecutionHistoryQuery"
-            pn.ImageIndex = consoleImageIndexes.imageHistory
+            pn.ImageIndex = MainConsoleTree.ImageIndexes.Query
             Me.Nodes.Add(pn)
             HistoryNode = pn
 
             ' Create Log Events Node
             pn = New PanelNode(Me, "Message Log Query", New MessageLogPanel(Server), "views/eventlog/Log_Events_Query.htm")
             pn.HelpKeyword = ">Nodes/EventLogQuery"
-            pn.ImageIndex = consoleImageIndexes.imageEventLog
+            pn.ImageIndex = MainConsoleTree.ImageIndexes.Log
             Me.Nodes.Add(pn)
             MessageLogNode = pn
 
@@ -147,13 +147,13 @@ Public Class ServerNode
                 ' Create Report node
                 pn = New PanelNode(Me, "Reports", New ReportPanel(Server, TheConsole.ReportManager))
                 pn.HelpKeyword = ">Nodes/Reports"
-                pn.ImageIndex = consoleImageIndexes.imageReport
+                pn.ImageIndex = MainConsoleTree.ImageIndexes.Reports
                 Me.Nodes.Add(pn)
                 ReportsNode = pn
             End If
 
-            Me.ImageIndex = consoleImageIndexes.imageServer
-            Me.SelectedImageIndex = consoleImageIndexes.imageServer
+            Me.ImageIndex = MainConsoleTree.ImageIndexes.ConnectedServer
+            Me.SelectedImageIndex = MainConsoleTree.ImageIndexes.ConnectedServer
             ' This is set only after every node above has been added. If building fails partway,
             ' IsConnected keeps returning False.
             initialConnectionMade = True
@@ -220,8 +220,8 @@ Public Class ServerNode
     Public Overrides Sub Refresh(ByVal forceRefresh As Boolean)
         Try
             If Not Server.IsConnected() Then
-                ImageIndex = consoleImageIndexes.imageDisconnected
-                SelectedImageIndex = consoleImageIndexes.imageDisconnected
+                ImageIndex = MainConsoleTree.ImageIndexes.DisconnectedServer
+                SelectedImageIndex = MainConsoleTree.ImageIndexes.DisconnectedServer
             End If
 
             ' The icon switch above runs on every disconnected refresh; this stops the refresh

@@ -192,7 +192,7 @@ Public Class consoleGenericObjectList
             Dim obj As IADTObject = Provider.CreateObject()
 
             If Not obj.CanPerform(SecurityActionsEnum.cdUpdateObject) Then
-                ErrorHandling.ShowError("You do not have permission to perform the requested action.", Nothing)
+                ErrorHandling.ShowError("You do not have permission to perform the requested action.")
                 Return DialogResult.Cancel
             End If
 
@@ -272,7 +272,7 @@ Public Class consoleGenericObjectList
         Dim ADTObj As IADTObject = obj.obj
 
         If Not ADTObj.CanPerform(SecurityActionsEnum.cdViewObject Or SecurityActionsEnum.cdUpdateObject) Then
-            ErrorHandling.ShowError("You do not have permission to view this item", Nothing)
+            ErrorHandling.ShowError("You do not have permission to view this item")
             Exit Sub
         End If
 

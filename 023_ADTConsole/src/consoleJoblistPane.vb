@@ -672,17 +672,17 @@ Public Class consoleJoblistPane
                 existingJob = job.job
                 ' Check security permissions
                 If Not job.job.CanPerform(ADTClient.SecurityActionsEnum.adtSecurity_Duplicate) Then
-                    ErrorHandling.ShowError("You do not have permission to duplicate this item", Nothing)
+                    ErrorHandling.ShowError("You do not have permission to duplicate this item")
                     Exit Sub
                 End If
                 If Not job.job.Group Is Nothing Then
                     If Not job.job.Group.CanPerform(ADTClient.SecurityActionsEnum.adtSecurity_Create) Then
-                        ErrorHandling.ShowError("You do not have permission to create a new job in group """ & job.job.Group.Name & """", Nothing)
+                        ErrorHandling.ShowError("You do not have permission to create a new job in group """ & job.job.Group.Name & """")
                     End If
                 End If
                 If Not job.job.JobQueue Is Nothing Then
                     If Not job.job.JobQueue.CanPerform(ADTClient.SecurityActionsEnum.adtSecurity_Create) Then
-                        ErrorHandling.ShowError("You do not have permission to create a new job in queue """ & job.job.JobQueue.Name & """", Nothing)
+                        ErrorHandling.ShowError("You do not have permission to create a new job in queue """ & job.job.JobQueue.Name & """")
                     End If
                 End If
                 newJob = existingJob.Duplicate

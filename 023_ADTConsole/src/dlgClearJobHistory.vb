@@ -13,7 +13,7 @@ Public Class dlgClearJobHistory
         connection = ClientContext
 
         HelpProvider1.HelpNamespace = settings.GetSettings.HelpFileName
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
     End Sub
 
     ''' <summary>

@@ -19,7 +19,7 @@ Partial Public Class dlgConsole
 
 #Region " Variable Declaration "
 
-    Private options As New ConsoleOptions
+    Friend options As New ConsoleOptions
     Private log As log4net.ILog = log4net.LogManager.GetLogger(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType)
     Private connectionManager As ConnectionManager
     Private reportingInstalled As Boolean = False
@@ -360,7 +360,7 @@ Partial Public Class dlgConsole
             ' wizard opens.
             secondInstance = selectedServerNode.Server.Duplicate()
         Catch ex As Exception
-            ErrorHandling.ShowError("Could not create connection to server for import: " & ex.Message, Nothing)
+            ErrorHandling.ShowError("Could not create connection to server for import: " & ex.Message)
             Return
         End Try
 
@@ -521,7 +521,7 @@ Partial Public Class dlgConsole
     ''' An exception stops the loop at the failing server and is reported. Any servers after it are
     ''' not refreshed in this call.
     ''' </summary>
-    Public Sub RefreshConsole(ByVal forceRefresh As Boolean)
+    Public Sub RefreshConsole(ByVal forceRefresh As Boolean) Implements Host.RefreshConsole
         Try
             For Each node As ServerNode In ServersNode.Nodes
                 If node.IsConnected Then
@@ -589,6 +589,12 @@ Partial Public Class dlgConsole
     Public Function IsReportingInstalled() As Boolean Implements Host.IsReportingInstalled
         Return reportingInstalled
     End Function
+
+    Private ReadOnly Property HostConsoleVersion() As Version Implements Host.ConsoleVersion
+        Get
+            Return GetType(dlgConsole).Assembly.GetName().Version
+        End Get
+    End Property
 
 #End Region ' Host Interface
 

@@ -92,6 +92,7 @@ Partial Public Class dlgConsole
         ' settings are saved.
         SelectNode(Nothing)
         SaveWindowSettings()
+        RenroTia.adTempus.UI.settings.ApplicationSettings.SaveFile()
         SaveServers()
         RemoveTempDirectory()
 
@@ -99,10 +100,10 @@ Partial Public Class dlgConsole
 
     Private Sub LoadSettings()
 
-        ' The config file is read first. The registry and application settings that follow can
-        ' overwrite liveWelcomePage, including a False set from the WelcomePage section.
-        LoadConfigFileSettings()
+        ' The registry and application settings are read first, so that the config file's
+        ' welcome page URLs follow the liveWelcomePage they set.
         LoadRegistrySettings()
+        LoadConfigFileSettings()
 
     End Sub
 
@@ -166,6 +167,7 @@ Partial Public Class dlgConsole
                 welcomePagesecondaryURL = Settings.GetStringOption("WelcomePage/backupUrl", welcomePagesecondaryURL)
             End If
         End If
+        If Not liveWelcomePage Then welcomePageprimaryURL = PathToURI(htmlFolder & "\staticwelcome.htm")
     End Sub
 
     Private Sub LoadAddins()
@@ -785,14 +787,14 @@ Partial Public Class dlgConsole
             parentGroup = node.GetServerConnection.GetRootGroup
         Else
             If Not parentGroup.CanPerform(adTempus.Client.SecurityActionsEnum.atsaNewJob) Then
-                RenroTia.adTempus.UI.ErrorHandling.ShowError("You do not have permission to assign jobs to group """ & parentGroup.Name & """", Nothing)
+                RenroTia.adTempus.UI.ErrorHandling.ShowError("You do not have permission to assign jobs to group """ & parentGroup.Name & """")
                 Return Nothing
             End If
         End If
 
         If Not queue Is Nothing Then
             If Not queue.CanPerform(adTempus.Client.SecurityActionsEnum.atsaNewJob) Then
-                RenroTia.adTempus.UI.ErrorHandling.ShowError("You do not have permission to assign jobs to queue """ & queue.Name & """", Nothing)
+                RenroTia.adTempus.UI.ErrorHandling.ShowError("You do not have permission to assign jobs to queue """ & queue.Name & """")
                 Return Nothing
             End If
         End If

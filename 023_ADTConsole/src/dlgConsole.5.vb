@@ -400,7 +400,7 @@ Partial Public Class dlgConsole
                 pctx.CurrentNode = node.Name
             End If
 
-            For Each plugin In pluginManager.Plugins
+            For Each plugin As KeyValuePair(Of String, IConsolePlugin) In pluginManager.Plugins
 
                 ' A plugin that throws is logged and skipped, so the others still get their items.
                 Try

@@ -21,8 +21,6 @@ Partial Public Class dlgConsole
 
     Delegate Sub MenuPopupHandler(ByVal sender As Object, ByVal e As System.EventArgs)
 
-    Delegate Sub RefreshNodeDelegate(ByVal node As ConsoleTreeNode, ByVal forceRefresh As Boolean)
-
     Delegate Sub DisconnectServerDelegate(ByVal node As ServerNode)
     Delegate Sub ConnectionFailedDelegate(ByVal node As ServerNode)
 
@@ -51,7 +49,7 @@ Partial Public Class dlgConsole
         Public Sub New(ByVal aContext As PluginContext, _
             ByVal aPlugin As IConsolePlugin, ByVal acommand As MenuCommand, _
             ByVal handler As EventHandler)
-            MyBase.New(acommand.MenuCommand, handler)
+            MyBase.New(acommand.DisplayName, handler)
             Context = aContext
             Plugin = aPlugin
             Command = acommand
@@ -270,7 +268,7 @@ Partial Public Class dlgConsole
             ' connection the tree uses.
             sp = node.Server.Duplicate
         Catch ex As Exception
-            ErrorHandling.ShowError("Could not create connection to server for import: " & ex.Message, Nothing)
+            ErrorHandling.ShowError("Could not create connection to server for import: " & ex.Message)
             Exit Sub
         End Try
 
@@ -280,7 +278,7 @@ Partial Public Class dlgConsole
                 ' its queue all come from the same connection, sp.
                 parentGroup = CType(sp.Scheduler.GetObject(parentGroup.OID), JobGroup)
             Catch ex As Exception
-                ErrorHandling.ShowError("Cannot find selected Job Group: " & ex.Message, Nothing)
+                ErrorHandling.ShowError("Cannot find selected Job Group: " & ex.Message)
                 Exit Sub
             End Try
 
@@ -294,7 +292,7 @@ Partial Public Class dlgConsole
             Try
                 queue = CType(sp.Scheduler.GetObject(queue.OID), JobQueue)
             Catch ex As Exception
-                ErrorHandling.ShowError("Cannot find selected Queue: " & ex.Message, Nothing)
+                ErrorHandling.ShowError("Cannot find selected Queue: " & ex.Message)
                 Exit Sub
             End Try
 

@@ -31,7 +31,7 @@ Public Class dlgConsoleOptions
             lnkResetHiddenMessages.Enabled = False
         End If
 
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
     End Sub
 
     ''' <summary>

@@ -33,13 +33,13 @@ Partial Public Class dlgCopyGroup
         DoExecutionComplete = New ExecutionCompleteDelegate(AddressOf ExecutionCompleteProc)
 
         HelpProvider1.HelpNamespace = settings.GetSettings.HelpFileName
-        help.SetHelpForControlAndChildren(Me, HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, HelpProvider1)
     End Sub
 
     Private Sub btnCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopy.Click
         Try
             If newGroupName.Text.Length = 0 Then
-                ErrorHandling.ShowError("You must provide a name for the new group", Nothing)
+                ErrorHandling.ShowError("You must provide a name for the new group")
             Else
                 newName = newGroupName.Text
                 btnCopy.Enabled = False
@@ -204,7 +204,7 @@ Partial Public Class dlgCopyGroup
                     theObj.Save()
                 Catch ex As Exception
                     ' A failed save is reported and the loop goes on, so the rest are still saved.
-                    ErrorHandling.ShowError("Failed to save " + theObj.GetDescription + ": " + ex.Message, Nothing)
+                    ErrorHandling.ShowError("Failed to save " + theObj.GetDescription + ": " + ex.Message)
                 End Try
             Next
 

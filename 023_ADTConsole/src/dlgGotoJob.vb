@@ -57,7 +57,7 @@ Public Class dlgGotoJob
         theServerNode = rootNode
         Me.Icon = theServerNode.Server.Context.ApplicationIcon
 
-        adTempus.UI.help.SetHelpForControlAndChildren(Me, Me.HelpProvider1, Nothing)
+        adTempus.UI.help.SetHelpForControlAndChildren(Me, Me.HelpProvider1)
 
         ' Add any initialization after the InitializeComponent() call.
         LoadJobs()

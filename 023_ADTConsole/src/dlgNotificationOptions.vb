@@ -19,7 +19,7 @@ Public Class dlgNotificationOptions
         Connection = _connection
         HelpProvider1.HelpNamespace = TheConsole.HelpFile
 
-        help.SetHelpForControlAndChildren(Me, Me.HelpProvider1, Nothing)
+        help.SetHelpForControlAndChildren(Me, Me.HelpProvider1)
         help.SetHelpForControlAndChildren(Me.TabPrimary, Me.HelpProvider1, Me)
         help.SetHelpForControlAndChildren(Me.TabSecondary, Me.HelpProvider1, Me)
         help.SetHelpForControlAndChildren(Me.TabProviders, Me.HelpProvider1, Me)
@@ -332,7 +332,7 @@ Public Class dlgNotificationOptions
         Try
             ' Duplicate rights are checked before any copy is made.
             If Not providerList.SelectedItem.pObj.CanPerform(SecurityActionsEnum.Duplicate) Then
-                ErrorHandling.ShowError("You do not have permission to duplicate the selected item", Nothing)
+                ErrorHandling.ShowError("You do not have permission to duplicate the selected item")
                 Return
             End If
 

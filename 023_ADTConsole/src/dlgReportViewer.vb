@@ -78,7 +78,7 @@ Public Class dlgReportViewer
             lastReportFile = reportFilename
             Return True
         Catch ex As Exception
-            ErrorHandling.ShowError("Could not open report file: " & ex.Message, Nothing)
+            ErrorHandling.ShowError("Could not open report file: " & ex.Message)
             Return False
         End Try
 

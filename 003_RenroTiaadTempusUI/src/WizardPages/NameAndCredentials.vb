@@ -22,13 +22,13 @@ Public Class NameAndCredentials
    ''' </summary>
    Public Overrides Sub NextButtonClicked(ByVal messages As ResultSet, ByRef cancel As Boolean)
       If CredentialProfileSelector1.SelectedItem Is Nothing Then
-         messages.Add(New RenroTia.ErrorHandling.Message("You must select a user account", MessageTypeEnum.error))
+         messages.Add(New RenroTia.ErrorHandling.Message("You must select a user account", RenroTia.ErrorHandling.MessageTypeEnum.error))
          cancel = True
       Else
          Job.Credentials = CredentialProfileSelector1.SelectedItem
       End If
       If jobName.Text.Length = 0 Then
-         messages.Add(New RenroTia.ErrorHandling.Message("You must specify a name for the job", MessageTypeEnum.error))
+         messages.Add(New RenroTia.ErrorHandling.Message("You must specify a name for the job", RenroTia.ErrorHandling.MessageTypeEnum.error))
       Else
          Job.Name = jobName.Text
       End If

@@ -25,7 +25,7 @@ Partial Class Notification
    Private Sub InitializeComponent()
       Me.cbSendNotification = New System.Windows.Forms.CheckBox
       Me.Panel1 = New System.Windows.Forms.Panel
-      Me.recipientList = New RenroTia.adTempus.UI.WizardPages.notificationRecipientList
+      Me.recipientList = New RenroTia.adTempus.UI.notificationRecipientList
       Me.Label1 = New System.Windows.Forms.Label
       Me.Label2 = New System.Windows.Forms.Label
       Me.Panel1.SuspendLayout()

@@ -1,7 +1,7 @@
 Namespace WizardPages
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ScheduleType
-    Inherits RenroTia.adTempus.UI.WizardPages.JobWizardPage
+    Inherits RenroTia.adTempus.UI.JobWizardPage
 
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

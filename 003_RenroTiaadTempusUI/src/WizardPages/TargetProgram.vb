@@ -51,7 +51,7 @@ Public Class TargetProgram
         ' An empty target stops the wizard on this page. Empty command-line parameters are
         ' allowed.
         If target.Text.Length = 0 Then
-            messages.Add(New Message("You must select a program, batch file, script, or document to execute", MessageTypeEnum.Error))
+            messages.Add(New RenroTia.ErrorHandling.Message("You must select a program, batch file, script, or document to execute", RenroTia.ErrorHandling.MessageTypeEnum.Error))
             cancel = True
             Return
         End If
