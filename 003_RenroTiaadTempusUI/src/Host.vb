@@ -6,10 +6,6 @@ Imports RenroTia.adTempus.UIShared
 ''' when omitted.
 ''' </summary>
 Public Interface Host
-    ReadOnly Property Settings() As ISettingsManager
-    Function ApplicationIcon() As Icon
-    ReadOnly Property ProductVersion() As String
+    Inherits UIShared.Host
     ReadOnly Property AddinManager() As Global.RenroTia.adTempus.AddinManager.AddinManager
-    Function ApplicationPath(Optional ByVal subkey As String = "") As String
-    Sub RefreshConsole()
 End Interface

@@ -262,6 +262,19 @@ End Class
 Public Class JobGroups
     Inherits ADTObjects
 
+    Friend Owner As JobGroup
+
+    ''' <summary>A group's subgroups are the groups whose ParentGroup it is: adding one sets that. The store keeps
+    ''' it in the subgroup's record, which saving the parent doesn't write, so a stored subgroup is saved here.</summary>
+    Public Shadows Sub Add(obj As Object)
+        If Owner IsNot Nothing Then
+            Dim group As JobGroup = CType(obj, JobGroup)
+            group.ParentGroup = Owner
+            If Not group.IsNew Then group.Save()
+        End If
+        MyBase.Add(obj)
+    End Sub
+
     Default Public Shadows ReadOnly Property Item(index As Object) As JobGroup
         Get
             Return CType(MyBase.Item(index), JobGroup)

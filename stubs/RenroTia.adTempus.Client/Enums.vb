@@ -183,6 +183,8 @@ End Enum
 Public Enum ADTError
     ADT_E_OBJ_NOT_FOUND = &H80040301
     ADT_E_NO_PERMISSION = &H80040302
+    ''' <summary>An account name that the server cannot resolve.</summary>
+    ADT_E_INVALID_NAME = &HC004A808
 End Enum
 
 ''' <summary>JobExecutionOptions.options flags.</summary>
@@ -625,3 +627,29 @@ Public Enum JobEventEnum
     jeStepSucceeded = TaskSucceeded
     jeStepFailed = JobStepFailed
 End Enum
+
+''' <summary>What a program step waits for after starting the program (flags).</summary>
+<Flags>
+Public Enum WaitForStartupOption
+    none = 0
+    delay = 1
+    InputIdle = 2
+End Enum
+
+''' <summary>How a restart step shuts the computer down (flags; without RestartComputer it only shuts down).</summary>
+<Flags>
+Public Enum RestartTaskOptionsFlags
+    RestartComputer = 1
+    ForceAppsClosed = 2
+End Enum
+
+''' <summary>The client's option sets that callers name through their holder.</summary>
+Public NotInheritable Class ADTEnumerations
+    ''' <summary>When a process trigger fires (flags).</summary>
+    <Flags>
+    Public Enum TriggerOptions
+        ptoTriggerProcessStarted = 1
+        ptoTriggerProcessEnded = 2
+        ptoTriggerProcessMemExceeds = 4
+    End Enum
+End Class

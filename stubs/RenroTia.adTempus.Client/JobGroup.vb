@@ -38,7 +38,9 @@ Public Class JobGroup
 
     Public ReadOnly Property Groups As JobGroups Implements IJobGroup.Groups
         Get
-            Return m_Scheduler.Query(Of JobGroups)("JobGroup", Function(record) record.@ParentGroup = OID)
+            Dim found As JobGroups = m_Scheduler.Query(Of JobGroups)("JobGroup", Function(record) record.@ParentGroup = OID)
+            found.Owner = Me
+            Return found
         End Get
     End Property
 

@@ -946,6 +946,43 @@ End Class
 
 Public Class ProcessCondition
     Inherits Condition
+
+    Public Property ProcessName As String
+        Get
+            Return GetValue("ProcessName", "")
+        End Get
+        Set(value As String)
+            SetValue("ProcessName", value)
+        End Set
+    End Property
+
+    ''' <summary>1: the process must be running; 2: it must not be.</summary>
+    Public Property ConditionType As Integer
+        Get
+            Return GetValue("ConditionType", 1)
+        End Get
+        Set(value As Integer)
+            SetValue("ConditionType", value)
+        End Set
+    End Property
+
+    Public Property options As Integer
+        Get
+            Return GetValue("options", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("options", value)
+        End Set
+    End Property
+
+    Public Property WaitLimit As Integer
+        Get
+            Return GetValue("WaitLimit", 0)
+        End Get
+        Set(value As Integer)
+            SetValue("WaitLimit", value)
+        End Set
+    End Property
 End Class
 
 Public Interface IResponse
@@ -1089,6 +1126,12 @@ End Class
 
 Public Class FileCaptureAction
     Inherits ResponseAction
+
+    Public ReadOnly Property Files As ADTObjects
+        Get
+            Return GetChildren(Of ADTObjects)("Files")
+        End Get
+    End Property
 End Class
 
 Public Class FileCaptureSpec
@@ -1666,6 +1709,33 @@ End Class
 
 Public Class NetworkConnection
     Inherits ADTObject
+
+    Public Property Path As String
+        Get
+            Return GetValue("Path", "")
+        End Get
+        Set(value As String)
+            SetValue("Path", value)
+        End Set
+    End Property
+
+    Public Property LocalName As String
+        Get
+            Return GetValue("LocalName", "")
+        End Get
+        Set(value As String)
+            SetValue("LocalName", value)
+        End Set
+    End Property
+
+    Public Property Credentials As CredentialProfile
+        Get
+            Return CType(GetLinked("Credentials"), CredentialProfile)
+        End Get
+        Set(value As CredentialProfile)
+            SetLinked("Credentials", value)
+        End Set
+    End Property
 End Class
 
 Public Class NotificationOptions

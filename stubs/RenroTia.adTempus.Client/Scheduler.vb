@@ -299,7 +299,7 @@ Public Class Scheduler
     ''' <summary>An account of the server machine (one that /etc/passwd or the running user names).</summary>
     Public Function LookupAccount(computer As String, name As String) As ISecEntity
         Dim account As String = name.Substring(name.LastIndexOf("\"c) + 1)
-        If Not SecEntity.Exists(account) Then Throw Failure(ADTError.ADT_E_OBJ_NOT_FOUND, "The account """ & name & """ was not found.")
+        If Not SecEntity.Exists(account) Then Throw Failure(ADTError.ADT_E_INVALID_NAME, "The account """ & name & """ was not found.")
         Return New SecEntity(account, If(String.IsNullOrEmpty(computer), HostComputer, computer))
     End Function
 
