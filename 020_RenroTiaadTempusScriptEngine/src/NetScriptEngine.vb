@@ -54,7 +54,7 @@ Friend Class NetScriptEngine
         ' The host assemblies are referenced from the folder of the running executable.
         Dim appPath As String = System.IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath)
 
-        AddReferencedAssemby("system.dll")
+        AddReferencedAssemby("System.dll")
         AddReferencedAssemby(System.IO.Path.Combine(appPath, "RenroTia.adTempus.ScriptEngine.dll"))
         AddReferencedAssemby(System.IO.Path.Combine(appPath, "RenroTia.adTempus.Server.dll"))
         AddReferencedAssemby(System.IO.Path.Combine(appPath, "RenroTia.adTempus.Client.dll"))
@@ -74,7 +74,7 @@ Friend Class NetScriptEngine
     ''' nothing runnable. Compiled is set only on the entry-point path, once a valid UserScript
     ''' instance exists.
     ''' </summary>
-    Public Function Compile(ByVal checkForEntryPoint As Boolean) As ErrorHandling.ResultSet
+    Public Overloads Function Compile(ByVal checkForEntryPoint As Boolean) As ErrorHandling.ResultSet
         Dim compileResults As CompilerResults = Nothing
 
         Dim provider As CodeDomProvider = Nothing
