@@ -68,6 +68,9 @@ Module main
         End Select
 
         TheConsole = New dlgConsole
+        ' The servers' connection threads Invoke onto the console from its Load: its handle must exist before
+        ' it is shown (Mono makes it while showing, and runs Load before it counts the UI thread as its own).
+        Dim consoleHandle As IntPtr = TheConsole.Handle
 
         Try
             Application.Run(TheConsole)
