@@ -234,13 +234,14 @@ Public Enum JobStatusEnum
     AwaitingCancellation = ADT_STATUS_ABORTING
     ADT_STATUS_SUCCESS = 16
     Completed_OK = ADT_STATUS_SUCCESS
-    Ok = ADT_STATUS_SUCCESS
     ADT_STATUS_SKIPPED = 17
     Skipped = ADT_STATUS_SKIPPED
     ADT_STATUS_CONDITION_NOT_MET = 18
     OKWithWarnings = 19
     Warning = OKWithWarnings
     Completed_With_Warning = OKWithWarnings
+    ' The failed-jobs panel lists Ok with the statuses that completed with warnings.
+    Ok = OKWithWarnings
     ManuallySucceededWithWarnings = 20
     NoSchedules = 21
     Unscheduled = NoSchedules
@@ -299,7 +300,7 @@ Public Enum MessageTypeEnum
     Informational = Information
     Info = Information
     msgInfo = Information
-    msgDebug = Information
+    msgDebug = adtFYI
     adtInfo = Information
     Warning = 2
     msgWarning = Warning
