@@ -109,9 +109,9 @@ Public Class ConsoleTests
 
     ' First start: no server yet, so the console says the service is not installed; File > Connect Server adds
     ' this machine, whose Jobs panel lists the job saved through the client library and whose Queues node holds
-    ' the default queue. The next start brings the connection back and connects it.
+    ' the default queue. The next start brings the connection and the window's layout back, and connects.
     <Fact>
-    Public Sub ConnectsThisMachineListsItsJobsAndRemembersTheConnection()
+    Public Sub ConnectsThisMachineListsItsJobsAndRemembersTheConnectionAndLayout()
         Dim scheduler As Scheduler = New RenroTia.adTempus.Client.Application().Connect("", "")
         Dim job As Job = scheduler.CreateObject(ClassIDEnum.ADT_CLID_JOB)
         job.Name = "Backup"
@@ -138,6 +138,8 @@ Public Class ConsoleTests
                 Dim queuesNode As TreeNode = FindNode(server.Nodes, "Queues")
                 queuesNode.Expand()
                 queues = queuesNode.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray()
+                TheConsole.Size = New Drawing.Size(900, 600)
+                TheConsole.consoleTree.Width = 230
                 TheConsole.Close()
                 Return True
             End Function)
@@ -148,15 +150,18 @@ Public Class ConsoleTests
 
         messages.Clear()
         Dim connected As Boolean = False
+        Dim layout As String = Nothing
         RunConsole(
             Function()
                 Dim server As TreeNode = ServerNode()
                 If server Is Nothing OrElse server.Nodes.Count < 2 Then Return False
                 connected = True
+                layout = TheConsole.Width & "x" & TheConsole.Height & ", tree " & TheConsole.consoleTree.Width
                 TheConsole.Close()
                 Return True
             End Function)
         Assert.True(connected)
+        Assert.Equal("900x600, tree 230", layout)
         Assert.Empty(messages)
     End Sub
 End Class
