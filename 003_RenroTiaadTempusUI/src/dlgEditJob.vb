@@ -53,10 +53,10 @@ Public Class dlgEditJob
             jobHeld.Checked = job.Held
 
             For Each g As IADTObject In Connection.Scheduler.GetObjectsForClass(ClassIDEnum.JobGroup)
-                jobGroup.Items.Add(New ListData(g, utils.FullyQualifiedGroupName(CType(g, JobGroup))))
+                jobGroup.Items.Add(New ADTObjectHolder(g))
             Next
             For Each q As IADTObject In Connection.Scheduler.GetObjectsForClass(ClassIDEnum.JobQueue)
-                jobQueue.Items.Add(New ListData(q, CType(q, JobQueue).Name))
+                jobQueue.Items.Add(New ADTObjectHolder(q))
             Next
             If job.Group IsNot Nothing Then UI_Utilities.SelectComboboxObjectItem(jobGroup, job.Group.OID)
             If job.JobQueue IsNot Nothing Then UI_Utilities.SelectComboboxObjectItem(jobQueue, job.JobQueue.OID)
@@ -194,8 +194,8 @@ Public Class dlgEditJob
             job.Name = jobName.Text.Trim
             job.Description = jobDescription.Text
             job.Held = jobHeld.Checked
-            If jobGroup.SelectedItem IsNot Nothing Then job.Group = CType(CType(jobGroup.SelectedItem, ListData).value, JobGroup)
-            If jobQueue.SelectedItem IsNot Nothing Then job.JobQueue = CType(CType(jobQueue.SelectedItem, ListData).value, JobQueue)
+            If jobGroup.SelectedItem IsNot Nothing Then job.Group = CType(CType(jobGroup.SelectedItem, ADTObjectHolder).pObj, JobGroup)
+            If jobQueue.SelectedItem IsNot Nothing Then job.JobQueue = CType(CType(jobQueue.SelectedItem, ADTObjectHolder).pObj, JobQueue)
 
             If Validation.ValidateObject(job) <> DialogResult.OK Then Exit Sub
             UI_Utilities.ShowHourglass(Me, True)

@@ -164,4 +164,22 @@ Public Class ConsoleTests
         Assert.Equal("900x600, tree 230", layout)
         Assert.Empty(messages)
     End Sub
+    ' Edit on a job: its properties dialog (003) shows the job's group and queue, and OK saves what the user changed.
+    <Fact>
+    Public Sub TheJobDialogShowsTheGroupAndQueueAndSavesTheChanges()
+        Dim scheduler As Scheduler = New RenroTia.adTempus.Client.Application().Connect("", "")
+        Dim job As Job = scheduler.CreateObject(ClassIDEnum.ADT_CLID_JOB)
+        job.Name = "Backup"
+        job.Save()
+        Dim connection As RenroTia.adTempus.UI.ServerConnection = New RenroTia.adTempus.UI.ConnectionManager(Nothing, Nothing).NewConnection()
+        Assert.True(connection.Connect(New RenroTia.adTempus.Client.Application()))
+        Using dialog As New RenroTia.adTempus.UI.dlgEditJob(connection.Context, connection.Scheduler.GetObject(job.OID))
+            dialog.Show()
+            Assert.Equal("Root", dialog.jobGroup.Text)
+            Assert.Equal("Default", dialog.jobQueue.Text)
+            dialog.jobDescription.Text = "Nightly"
+            dialog.btnOK.PerformClick()
+        End Using
+        Assert.Equal("Nightly", CType(scheduler.GetObject(job.OID), Job).Description)
+    End Sub
 End Class
