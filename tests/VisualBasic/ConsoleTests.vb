@@ -17,11 +17,17 @@ Public Class ConsoleTests
     Private ReadOnly configHome As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Private ReadOnly configHomeBefore As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
     Private ReadOnly messages As New List(Of String)
+    Private ReadOnly scheduler As Scheduler
+    Private ReadOnly job As Job
 
     Public Sub New()
         Environment.SetEnvironmentVariable("ADTEMPUS_STORE", store)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
         MoveKey(ConsoleKey, AsideKey)
+        scheduler = New RenroTia.adTempus.Client.Application().Connect("", "")
+        job = scheduler.CreateObject(ClassIDEnum.ADT_CLID_JOB)
+        job.Name = "Backup"
+        job.Save()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -108,14 +114,10 @@ Public Class ConsoleTests
     End Function
 
     ' First start: no server yet, so the console says the service is not installed; File > Connect Server adds
-    ' this machine, whose Jobs panel lists the job saved through the client library and whose Queues node holds
+    ' this machine, whose Jobs panel lists the job that the constructor saved through the client library and whose Queues node holds
     ' the default queue. The next start brings the connection and the window's layout back, and connects.
     <Fact>
     Public Sub ConnectsThisMachineListsItsJobsAndRemembersTheConnectionAndLayout()
-        Dim scheduler As Scheduler = New RenroTia.adTempus.Client.Application().Connect("", "")
-        Dim job As Job = scheduler.CreateObject(ClassIDEnum.ADT_CLID_JOB)
-        job.Name = "Backup"
-        job.Save()
         Dim listed As String() = Nothing
         Dim queues As String() = Nothing
 
@@ -164,13 +166,10 @@ Public Class ConsoleTests
         Assert.Equal("900x600, tree 230", layout)
         Assert.Empty(messages)
     End Sub
+
     ' Edit on a job: its properties dialog (003) shows the job's group and queue, and OK saves what the user changed.
     <Fact>
     Public Sub TheJobDialogShowsTheGroupAndQueueAndSavesTheChanges()
-        Dim scheduler As Scheduler = New RenroTia.adTempus.Client.Application().Connect("", "")
-        Dim job As Job = scheduler.CreateObject(ClassIDEnum.ADT_CLID_JOB)
-        job.Name = "Backup"
-        job.Save()
         Dim connection As RenroTia.adTempus.UI.ServerConnection = New RenroTia.adTempus.UI.ConnectionManager(Nothing, Nothing).NewConnection()
         Assert.True(connection.Connect(New RenroTia.adTempus.Client.Application()))
         Using dialog As New RenroTia.adTempus.UI.dlgEditJob(connection.Context, connection.Scheduler.GetObject(job.OID))
