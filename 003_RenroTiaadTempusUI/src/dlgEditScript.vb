@@ -1,27 +1,53 @@
 ''' <summary>
 ''' Edits a script (shared scripts are saved on OK; a job's own script is saved with the job): its name, language, body and assembly references, through the ScriptEditor
-''' control. Any close other than OK reverts it.
+''' control. Any close other than OK reverts it. dlgScriptLibrary edits a library through the same dialog.
 ''' </summary>
 Public Class dlgEditScript
     Inherits System.Windows.Forms.Form
 
-    Private Connection As UIShared.ClientContext
-    Private theObject As Script
+    Protected Connection As UIShared.ClientContext
+    Private theObject As IADTObject
+    Private theScript As Script
     Public isReadOnly As Boolean = False
 
     Public Sub New(ByVal s As UIShared.ClientContext, ByVal obj As Script)
+        Me.New(s, obj, "dlgEditScript", "Script")
+        theScript = obj
+    End Sub
+
+    Protected Sub New(ByVal s As UIShared.ClientContext, ByVal obj As IADTObject, ByVal formName As String, ByVal title As String)
         MyBase.New()
-        InitializeComponent()
+        InitializeComponent(formName, title)
         Connection = s
         theObject = obj
         DialogLayout.SetHelp(Me, HelpProvider1)
     End Sub
 
+    Protected Overridable Property EditedName() As String
+        Get
+            Return theScript.Name
+        End Get
+        Set(ByVal value As String)
+            theScript.Name = value
+        End Set
+    End Property
+
+    Protected Overridable Sub InitializeEditor()
+        ScriptEditor1.Initialize(theScript, Connection)
+    End Sub
+
+    ''' <summary>A job's own script is saved with the job.</summary>
+    Protected Overridable ReadOnly Property SavedOnOK() As Boolean
+        Get
+            Return theScript.Shared
+        End Get
+    End Property
+
     Private Sub dlgEditScript_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         UI_Utilities.SetControlStyles(Me)
         Try
-            objectName.Text = theObject.Name
-            ScriptEditor1.Initialize(theObject, Connection)
+            objectName.Text = EditedName
+            InitializeEditor()
             btnOK.Enabled = Not isReadOnly
         Catch ex As Exception
             ErrorHandling.ShowError(ex, Me)
@@ -34,10 +60,10 @@ Public Class dlgEditScript
                 ErrorHandling.ShowError("Enter a name.", Me)
                 Exit Sub
             End If
-            theObject.Name = objectName.Text.Trim
+            EditedName = objectName.Text.Trim
             ScriptEditor1.SaveValues()
             If Validation.ValidateObject(theObject) <> DialogResult.OK Then Exit Sub
-            If theObject.Shared Then theObject.Save()
+            If SavedOnOK Then theObject.Save()
             DialogResult = System.Windows.Forms.DialogResult.OK
             Close()
         Catch ex As Exception
@@ -63,15 +89,15 @@ Public Class dlgEditScript
     Friend WithEvents btnHelp As Button
     Friend WithEvents HelpProvider1 As HelpProvider
 
-    Private Sub InitializeComponent()
+    Private Sub InitializeComponent(ByVal formName As String, ByVal title As String)
         objectName = New TextBox
         ScriptEditor1 = New ScriptEditor
         btnOK = New Button
         btnCancel = New Button
         btnHelp = New Button
         HelpProvider1 = New HelpProvider
-        Name = "dlgEditScript"
-        Dim t As TableLayoutPanel = DialogLayout.Build(Me, "Script", New Size(640, 520), btnOK, btnCancel, btnHelp)
+        Name = formName
+        Dim t As TableLayoutPanel = DialogLayout.Build(Me, title, New Size(640, 520), btnOK, btnCancel, btnHelp)
         DialogLayout.AddField(t, "Name:", objectName)
         DialogLayout.AddField(t, "", ScriptEditor1, 440)
     End Sub

@@ -1,79 +1,32 @@
 ''' <summary>
-''' Edits a script library, whose functions scripts include; it is saved on OK: its name, language, body and assembly references, through the ScriptEditor
-''' control. Any close other than OK reverts it.
+''' Edits a script library, whose functions scripts include, in the script dialog; it is saved on OK.
 ''' </summary>
 Public Class dlgScriptLibrary
-    Inherits System.Windows.Forms.Form
+    Inherits dlgEditScript
 
-    Private Connection As UIShared.ClientContext
-    Private theObject As ScriptLibrary
-    Public isReadOnly As Boolean = False
+    Private library As ScriptLibrary
 
     Public Sub New(ByVal s As UIShared.ClientContext, ByVal obj As ScriptLibrary)
-        MyBase.New()
-        InitializeComponent()
-        Connection = s
-        theObject = obj
-        DialogLayout.SetHelp(Me, HelpProvider1)
+        MyBase.New(s, obj, "dlgScriptLibrary", "Script Library")
+        library = obj
     End Sub
 
-    Private Sub dlgScriptLibrary_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        UI_Utilities.SetControlStyles(Me)
-        Try
-            objectName.Text = theObject.Name
-            ScriptEditor1.Initialize(theObject, Connection)
-            btnOK.Enabled = Not isReadOnly
-        Catch ex As Exception
-            ErrorHandling.ShowError(ex, Me)
-        End Try
+    Protected Overrides Property EditedName() As String
+        Get
+            Return library.Name
+        End Get
+        Set(ByVal value As String)
+            library.Name = value
+        End Set
+    End Property
+
+    Protected Overrides Sub InitializeEditor()
+        ScriptEditor1.Initialize(library, Connection)
     End Sub
 
-    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Try
-            If objectName.Text.Trim.Length = 0 Then
-                ErrorHandling.ShowError("Enter a name.", Me)
-                Exit Sub
-            End If
-            theObject.Name = objectName.Text.Trim
-            ScriptEditor1.SaveValues()
-            If Validation.ValidateObject(theObject) <> DialogResult.OK Then Exit Sub
-            theObject.Save()
-            DialogResult = System.Windows.Forms.DialogResult.OK
-            Close()
-        Catch ex As Exception
-            ErrorHandling.ShowError(ex, Me)
-        End Try
-    End Sub
-
-    Private Sub dlgScriptLibrary_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        Try
-            If DialogResult <> System.Windows.Forms.DialogResult.OK AndAlso theObject.IsDirty AndAlso Not theObject.IsNew Then theObject.Revert()
-        Catch ex As Exception
-        End Try
-    End Sub
-
-    Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        help.ShowHelp(HelpProvider1, Me, Me)
-    End Sub
-
-    Friend WithEvents objectName As TextBox
-    Friend WithEvents ScriptEditor1 As ScriptEditor
-    Friend WithEvents btnOK As Button
-    Friend WithEvents btnCancel As Button
-    Friend WithEvents btnHelp As Button
-    Friend WithEvents HelpProvider1 As HelpProvider
-
-    Private Sub InitializeComponent()
-        objectName = New TextBox
-        ScriptEditor1 = New ScriptEditor
-        btnOK = New Button
-        btnCancel = New Button
-        btnHelp = New Button
-        HelpProvider1 = New HelpProvider
-        Name = "dlgScriptLibrary"
-        Dim t As TableLayoutPanel = DialogLayout.Build(Me, "Script Library", New Size(640, 520), btnOK, btnCancel, btnHelp)
-        DialogLayout.AddField(t, "Name:", objectName)
-        DialogLayout.AddField(t, "", ScriptEditor1, 440)
-    End Sub
-
+    Protected Overrides ReadOnly Property SavedOnOK() As Boolean
+        Get
+            Return True
+        End Get
+    End Property
 End Class
