@@ -154,15 +154,20 @@ Public Class ADTObjectsClass
     Inherits ADTObjects
 End Class
 
-''' <summary>A job's steps.</summary>
-Public Class JobSteps
+''' <summary>A collection whose items are all of one type, which its Item gives.</summary>
+Public Class ADTObjects(Of T)
     Inherits ADTObjects
 
-    Default Public Shadows ReadOnly Property Item(index As Object) As JobStep
+    Default Public Shadows ReadOnly Property Item(index As Object) As T
         Get
-            Return CType(MyBase.Item(index), JobStep)
+            Return CType(MyBase.Item(index), T)
         End Get
     End Property
+End Class
+
+''' <summary>A job's steps.</summary>
+Public Class JobSteps
+    Inherits ADTObjects(Of JobStep)
 End Class
 
 ''' <summary>A job's execution instances, newest first.</summary>
@@ -171,13 +176,7 @@ Public Class ExecutionHistoryItems
 End Class
 
 Public Class Triggers
-    Inherits ADTObjects
-
-    Default Public Shadows ReadOnly Property Item(index As Object) As ITrigger
-        Get
-            Return CType(MyBase.Item(index), ITrigger)
-        End Get
-    End Property
+    Inherits ADTObjects(Of ITrigger)
 End Class
 
 Public Interface IConditions
@@ -223,34 +222,16 @@ End Class
 
 ''' <summary>What a response does.</summary>
 Public Class Actions
-    Inherits ADTObjects
-
-    Default Public Shadows ReadOnly Property Item(index As Object) As IAction
-        Get
-            Return CType(MyBase.Item(index), IAction)
-        End Get
-    End Property
+    Inherits ADTObjects(Of IAction)
 End Class
 
 Public Class JobEventFilters
-    Inherits ADTObjects
-
-    Default Public Shadows ReadOnly Property Item(index As Object) As IJobEventFilter
-        Get
-            Return CType(MyBase.Item(index), IJobEventFilter)
-        End Get
-    End Property
+    Inherits ADTObjects(Of IJobEventFilter)
 End Class
 
 ''' <summary>The agents a job runs on.</summary>
 Public Class JobAgents
-    Inherits ADTObjects
-
-    Default Public Shadows ReadOnly Property Item(index As Object) As JobAgentJoin
-        Get
-            Return CType(MyBase.Item(index), JobAgentJoin)
-        End Get
-    End Property
+    Inherits ADTObjects(Of JobAgentJoin)
 
     Public Shadows ReadOnly Property [Object](index As Object) As JobAgentJoin
         Get
@@ -260,7 +241,7 @@ Public Class JobAgents
 End Class
 
 Public Class JobGroups
-    Inherits ADTObjects
+    Inherits ADTObjects(Of JobGroup)
 
     Friend Owner As JobGroup
 
@@ -274,20 +255,8 @@ Public Class JobGroups
         End If
         MyBase.Add(obj)
     End Sub
-
-    Default Public Shadows ReadOnly Property Item(index As Object) As JobGroup
-        Get
-            Return CType(MyBase.Item(index), JobGroup)
-        End Get
-    End Property
 End Class
 
 Public Class Jobs
-    Inherits ADTObjects
-
-    Default Public Shadows ReadOnly Property Item(index As Object) As IJob
-        Get
-            Return CType(MyBase.Item(index), IJob)
-        End Get
-    End Property
+    Inherits ADTObjects(Of IJob)
 End Class
