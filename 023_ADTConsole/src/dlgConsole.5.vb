@@ -214,7 +214,7 @@ Partial Public Class dlgConsole
 
     Private Sub ManualCheckForUpdates()
         Try
-            RunUpdateAgent("interactive")
+            RunUpdateAgent("check")
         Catch ex As Exception
             ErrorHandling.ShowError("Could not start Update Center to display updates: " + ex.Message)
         End Try

@@ -144,6 +144,13 @@ Public Class ExecutionHistoryItem
         UpdateRecord("Status", JobStatusEnum.ADT_STATUS_RUNNING)
     End Sub
 
+    ''' <summary>The files captured during the run: a program step's console output.</summary>
+    Public ReadOnly Property CapturedFiles As ADTObjects
+        Get
+            Return GetChildren(Of ADTObjects)("CapturedFiles")
+        End Get
+    End Property
+
     Public Overrides Function GetDescription() As String
         Return ClassName & " " & instanceID
     End Function

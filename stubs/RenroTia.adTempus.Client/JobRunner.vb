@@ -3,9 +3,11 @@
 ' has ended (adtexec without /wait returns only then). The run writes its state into the instance's record
 ' in the shared store, where every program sees it, and adds log events there. A program-execution step
 ' starts its program with the job's variables (and ADJobInstance, the instance's OID) in its environment;
-' another kind of step ends failed, with a log event that says so. Terminate, from any program, marks the
+' another kind of step ends failed, with a log event that says so. A step whose window mode is Capture Console
+' (5) has its program's output kept as a captured file of the instance. Terminate, from any program, marks the
 ' record; the run then ends the step's program and the instance.
 Imports System.Diagnostics
+Imports System.Text
 Imports System.Threading
 
 Friend NotInheritable Class JobRunner
@@ -106,8 +108,9 @@ Friend NotInheritable Class JobRunner
                 If(jobStep.Task Is Nothing, "steps without a task", jobStep.Task.ClassName & " steps") & ".")
             Return False
         End If
+        Dim capture As Boolean = task.WindowMode = 5
         Dim info As New ProcessStartInfo(task.ExecutionTarget, task.CommandLineParameters) With {
-            .UseShellExecute = False, .WorkingDirectory = task.StartupDirectory}
+            .UseShellExecute = False, .WorkingDirectory = task.StartupDirectory, .RedirectStandardOutput = capture, .RedirectStandardError = capture}
         For Each variable As KeyValuePair(Of String, String) In variables
             info.EnvironmentVariables(variable.Key) = variable.Value
         Next
@@ -121,14 +124,32 @@ Friend NotInheritable Class JobRunner
             Return False
         End Try
         Using program
+            Dim output As Tasks.Task(Of String) = If(capture, program.StandardOutput.ReadToEndAsync(), Nothing)
+            Dim errors As Tasks.Task(Of String) = If(capture, program.StandardError.ReadToEndAsync(), Nothing)
             Do Until program.WaitForExit(250)
                 If TerminateRequested() Then program.Kill()
             Loop
             program.WaitForExit()
+            If capture Then KeepCapturedOutput(jobStep, task, output.Result & errors.Result)
             Log(MessageTypeEnum.Information, jobStep.StepNumber, "Step " & jobStep.StepNumber & ": """ & task.ExecutionTarget & """ exited with code " & program.ExitCode & ".")
             Return Not TerminateRequested() AndAlso Judge(task, program.ExitCode, jobStep.StepNumber)
         End Using
     End Function
+
+    ''' <summary>Adds the step's console output to the instance as a captured file.</summary>
+    Private Sub KeepCapturedOutput(jobStep As JobStep, task As ProgramExecutionTask, text As String)
+        Dim contents As Byte() = Encoding.UTF8.GetBytes(text)
+        scheduler.Store.Update(
+            Sub(root)
+                Dim instance As XElement = scheduler.Store.Find(instanceOID)
+                If instance.Element("CapturedFiles") Is Nothing Then instance.Add(New XElement("CapturedFiles"))
+                Dim record As New XElement("Object", New XAttribute("Class", "CapturedFile"), New XAttribute("OID", ClassTable.NewOID(GetType(CapturedFile))))
+                instance.Element("CapturedFiles").Add(record)
+                SetFields(record, "OriginalFileName", "Step " & jobStep.StepNumber & " console output.txt", "OriginalPath", task.ExecutionTarget,
+                    "FileDate", Date.UtcNow, "FileSizeLow", contents.Length, "CaptureType", "Console", "StepNumber", jobStep.StepNumber,
+                    "Contents", Convert.ToBase64String(contents))
+            End Sub)
+    End Sub
 
     ''' <summary>Whether the task's success criterion passes the exit code.</summary>
     Private Function Judge(task As ProgramExecutionTask, code As Integer, stepNumber As Integer) As Boolean

@@ -1919,4 +1919,16 @@ Public Class CapturedFile
             SetValue("FileSizeLow", value)
         End Set
     End Property
+
+    ''' <summary>What was captured: "Console" for a program step's output.</summary>
+    Public ReadOnly Property CaptureType As String
+        Get
+            Return GetValue("CaptureType", "")
+        End Get
+    End Property
+
+    Public Sub WriteContentsToStream(s As IO.Stream)
+        Dim contents As Byte() = Convert.FromBase64String(GetValue("Contents", ""))
+        s.Write(contents, 0, contents.Length)
+    End Sub
 End Class

@@ -13,7 +13,7 @@ Public Class AdtExecTests
     End Sub
 
     ' A job in group "Nightly" whose one step runs the shell command.
-    Private Sub SaveJob(name As String, command As String)
+    Private Sub SaveJob(name As String, command As String, Optional windowMode As Integer = 0)
         Dim group As JobGroup = scheduler.CreateObject(ClassIDEnum.adJobGroupClass)
         group.Name = "Nightly"
         group.Save()
@@ -24,6 +24,7 @@ Public Class AdtExecTests
         Dim task As ProgramExecutionTask = scheduler.CreateObject(ClassIDEnum.CLASS_ProgramExecutionTask)
         task.ExecutionTarget = "/bin/sh"
         task.CommandLineParameters = "-c """ & command & """"
+        task.WindowMode = windowMode
         jobStep.Task = task
         job.Steps.Add(jobStep)
         job.Save()
@@ -65,5 +66,19 @@ Public Class AdtExecTests
         Assert.Equal(2, AdtExec("Missing /wait"))
         Assert.Equal(1, AdtExec("/wait"))
         Assert.Equal(255, AdtExec("Missing /server elsewhere"))
+    End Sub
+
+    ' Window mode 5 is Capture Console: the step's output is kept with the run, as a captured file in the store.
+    <Fact>
+    Public Sub KeepsTheCapturedConsoleOutputOfTheRun()
+        SaveJob("Report", "echo Done", 5)
+        Assert.Equal(0, AdtExec("Report /wait"))
+        Dim run As ExecutionHistoryItem = CType(scheduler.GetObjectsForClass(ClassIDEnum.Job)(0), Job).GetExecutionHistory(0, 0)(0)
+        Dim captured As CapturedFile = run.CapturedFiles(0)
+        Using contents As New MemoryStream
+            captured.WriteContentsToStream(contents)
+            Assert.Equal("Done" & vbLf, Text.Encoding.UTF8.GetString(contents.ToArray()))
+        End Using
+        Assert.Equal("Console", captured.CaptureType)
     End Sub
 End Class

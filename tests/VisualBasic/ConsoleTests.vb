@@ -167,6 +167,36 @@ Public Class ConsoleTests
         Assert.Empty(messages)
     End Sub
 
+    ' Help > Check for updates starts the update agent that HKLM names, with an action that the agent's options
+    ' accept (check: the Update Center). The agent here is a script that writes down its arguments.
+    <Fact>
+    Public Sub CheckForUpdatesStartsTheUpdateCenter()
+        Dim folder As String = Path.Combine(configHome, "agent")
+        Directory.CreateDirectory(folder)
+        Dim agent As String = Path.Combine(folder, "adupdateagent.exe")
+        File.WriteAllText(agent, "#!/bin/sh" & vbLf & "echo ""$@"" >> """ & agent & ".log""" & vbLf)
+        Process.Start("chmod", "+x """ & agent & """").WaitForExit()
+        Using key As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\RenroTia\Update Manager\1")
+            Dim before As Object = key.GetValue("Location")
+            key.SetValue("Location", folder)
+            Try
+                RunConsole(
+                    Function()
+                        TheConsole.BeginInvoke(New Action(AddressOf TheConsole.mnuCheckForUpdates.PerformClick))
+                        Return True
+                    End Function,
+                    Function()
+                        If Not File.Exists(agent & ".log") OrElse Not File.ReadAllText(agent & ".log").Contains("-action:check ") Then Return False
+                        TheConsole.Close()
+                        Return True
+                    End Function)
+            Finally
+                If before Is Nothing Then key.DeleteValue("Location") Else key.SetValue("Location", before)
+            End Try
+        End Using
+        Assert.Empty(messages.Where(Function(m) m.Contains("Update Center")))
+    End Sub
+
     ' Edit on a job: its properties dialog (003) shows the job's group and queue, and OK saves what the user changed.
     <Fact>
     Public Sub TheJobDialogShowsTheGroupAndQueueAndSavesTheChanges()

@@ -4,12 +4,13 @@ Imports System.Net
 ''' <summary>
 ''' Runs adupdateagent.exe as a user does, each test on a machine of its own: a Mono registry, a home
 ''' folder and a Windows Installer product list (stubs/msi) in a temp folder, with one product
-''' registered and installed with its feature Console.
+''' registered and installed with its feature Console. Its code has letters, which Mono's registry keeps in
+''' lower case, while the console passes them in upper case.
 ''' </summary>
 Public Class UpdateAgentTests
     Implements IDisposable
 
-    Private Const Code As String = "{11111111-2222-3333-4444-555555555555}"
+    Private Const Code As String = "{6FACFD13-2222-3333-4444-55555555ABCD}"
     Private ReadOnly root As String = Path.Combine(Path.GetTempPath(), "adupdateagent-" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
@@ -22,7 +23,7 @@ Public Class UpdateAgentTests
     End Sub
 
     Private Function KeyFolder(ByVal hive As String, ByVal subKey As String) As String
-        Return Path.Combine(root, hive, "software/renrotia/update manager", subKey)
+        Return Path.Combine(root, hive, ("software/renrotia/update manager/" & subKey).ToLowerInvariant())
     End Function
 
     ''' <summary>Writes one value under HKCU\Software\RenroTia\Update Manager\subKey, as Mono keeps it.</summary>
@@ -34,7 +35,7 @@ Public Class UpdateAgentTests
 
     Private ReadOnly Property CacheFile As String
         Get
-            Return Path.Combine(root, "home/.config/RenroTia/Update Manager/1/Products", Code, "updates.xml")
+            Return Path.Combine(root, "home/.config/RenroTia/Update Manager/1/Products", Code.ToLowerInvariant(), "updates.xml")
         End Get
     End Property
 

@@ -94,7 +94,7 @@ Public Class UpdateManager
     Private userConfigPath As String = ""
     Private globalConfigPath As String = ""
 
-    Private mProducts As New Generic.Dictionary(Of String, Product)
+    Private mProducts As New Generic.Dictionary(Of String, Product)(StringComparer.OrdinalIgnoreCase)
 
     Private Sub LoadRegisteredProducts()
         Try
@@ -284,7 +284,7 @@ Public Class UpdateManager
         Try
             log.Debug("GetUpdates")
             For Each P As KeyValuePair(Of String, Product) In Products
-                If (selectedProducts.Count = 0) OrElse (selectedProducts.Contains(P.Value.ProductCode)) Then
+                If (selectedProducts.Count = 0) OrElse (selectedProducts.Contains(P.Value.ProductCode, StringComparer.OrdinalIgnoreCase)) Then
                     log.Debug("Processing product " & P.Value.ProductCode)
                     Dim us As UpdateSet = GetUpdates(P.Value, options)
                     If (us Is Nothing) AndAlso (options.UseCached) Then
@@ -376,7 +376,7 @@ Public Class UpdateManager
         Try
             log.Debug("GetMostRecentUpdates")
             For Each P As KeyValuePair(Of String, Product) In Products
-                If (selectedProducts.Count = 0) OrElse (selectedProducts.Contains(P.Value.ProductCode)) Then
+                If (selectedProducts.Count = 0) OrElse (selectedProducts.Contains(P.Value.ProductCode, StringComparer.OrdinalIgnoreCase)) Then
                     log.Debug("Processing product " & P.Value.ProductCode)
                     Dim us As UpdateSet = P.Value.GetCachedUpdates
                     If Not us Is Nothing Then updates.Add(us)
