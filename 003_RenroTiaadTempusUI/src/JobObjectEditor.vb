@@ -381,16 +381,16 @@ Public Class JobObjectEditor
                             broker = Context.AddinManager.GetAddin(CType(jobStep.Task, ICustomTask).CustomTaskTypeID)
                         Catch ex As Exception
                         End Try
-                        For Each result As KeyValuePair(Of JobEventEnum, String) In broker.StandardResponseEvents
-                            ' An add-in can leave a standard event's description empty. In that
-                            ' case the built-in description for that event is used.
-                            If result.Value.Length = 0 Then
-                                respEditor.allowedEvents.Add(New ResponseEventListItem(result.Key, GetResponseEventDescription(result.Key)))
-                            Else
-                                respEditor.allowedEvents.Add(New ResponseEventListItem(result.Key, result.Value))
-                            End If
-                        Next
                         If Not broker Is Nothing Then
+                            For Each result As KeyValuePair(Of JobEventEnum, String) In broker.StandardResponseEvents
+                                ' An add-in can leave a standard event's description empty. In that
+                                ' case the built-in description for that event is used.
+                                If result.Value.Length = 0 Then
+                                    respEditor.allowedEvents.Add(New ResponseEventListItem(result.Key, GetResponseEventDescription(result.Key)))
+                                Else
+                                    respEditor.allowedEvents.Add(New ResponseEventListItem(result.Key, result.Value))
+                                End If
+                            Next
                             For Each cre As CustomResponseEvent In broker.CustomResponseEvents
                                 ' Add-in custom events all share JobEventEnum.Custom and are told
                                 ' apart by their EventID.

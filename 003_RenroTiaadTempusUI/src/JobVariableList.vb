@@ -1,6 +1,6 @@
 ''' <summary>
-''' The job variables a step can use in its command line or script (written %name%): those of the
-''' job's group and of each group above it, nearest first, with the group they come from.
+''' The job variables a step can use in its command line or script (written %name%): the job's own
+''' and those of the job's group and of each group above it, nearest first, with where they come from.
 ''' </summary>
 Public Class JobVariableList
     Inherits UserControl
@@ -19,6 +19,9 @@ Public Class JobVariableList
 
     Public Sub Initialize(ByVal context As UIShared.ClientContext, ByVal jobStep As IJobStep, ByVal job As IJob)
         variables.Items.Clear()
+        For Each v As JobVariable In job.JobVariables
+            variables.Items.Add(New ListViewItem(New String() {v.Name, v.Value, "Job"}))
+        Next
         Dim g As IJobGroup = job.Group
         While g IsNot Nothing
             For Each v As JobVariable In g.JobVariables

@@ -273,11 +273,15 @@ Public Class EventListSorter
 
         Select Case (isortType)
             Case SortTypeEnum.eventID
+                result = a.MessageID.CompareTo(b.MessageID)
             Case SortTypeEnum.instance
+                result = a.instanceID.CompareTo(b.instanceID)
             Case SortTypeEnum.job
+                result = String.Compare(CType(x, ListViewItem).SubItems(1).Text, CType(y, ListViewItem).SubItems(1).Text)
             Case SortTypeEnum.jobStep
+                result = a.StepNumber.CompareTo(b.StepNumber)
             Case SortTypeEnum.agentName
-                result = a.MachineName.CompareTo(b.MachineName)
+                result = a.ComputerName.CompareTo(b.ComputerName)
 
             Case SortTypeEnum.severity
                 result = a.MessageType.CompareTo(b.MessageType)

@@ -94,7 +94,7 @@ Public Module MiscUtils
     ''' </summary>
     Public Function MoveJobsToGroup(ByVal sourceGroup As RenroTia.adTempus.Client.JobGroup, ByVal targetGroup As RenroTia.adTempus.Client.JobGroup, ByRef errors As RenroTia.adTempus.Client.ADErrors) As Boolean
         Dim somefailure As Boolean = False
-        For Each J As RenroTia.adTempus.Client.Job In sourceGroup.Jobs
+        For Each J As RenroTia.adTempus.Client.Job In sourceGroup.Jobs.Cast(Of RenroTia.adTempus.Client.Job).ToList()
             Try
                 J.Group = targetGroup
                 J.Save()

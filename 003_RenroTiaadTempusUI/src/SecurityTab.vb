@@ -34,8 +34,11 @@ Public Class SecurityTab
         ownerLabel.Text = "Rights of " & context.Scheduler.ClientDomain & "\" & context.Scheduler.ClientUser & " on " & obj.GetDescription
         rights.Items.Clear()
         If Not showRights Then Exit Sub
-        For Each action As SecurityActionsEnum In New SecurityActionsEnum() {SecurityActionsEnum.View, SecurityActionsEnum.Modify, SecurityActionsEnum.Delete, SecurityActionsEnum.Duplicate, SecurityActionsEnum.ChangePermissions}
-            rights.Items.Add(New ListViewItem(New String() {action.ToString, IIf(obj.CanPerform(action), "Yes", "No").ToString}))
+        ' The enum gives each right several names, so each one shown has its own caption.
+        Dim captions() As String = {"View", "Modify", "Delete", "Duplicate", "Change permissions"}
+        Dim actions() As SecurityActionsEnum = {SecurityActionsEnum.View, SecurityActionsEnum.Modify, SecurityActionsEnum.Delete, SecurityActionsEnum.Duplicate, SecurityActionsEnum.ChangePermissions}
+        For i As Integer = 0 To actions.Length - 1
+            rights.Items.Add(New ListViewItem(New String() {captions(i), IIf(obj.CanPerform(actions(i)), "Yes", "No").ToString}))
         Next
     End Sub
 

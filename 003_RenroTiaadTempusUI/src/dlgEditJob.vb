@@ -1,10 +1,10 @@
 Imports RenroTia.adTempus.Client
 
 ''' <summary>
-''' The job editor: name, description, group, queue and held on the General page, and
-''' the job's steps, triggers, conditions and responses, each added, edited and removed through
-''' JobObjectEditor and the editors it opens. OK validates and saves the job; any other close
-''' reverts it.
+''' The job editor: name, description, group, queue, held and the account it runs under on the
+''' General page; the job's steps, triggers, conditions and responses, each added, edited and
+''' removed through JobObjectEditor and the editors it opens; the job's variables; and the
+''' security page. OK validates and saves the job; any other close reverts it.
 ''' </summary>
 Public Class dlgEditJob
     Inherits System.Windows.Forms.Form
@@ -51,6 +51,9 @@ Public Class dlgEditJob
             jobName.Text = job.Name
             jobDescription.Text = job.Description
             jobHeld.Checked = job.Held
+            jobCredentials.Initialize(job.Credentials, "", Connection)
+            ShowVariables(variableGrid, job.JobVariables)
+            jobSecurity.Initialize(job, Connection, True)
 
             For Each g As IADTObject In Connection.Scheduler.GetObjectsForClass(ClassIDEnum.JobGroup)
                 jobGroup.Items.Add(New ADTObjectHolder(g))
@@ -196,10 +199,13 @@ Public Class dlgEditJob
             job.Held = jobHeld.Checked
             If jobGroup.SelectedItem IsNot Nothing Then job.Group = CType(CType(jobGroup.SelectedItem, ADTObjectHolder).pObj, JobGroup)
             If jobQueue.SelectedItem IsNot Nothing Then job.JobQueue = CType(CType(jobQueue.SelectedItem, ADTObjectHolder).pObj, JobQueue)
+            job.Credentials = jobCredentials.SelectedItem
+            SaveVariables(variableGrid, job.JobVariables, Connection)
 
             If Validation.ValidateObject(job) <> DialogResult.OK Then Exit Sub
             UI_Utilities.ShowHourglass(Me, True)
             job.Save()
+            jobSecurity.Save()
             DialogResult = System.Windows.Forms.DialogResult.OK
             Close()
         Catch ex As Exception
@@ -219,6 +225,38 @@ Public Class dlgEditJob
         End Try
     End Sub
 
+    ''' <summary>A grid of variables: name, value, and whether the variable goes into the environment of the
+    ''' job's programs.</summary>
+    Friend Shared Function NewVariableGrid() As DataGridView
+        Dim grid As New DataGridView
+        grid.Columns.Add("Name", "Name")
+        grid.Columns.Add("Value", "Value")
+        grid.Columns.Add(New DataGridViewCheckBoxColumn With {.HeaderText = "Environment"})
+        grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+        grid.Dock = DockStyle.Fill
+        Return grid
+    End Function
+
+    Friend Shared Sub ShowVariables(ByVal grid As DataGridView, ByVal variables As IADTObjects)
+        For Each v As JobVariable In variables
+            grid.Rows.Add(v.Name, v.Value, v.AddToEnvironment)
+        Next
+    End Sub
+
+    ''' <summary>The grid's rows that have a name replace the variables in the list.</summary>
+    Friend Shared Sub SaveVariables(ByVal grid As DataGridView, ByVal variables As IADTObjects, ByVal context As UIShared.ClientContext)
+        grid.EndEdit()
+        variables.RemoveAll()
+        For Each row As DataGridViewRow In grid.Rows
+            If Trim(CStr(row.Cells(0).Value)).Length = 0 Then Continue For
+            Dim v As JobVariable = CType(context.Scheduler.CreateObject(ClassIDEnum.JobVariable), JobVariable)
+            v.Name = Trim(CStr(row.Cells(0).Value))
+            v.Value = CStr(row.Cells(1).Value)
+            v.AddToEnvironment = CBool(If(row.Cells(2).Value, False))
+            variables.Add(v)
+        Next
+    End Sub
+
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
         help.ShowHelp(HelpProvider1, Me, Me)
     End Sub
@@ -229,6 +267,9 @@ Public Class dlgEditJob
     Friend WithEvents jobGroup As ComboBox
     Friend WithEvents jobQueue As ComboBox
     Friend WithEvents jobHeld As CheckBox
+    Friend WithEvents jobCredentials As CredentialProfileSelector
+    Friend WithEvents variableGrid As DataGridView
+    Friend WithEvents jobSecurity As SecurityTab
     Friend WithEvents stepList As ListBox
     Friend WithEvents triggerList As ListBox
     Friend WithEvents conditionList As ListBox
@@ -260,6 +301,9 @@ Public Class dlgEditJob
         jobGroup = New ComboBox
         jobQueue = New ComboBox
         jobHeld = New CheckBox
+        jobCredentials = New CredentialProfileSelector
+        variableGrid = NewVariableGrid()
+        jobSecurity = New SecurityTab
         stepList = New ListBox
         triggerList = New ListBox
         conditionList = New ListBox
@@ -304,11 +348,19 @@ Public Class dlgEditJob
         DialogLayout.AddField(t, "Group:", jobGroup)
         DialogLayout.AddField(t, "Queue:", jobQueue)
         DialogLayout.AddField(t, "", jobHeld)
+        DialogLayout.AddField(t, "Run as:", jobCredentials)
 
         AddListPage("Steps", stepList, btnNewStep, btnEditStep, btnRemoveStep)
         AddListPage("Triggers", triggerList, btnNewTrigger, btnEditTrigger, btnRemoveTrigger)
         AddListPage("Conditions", conditionList, btnNewCondition, btnEditCondition, btnRemoveCondition)
         AddListPage("Responses", responseList, btnNewResponse, btnEditResponse, btnRemoveResponse)
+        Dim variablesPage As New TabPage("Variables")
+        variablesPage.Controls.Add(variableGrid)
+        tabs.TabPages.Add(variablesPage)
+        Dim securityPage As New TabPage("Security")
+        jobSecurity.Dock = DockStyle.Fill
+        securityPage.Controls.Add(jobSecurity)
+        tabs.TabPages.Add(securityPage)
     End Sub
 
     Private Sub AddListPage(ByVal caption As String, ByVal list As ListBox, ByVal ParamArray buttons() As Button)

@@ -25,6 +25,11 @@ Public Class dlgEditSchedule
                 schedule.DateSchedule = CType(Connection.Scheduler.CreateObject(ClassIDEnum.DateSchedule), DateSchedule)
                 schedule.DateSchedule.StartDateTime = Date.Today
             End If
+            If schedule.TimeCriterion IsNot Nothing Then
+                For Each time As String In schedule.TimeCriterion.Times
+                    timeList.Items.Add(time.Substring(0, 5))
+                Next
+            End If
             ShowDescription()
             btnOK.Enabled = Not isReadOnly
         Catch ex As Exception
@@ -55,13 +60,13 @@ Public Class dlgEditSchedule
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
             If timeList.Items.Count > 0 Then
-                ' The times shown replace the schedule's times.
+                ' The times shown (the schedule's own, as loaded, and those added) replace the schedule's times.
                 Dim times As SpecifyTimeCriterion = CType(Connection.Scheduler.CreateObject(ClassIDEnum.SpecifyTimeCriterion), SpecifyTimeCriterion)
                 For Each text As String In timeList.Items
                     times.Add(Date.ParseExact(text, "HH:mm", Globalization.CultureInfo.InvariantCulture))
                 Next
                 schedule.TimeCriterion = times
-            ElseIf schedule.TimeCriterion Is Nothing Then
+            Else
                 ErrorHandling.ShowError("Add at least one time of day.", Me)
                 Exit Sub
             End If
@@ -115,7 +120,7 @@ Public Class dlgEditSchedule
         Dim t As TableLayoutPanel = DialogLayout.Build(Me, "Schedule", New Size(420, 320), btnOK, btnCancel, btnHelp)
         DialogLayout.AddField(t, "Current schedule:", description)
         DialogLayout.AddField(t, "Time of day:", timePicker)
-        DialogLayout.AddField(t, "New times:", DialogLayout.ListWithButtons(timeList, btnAddTime, btnRemoveTime), 150)
+        DialogLayout.AddField(t, "Times:", DialogLayout.ListWithButtons(timeList, btnAddTime, btnRemoveTime), 150)
         DialogLayout.AddField(t, "", btnDates)
     End Sub
 

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The options of a manual run: a new instance even if one is running, conditions and held queues
-''' ignored, where it runs, the checkpoint to start from and, for one job, the steps to run. After
+''' ignored, where it runs, the checkpoint to start from, variables for this run and, for one job, the steps to run. After
 ''' OK, ExecutionOptions holds them for Job.ExecuteJob. job may be Nothing when several jobs are
 ''' run at once; the step list is then hidden.
 ''' </summary>
@@ -27,7 +27,7 @@ Public Class dlgExecutionOptions
             If job IsNot Nothing Then
                 Text = "Run Job - " & job.Name
                 For Each st As IJobStep In job.Steps
-                    stepList.Items.Add(New ListData(st, st.Name), st.Enabled)
+                    stepList.Items.Add(New ListData(st, st.StepNumber & ". " & st.Name), st.Enabled)
                 Next
             End If
             stepList.Enabled = (stepList.Items.Count > 0)
@@ -53,6 +53,7 @@ Public Class dlgExecutionOptions
             End If
             opts.options = flags
             opts.checkpoint = checkpoint.Text.Trim
+            dlgEditJob.SaveVariables(variableGrid, opts.JobVariables, Connection)
             ' The steps are named only when the user changed the choice from the enabled steps.
             Dim changed As Boolean = False
             For i As Integer = 0 To stepList.Items.Count - 1
@@ -88,6 +89,7 @@ Public Class dlgExecutionOptions
     Friend WithEvents agentLabel As Label
     Friend WithEvents checkpoint As TextBox
     Friend WithEvents stepList As CheckedListBox
+    Friend WithEvents variableGrid As DataGridView
     Friend WithEvents btnOK As Button
     Friend WithEvents btnCancel As Button
     Friend WithEvents btnHelp As Button
@@ -103,6 +105,7 @@ Public Class dlgExecutionOptions
         agentLabel = New Label
         checkpoint = New TextBox
         stepList = New CheckedListBox
+        variableGrid = dlgEditJob.NewVariableGrid()
         btnOK = New Button
         btnCancel = New Button
         btnHelp = New Button
@@ -116,13 +119,14 @@ Public Class dlgExecutionOptions
         skipIfMasterNotAvailable.Text = "Skip if the master server is not available"
         agentLabel.AutoSize = True
         stepList.CheckOnClick = True
-        Dim t As TableLayoutPanel = DialogLayout.Build(Me, "Run Job", New Size(460, 400), btnOK, btnCancel, btnHelp)
+        Dim t As TableLayoutPanel = DialogLayout.Build(Me, "Run Job", New Size(460, 520), btnOK, btnCancel, btnHelp)
         For Each c As CheckBox In New CheckBox() {forceNewInstance, ignoreHeldQueue, ignoreJobConditions, ignoreStepConditions, runOnMaster, skipIfMasterNotAvailable}
             c.AutoSize = True
             DialogLayout.AddField(t, "", c)
         Next
         DialogLayout.AddField(t, "Agent:", agentLabel)
         DialogLayout.AddField(t, "Start at checkpoint:", checkpoint)
+        DialogLayout.AddField(t, "Variables:", variableGrid, 110)
         DialogLayout.AddField(t, "Steps to run:", stepList, 120)
     End Sub
 

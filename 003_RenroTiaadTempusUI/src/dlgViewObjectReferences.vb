@@ -606,7 +606,7 @@ Public Class dlgViewObjectReferences
         If item.Job Is Nothing Then Return
 
         ' The job opens read-only when the user lacks modify permission.
-        ObjectEditor.EditObject(connection, item.Job, Not item.Job.CanPerform(Client.SecurityActionsEnum.ModifyObjectData), False)
+        ObjectEditor.EditObject(connection, item.Job, False, Not item.Job.CanPerform(Client.SecurityActionsEnum.ModifyObjectData))
     End Sub
 
     Private Sub EditObject(ByVal index As Integer)

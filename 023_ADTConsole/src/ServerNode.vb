@@ -47,6 +47,7 @@ Public Class ServerNode
             TheConsole.AddPanel(joblist)
             JobNode = New JobListNode(Me, joblist, Nothing)
             JobNode.HelpKeyword = ">Nodes/Jobs"
+            JobNode.ContextMenu = TheConsole.cmJobsNode
             Nodes.Add(JobNode)
 
             ' Create Queue List node

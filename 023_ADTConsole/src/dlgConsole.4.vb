@@ -47,10 +47,11 @@ Partial Public Class dlgConsole
     ''' is taken back out.
     ''' </summary>
     Friend Sub NewGroup(ByVal node As ServerNode, ByVal parentGroup As RenroTia.adTempus.Client.JobGroup)
-        Dim r As ServerNode = GetCallingServerNode()
+        Dim r As ServerNode = node
         If r Is Nothing Then Return
         Try
             Dim grp As JobGroup = DirectCast(r.Server.Scheduler.CreateObject(ClassIDEnum.adJobGroupClass), JobGroup)
+            If parentGroup Is Nothing Then parentGroup = r.Server.GetRootGroup()
             parentGroup.Groups.Add(grp)
             Dim dlg As New dlgJobGroup(r.Server.Context, grp)
             If dlg.ShowDialog(Me) = DialogResult.OK Then
@@ -71,15 +72,15 @@ Partial Public Class dlgConsole
     End Sub
 
     ''' <summary>
-    ''' Acts on the selected tree node, not the context-menu source. The single group is wrapped in
+    ''' Acts on the group node the context menu was opened on. The single group is wrapped in
     ''' a collection because the pane's method takes several groups. bHeld True holds and False
     ''' releases.
     ''' </summary>
     Private Sub HoldReleaseGroup(ByVal bHeld As Boolean)
-        If TypeOf GetSelectedNode() Is JobListNode Then
+        If TypeOf consoleTree.ContextMenuSource Is JobListNode Then
 
             Dim rgAll As New ObjectCollection
-            Dim trgp As JobListNode = DirectCast(GetSelectedNode(), JobListNode)
+            Dim trgp As JobListNode = DirectCast(consoleTree.ContextMenuSource, JobListNode)
             rgAll.Add(trgp.Group)
             DirectCast(trgp.AssociatedPanel, consoleJoblistPane).HoldReleaseSelectedGroups(rgAll, bHeld)
 
@@ -253,13 +254,15 @@ Partial Public Class dlgConsole
             theDefaultQueue = theQueueNode.GetServerConnection.GetDefaultJobQueue()
             For Each theJob In theQueueNode.Queue.Jobs
                 ' On Yes, each job is deleted only if ResolveObjectReferences returns OK.
-                ' Otherwise the job is skipped: it is neither deleted nor moved, and no error is
-                ' recorded for it.
+                ' Otherwise the job is skipped: it is neither deleted nor moved, and the error
+                ' recorded for it keeps the queue.
                 If dlgResult = DialogResult.Yes Then
                     Try
 
                         If ObjectEditor.ResolveObjectReferences(theQueueNode.GetServerConnection.Context, theJob, Constants.TheConsole) = DialogResult.OK Then
                             theJob.Delete()
+                        Else
+                            errColl.Add(ErrorHandling.CreateADError("Job """ & theJob.Name & """ was not deleted.", ADErrorSeverity.adSeverityError))
                         End If
 
                         Continue For

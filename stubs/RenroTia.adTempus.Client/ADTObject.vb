@@ -152,10 +152,13 @@ Public Class ADTObject
         m_IsNew = True
     End Sub
 
-    ''' <summary>Drops unsaved changes: the object (with its dependent objects) is as last saved.</summary>
+    ''' <summary>Drops unsaved changes: the object (with its dependent objects) is as last saved. A dependent object
+    ''' goes back to its copy in the stored record of the object that holds it; one added since keeps what it has.</summary>
     Public Sub Revert() Implements IADTObject.Revert
         If m_Parent IsNot Nothing Then
-            Root.Revert()
+            Dim saved As XElement = m_Scheduler.Store.Find(Root.OID)?.Descendants("Object").FirstOrDefault(Function(r) r.@OID = OID)
+            If saved IsNot Nothing Then m_Element.ReplaceAll(saved.Attributes(), saved.Nodes())
+            children.Clear()
             Return
         End If
         Dim stored As XElement = If(m_IsNew, Nothing, m_Scheduler.Store.Find(OID))
@@ -217,10 +220,11 @@ Public Class ADTObject
         End Get
     End Property
 
-    ''' <summary>Checks the object: one that has a name needs one, and an independent object's name is its own
-    ''' among the objects of its class in the same group. Returns the gravest severity found.</summary>
+    ''' <summary>Checks the object: one that others name (see IsShared) and that has a name needs one, and an
+    ''' independent object's name is its own among the objects of its class in the same group. Returns the gravest
+    ''' severity found.</summary>
     Public Function Validate(errors As ADErrors) As ADErrorSeverity Implements IProvideValidation.Validate
-        If Me.GetType().GetProperty("Name") Is Nothing Then Return ADErrorSeverity.adSeveritySuccess
+        If Me.GetType().GetProperty("Name") Is Nothing OrElse Not IsShared Then Return ADErrorSeverity.adSeveritySuccess
         Dim name As String = If(m_Element.@Name, "")
         If name.Trim() = "" Then
             errors.Add(ADErrorSeverity.adSeverityError, "The " & ClassName & " needs a name.")

@@ -260,3 +260,54 @@ End Class
 Public Class Jobs
     Inherits ADTObjects(Of IJob)
 End Class
+
+''' <summary>Names (processes, event sources) that an object holds, saved with it.</summary>
+Public Class NameList
+    Implements IEnumerable
+
+    Private ReadOnly owner As ADTObject
+    Private ReadOnly containerName As String
+
+    Friend Sub New(owner As ADTObject, containerName As String)
+        Me.owner = owner
+        Me.containerName = containerName
+    End Sub
+
+    Private ReadOnly Property Names As List(Of String)
+        Get
+            Dim container As XElement = owner.m_Element.Element(containerName)
+            Return If(container Is Nothing, New List(Of String), container.Elements("Name").Select(Function(n) n.Value).ToList())
+        End Get
+    End Property
+
+    Public ReadOnly Property Count As Integer
+        Get
+            Return Names.Count
+        End Get
+    End Property
+
+    Default Public ReadOnly Property Item(index As Integer) As String
+        Get
+            Return Names(index)
+        End Get
+    End Property
+
+    Public Function Exists(name As String) As Boolean
+        Return Names.Contains(name)
+    End Function
+
+    Public Sub Add(name As String)
+        If owner.m_Element.Element(containerName) Is Nothing Then owner.m_Element.Add(New XElement(containerName))
+        owner.m_Element.Element(containerName).Add(New XElement("Name", name))
+        owner.MarkDirty()
+    End Sub
+
+    Public Sub RemoveAll()
+        owner.m_Element.Element(containerName)?.Remove()
+        owner.MarkDirty()
+    End Sub
+
+    Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Return Names.GetEnumerator()
+    End Function
+End Class

@@ -12,6 +12,7 @@ Public Interface IJob
     ReadOnly Property Conditions As IConditions
     ReadOnly Property Responses As IResponses
     ReadOnly Property RemoteAgents As JobAgents
+    ReadOnly Property JobVariables As ADTObjects
     Property Credentials As CredentialProfile
     Property StepExecutionRule As Integer
     Property AllowJobTrigger As Boolean
@@ -120,6 +121,13 @@ Public Class Job
     Public ReadOnly Property RemoteAgents As JobAgents Implements IJob.RemoteAgents
         Get
             Return GetChildren(Of JobAgents)("RemoteAgents")
+        End Get
+    End Property
+
+    ''' <summary>The job's own variables (JobVariable objects), saved with it.</summary>
+    Public ReadOnly Property JobVariables As ADTObjects Implements IJob.JobVariables
+        Get
+            Return GetChildren(Of ADTObjects)("JobVariables")
         End Get
     End Property
 

@@ -40,7 +40,7 @@ Friend NotInheritable Class JobRunner
         For Each jobStep As JobStep In job.Steps
             If If(options.StepsToExecute.Count > 0, options.StepsToExecute.Contains(jobStep.OID), jobStep.Enabled) Then runner.steps.Add(jobStep)
         Next
-        ' Variables of the groups from the root down, then the overrides of the request.
+        ' Variables of the groups from the root down, then the job's own, then the overrides of the request.
         Dim groups As New List(Of JobGroup)
         Dim group As JobGroup = job.Group
         Do While group IsNot Nothing
@@ -50,6 +50,7 @@ Friend NotInheritable Class JobRunner
         For Each group In groups
             runner.AddVariables(group.JobVariables)
         Next
+        runner.AddVariables(job.JobVariables)
         runner.AddVariables(options.JobVariables)
 
         options.ExecutionRequestID = Guid.NewGuid().ToString("B").ToUpperInvariant()

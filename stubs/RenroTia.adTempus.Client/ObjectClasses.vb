@@ -182,7 +182,7 @@ Public Interface IProcessTrigger
     Property MemoryThreshold As Integer
     Property MinimumInterval As Integer
     Property SelectionScript As Script
-    ReadOnly Property Processes As ADTObjects
+    ReadOnly Property Processes As NameList
 End Interface
 
 Public Class ProcessTrigger
@@ -225,9 +225,9 @@ Public Class ProcessTrigger
         End Set
     End Property
 
-    Public ReadOnly Property Processes As ADTObjects Implements IProcessTrigger.Processes
+    Public ReadOnly Property Processes As NameList Implements IProcessTrigger.Processes
         Get
-            Return GetChildren(Of ADTObjects)("Processes")
+            Return New NameList(Me, "Processes")
         End Get
     End Property
 End Class
@@ -373,7 +373,7 @@ End Class
 Public Interface IEventLogMonitor
     Inherits ITrigger
     Property LogName As String
-    ReadOnly Property Sources As ADTObjects
+    ReadOnly Property Sources As NameList
     Property TriggerOptions As Integer
     Property Category As Integer
     Property MinimumInterval As Integer
@@ -397,9 +397,9 @@ Public Class EventLogMonitor
         End Set
     End Property
 
-    Public ReadOnly Property Sources As ADTObjects Implements IEventLogMonitor.Sources
+    Public ReadOnly Property Sources As NameList Implements IEventLogMonitor.Sources
         Get
-            Return GetChildren(Of ADTObjects)("Sources")
+            Return New NameList(Me, "Sources")
         End Get
     End Property
 
@@ -644,7 +644,7 @@ Public Class SpecifyTimeCriterion
     End Sub
 
     ''' <summary>The times of day, "HH:mm:ss".</summary>
-    Private ReadOnly Property Times As String()
+    Public ReadOnly Property Times As String()
         Get
             Return GetValue("Times", "").Split({","c}, StringSplitOptions.RemoveEmptyEntries)
         End Get

@@ -239,11 +239,26 @@ Public Class Scheduler
         Return total
     End Function
 
-    ''' <summary>The objects that hold the target or name it (its OID stands in one of their fields); a job's runs
-    ''' and log events are its history, not references.</summary>
+    ''' <summary>The objects that name the target (its OID stands in one of their fields): each the innermost object
+    ''' that holds the field (a job's condition, a response's action...), within the stored object it belongs to, so
+    ''' that removing the reference and saving that object works. A job's runs and log events are its history, not
+    ''' references.</summary>
     Public Function GetObjectReferences(target As IADTObject, flags As Integer) As IADTObjects
-        Return Query(Of ADTObjects)(Nothing, Function(record) record.@OID <> target.OID AndAlso record.@Class <> "ExecutionHistoryItem" AndAlso record.@Class <> "LogEvent" AndAlso
-            record.DescendantsAndSelf().Attributes().Any(Function(a) a.Value = target.OID AndAlso Not (a.Name = "OID" AndAlso a.Parent.Name = "Object")))
+        Dim names As Func(Of XAttribute, Boolean) = Function(a) a.Value = target.OID AndAlso Not (a.Name = "OID" AndAlso a.Parent.Name = "Object")
+        Dim found As New ADTObjects
+        For Each record As ADTObject In Query(Of ADTObjects)(Nothing, Function(r) r.@OID <> target.OID AndAlso r.@Class <> "ExecutionHistoryItem" AndAlso r.@Class <> "LogEvent" AndAlso
+                r.DescendantsAndSelf().Attributes().Any(names))
+            For Each holder As XElement In record.m_Element.DescendantsAndSelf().Attributes().Where(names).Select(Function(a) a.Parent.AncestorsAndSelf("Object").First()).Distinct().ToList()
+                found.Add(WrapWithin(record, holder))
+            Next
+        Next
+        Return found
+    End Function
+
+    ''' <summary>The object of an element nested in a stored object, with the objects that hold it as its parents.</summary>
+    Private Function WrapWithin(record As ADTObject, element As XElement) As ADTObject
+        If element Is record.m_Element Then Return record
+        Return ADTObject.Wrap(Me, element, WrapWithin(record, element.Ancestors("Object").First()), False)
     End Function
 
     Public Function GetDescriptionForObject(oid As String, serverName As String) As String
