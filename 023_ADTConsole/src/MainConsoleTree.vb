@@ -587,6 +587,14 @@ Public Class MainConsoleTree
     End Property
 
     ''' <summary>
+    ''' Mono's tree shows the node's own menu before MouseUp is raised, so the node under the pointer is
+    ''' taken as the menu's source when the button goes down.
+    ''' </summary>
+    Private Sub MainConsoleTree_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+        If e.Button = MouseButtons.Right AndAlso TypeOf GetNodeAt(e.X, e.Y) Is ConsoleTreeNode Then _ContextMenuSource = DirectCast(GetNodeAt(e.X, e.Y), ConsoleTreeNode)
+    End Sub
+
+    ''' <summary>
     ''' The menu belongs to the node under the pointer, which need not be the selected node.
     ''' </summary>
     Private Sub MainConsoleTree_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp

@@ -61,16 +61,34 @@ Public Class Scheduler
     ''' <summary>The stored object with this OID, or Nothing.</summary>
     Friend Function Load(oid As String) As ADTObject
         Dim record As XElement = Store.Find(oid)
-        Return If(record Is Nothing, Nothing, ADTObject.Wrap(Me, New XElement(record), Nothing, False))
+        Return If(record Is Nothing, Nothing, Cached(record))
     End Function
 
     ''' <summary>The stored objects of a class (by class name; Nothing for all) that pass the test.</summary>
     Friend Function Query(Of T As {ADTObjects, New})(className As String, test As Func(Of XElement, Boolean)) As T
         Dim found As New T
         For Each record As XElement In Store.Read().Elements("Object")
-            If (className Is Nothing OrElse record.@Class = className) AndAlso test(record) Then found.Add(ADTObject.Wrap(Me, New XElement(record), Nothing, False))
+            If (className Is Nothing OrElse record.@Class = className) AndAlso test(record) Then found.Add(Cached(record))
         Next
         Return found
+    End Function
+
+    ' The objects handed out so far, by OID, as the client library caches them: reading one again brings it up
+    ' to date with the store unless it has unsaved changes, so what the console shows follows changes made
+    ' elsewhere (a run ending, a job held from another list) and a save does not write back stale fields.
+    Private ReadOnly cache As New Dictionary(Of String, ADTObject)
+
+    Private Function Cached(record As XElement) As ADTObject
+        SyncLock cache
+            Dim obj As ADTObject = Nothing
+            If Not cache.TryGetValue(record.@OID, obj) Then
+                obj = ADTObject.Wrap(Me, New XElement(record), Nothing, False)
+                cache(record.@OID) = obj
+            ElseIf Not obj.IsDirty AndAlso Not obj.IsNew AndAlso Not XNode.DeepEquals(obj.m_Element, record) Then
+                obj.Revert()
+            End If
+            Return obj
+        End SyncLock
     End Function
 
     Public Function GetObject(oid As String) As IADTObject Implements IScheduler.GetObject
