@@ -259,6 +259,14 @@ End Class
 
 Public Class Jobs
     Inherits ADTObjects(Of IJob)
+
+    Friend Owner As JobGroup
+
+    ''' <summary>A group's jobs are the jobs whose Group it is: adding one sets that, saved with the job.</summary>
+    Public Shadows Sub Add(obj As Object)
+        If Owner IsNot Nothing Then CType(obj, Job).Group = Owner
+        MyBase.Add(obj)
+    End Sub
 End Class
 
 ''' <summary>Names (processes, event sources) that an object holds, saved with it.</summary>

@@ -422,13 +422,13 @@ Public Enum FileConditionTypeEnum
 End Enum
 
 Public Enum HolidayTreatmentEnum
-    eNoExecution = 0
-    eRunOnNearestBusinessDay = 1
-    eRunOnPreviousBusinessDay = 2
-    eRunOnNextBusinessDay = 3
-    eRunOnNearestNonHolidayDate = 4
-    eRunOnPreviousNonHolidayDate = 5
-    eRunOnNextNonHolidayDate = 6
+    eNoExecution = 1
+    eRunOnNearestBusinessDay = 2
+    eRunOnPreviousBusinessDay = 3
+    eRunOnNextBusinessDay = 4
+    eRunOnNearestNonHolidayDate = 5
+    eRunOnPreviousNonHolidayDate = 6
+    eRunOnNextNonHolidayDate = 7
 End Enum
 
 Public Enum JobConditionInstanceEnum

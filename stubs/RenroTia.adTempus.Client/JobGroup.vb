@@ -46,7 +46,9 @@ Public Class JobGroup
 
     Public ReadOnly Property Jobs As Jobs Implements IJobGroup.Jobs
         Get
-            Return m_Scheduler.Query(Of Jobs)("Job", Function(record) record.@Group = OID)
+            Dim found As Jobs = m_Scheduler.Query(Of Jobs)("Job", Function(record) record.@Group = OID)
+            found.Owner = Me
+            Return found
         End Get
     End Property
 

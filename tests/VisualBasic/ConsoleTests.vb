@@ -38,7 +38,7 @@ Public Class ConsoleTests
         File.Delete(store)
     End Sub
 
-    Private Shared Sub MoveKey(source As String, target As String)
+    Friend Shared Sub MoveKey(source As String, target As String)
         Using from As RegistryKey = Registry.CurrentUser.OpenSubKey(source)
             If from Is Nothing Then Return
             Using [to] As RegistryKey = Registry.CurrentUser.CreateSubKey(target)
