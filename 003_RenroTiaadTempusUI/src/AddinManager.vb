@@ -7,8 +7,9 @@ Namespace Global.RenroTia.adTempus.AddinManager
 
     ''' <summary>
     ''' The console's add-ins: the custom task brokers registered under HKLM
-    ''' Software\RenroTia\adTempus\3.0\Addins, one subkey each whose default value is "Type,File"
-    ''' (as for the wizards), by add-in ID.
+    ''' Software\RenroTia\adTempus\3.0\Addins, one subkey each, named after the add-in ID (the
+    ''' scheduler finds a step's add-in by it), whose default value is "Type,File" (as for the
+    ''' wizards), by add-in ID.
     ''' </summary>
     Public Class AddinManager
         Private ReadOnly log As log4net.ILog = log4net.LogManager.GetLogger(MethodBase.GetCurrentMethod().DeclaringType)

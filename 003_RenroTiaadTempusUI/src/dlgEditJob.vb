@@ -12,6 +12,7 @@ Public Class dlgEditJob
     Protected Connection As UIShared.ClientContext
     Protected job As Job
     Public isReadOnly As Boolean = False
+    Private addinTasksListed As Boolean = False
 
     Public Sub New(ByVal s As UIShared.ClientContext, ByVal j As IJob)
         MyBase.New()
@@ -113,10 +114,20 @@ Public Class dlgEditJob
         menu.Show(b, New Point(0, b.Height))
     End Sub
 
+    ''' <summary>The first time, adds the tasks of the add-ins that the console loaded, each item holding its broker.</summary>
+    Private Sub mnuNewStep_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles mnuNewStep.Opening
+        If addinTasksListed Then Exit Sub
+        addinTasksListed = True
+        For Each broker As AddinSupport.CustomTaskBroker In Connection.AddinManager.LoadedTasks.Values
+            AddMenuItems(mnuNewStep, broker.Name, broker)
+        Next
+    End Sub
+
     Private Sub mnuNewStep_ItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles mnuNewStep.ItemClicked
         Try
             mnuNewStep.Close()
-            Dim st As IJobStep = NewEditor().CreateStep(CType(e.ClickedItem.Tag, ClassIDEnum))
+            ' Bound late, so the tag (a task's class ID, or an add-in's broker) picks the overload.
+            Dim st As IJobStep = NewEditor().CreateStep(e.ClickedItem.Tag)
             If st IsNot Nothing Then job.Steps.Add(st)
             RefreshLists()
         Catch ex As Exception

@@ -7,7 +7,6 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 Imports log4net
 Imports RenroTia.adTempus.Client
-Imports RenroTia.adTempus.Server
 Imports RenroTia.adTempus.AddinSupport
 
 Public Class Executor
@@ -206,7 +205,7 @@ Public Class Executor
                 End If
             End If
 
-            If Me.TaskInstance.Configuration.CaptureResponse() = True Then
+            If Me.TaskInstance.Configuration.CaptureResponse = True Then
                 If SuggestedFilename.Length = 0 Then
                     ' Content-Disposition is consulted only when no save filename supplied a
                     ' name.

@@ -16,6 +16,7 @@ Public MustInherit Class ConsoleTreeNode
         Call MyBase.New()
         ParentNode = parent
         Me.Text = name
+        Me.Name = name
         Me.HelpKeyword = _HelpKeyword
     End Sub
 

@@ -2,8 +2,9 @@
 ' runs in the process that called ExecuteJob, on a foreground thread: that process lives on until the run
 ' has ended (adtexec without /wait returns only then). The run writes its state into the instance's record
 ' in the shared store, where every program sees it, and adds log events there. A program-execution step
-' starts its program with the job's variables (and ADJobInstance, the instance's OID) in its environment;
-' another kind of step ends failed, with a log event that says so. Terminate, from any program, marks the
+' starts its program with the job's variables (and ADJobInstance, the instance's OID) in its environment; a
+' custom task step runs through its add-in (JobRunner.Addins.vb); another kind of step ends failed, with a log
+' event that says so. Terminate, from any program, marks the
 ' record; the run then ends the step's program and the instance.
 Imports System.Diagnostics
 Imports System.Threading
@@ -59,6 +60,7 @@ Friend NotInheritable Class JobRunner
     Private Sub AddVariables(list As ADTObjects)
         For Each variable As JobVariable In list
             If variable.AddToEnvironment Then variables(variable.Name) = variable.Value
+            jobVariables.Add(variable.Name, variable.Value, variable.AddToEnvironment)
         Next
     End Sub
 
@@ -100,6 +102,7 @@ Friend NotInheritable Class JobRunner
     End Sub
 
     Private Function RunStep(jobStep As JobStep) As Boolean
+        If TypeOf jobStep.Task Is CustomTask Then Return RunCustomTask(jobStep, CType(jobStep.Task, CustomTask))
         Dim task As ProgramExecutionTask = TryCast(jobStep.Task, ProgramExecutionTask)
         If task Is Nothing Then
             Log(MessageTypeEnum.Error, jobStep.StepNumber, "Step " & jobStep.StepNumber & ": the stand-in scheduler does not perform " &

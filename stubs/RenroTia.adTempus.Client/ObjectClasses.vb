@@ -1356,6 +1356,11 @@ Public Class CredentialProfile
     Public Sub SetPassword(password As String) Implements ICredentialProfile.SetPassword
         SetValue("Password", password)
     End Sub
+
+    ''' <summary>The password, which a task that runs under the profile hands on (a web request's, a database login's).</summary>
+    Public Function GetPassword() As String
+        Return GetValue("Password", "")
+    End Function
 End Class
 
 Public Interface INotificationRecipient

@@ -35,6 +35,8 @@ Public Interface IApplicationIntegration
     Sub LogMessage(messageType As MessageTypeEnum, messageCode As Integer, message As String,
                    Optional source As String = "", Optional messageClass As Integer = 0)
     Sub CaptureFileData(data As Byte(), fileName As String, originalPath As String, fileDate As Date)
+    ''' <summary>The text with each variable token (%name%) replaced by the job variable's value.</summary>
+    Function ReplaceVariableTokens(text As String) As String
 End Interface
 
 Public Interface IJobVariableDictionary

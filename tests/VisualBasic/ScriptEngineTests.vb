@@ -31,6 +31,9 @@ Public Class ScriptEngineTests
         End Sub
         Public Sub CaptureFileData(data() As Byte, fileName As String, originalPath As String, fileDate As Date) Implements IApplicationIntegration.CaptureFileData
         End Sub
+        Public Function ReplaceVariableTokens(text As String) As String Implements IApplicationIntegration.ReplaceVariableTokens
+            Return text
+        End Function
     End Class
 
     Private Shared Function Load(engine As Scripting.ScriptEngine, code As String) As Scripting.ScriptEngine

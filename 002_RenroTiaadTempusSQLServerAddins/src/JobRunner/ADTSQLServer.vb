@@ -5,7 +5,6 @@ Imports RenroTia.adTempus.Client
 Imports RenroTia.adTempus.AddinSupport
 Imports RenroTia.adTempus.AddinSupport.Client
 Imports RenroTia.adTempus.AddinSupport.Server
-Imports RenroTia.adTempus.Server
 Imports log4net
 
 Namespace JobRunner
@@ -319,7 +318,7 @@ Public Class Instance
         settings = ser.Deserialize(micode)
     End Sub
 
-    Public Function Serialize() As String
+    Public Function Serialize() As String Implements CustomTaskInstance.Serialize
         Dim ser As New XmlSerializer(GetType(PersistentSettings))
         Dim memstream As New MemoryStream
         ser.Serialize(memstream, settings)
@@ -354,7 +353,7 @@ Public Class Instance
         End Get
     End Property
 
-    Public Sub ValidateData(ByVal messages As ADErrors)
+    Public Sub ValidateData(ByVal messages As ADErrors) Implements CustomTaskInstance.ValidateData
 
     End Sub
 

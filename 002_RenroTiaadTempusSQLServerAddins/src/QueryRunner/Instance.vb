@@ -9,7 +9,7 @@ Imports System.Xml.Serialization
 
 Namespace QueryRunner
   Public Class Instance
-    Inherits AddinSupport.CustomTaskInstance
+    Implements AddinSupport.CustomTaskInstance
 
     ''' <summary>
     ''' An empty definition keeps the default settings, with ServerName "". XML that does not match
@@ -23,7 +23,7 @@ Namespace QueryRunner
       Me.settings = CType(ser.Deserialize(read), PersistentSettings)
     End Sub
 
-    Public Function Serialize() As String
+    Public Function Serialize() As String Implements CustomTaskInstance.Serialize
       Dim ser As New XmlSerializer(GetType(PersistentSettings))
       Dim write As New MemoryStream
       ser.Serialize(write, settings)
@@ -43,25 +43,25 @@ Namespace QueryRunner
       End Set
     End Property
 
-    Public ReadOnly Property AddinID() As String
+    Public ReadOnly Property AddinID() As String Implements CustomTaskInstance.AddinID
       Get
         Return Broker.TaskTypeID
       End Get
     End Property
 
-    Public ReadOnly Property Description() As String
+    Public ReadOnly Property Description() As String Implements CustomTaskInstance.Description
       Get
         Return "SQL Query"
       End Get
     End Property
 
-    Public ReadOnly Property Interactive() As Boolean
+    Public ReadOnly Property Interactive() As Boolean Implements CustomTaskInstance.Interactive
       Get
         Return False
       End Get
     End Property
 
-    Public Sub ValidateData(ByVal messages As ADErrors)
+    Public Sub ValidateData(ByVal messages As ADErrors) Implements CustomTaskInstance.ValidateData
     End Sub
 
     ''' <summary>
