@@ -106,7 +106,7 @@ Partial Friend Class JobRunner
         End Property
 
         Public Sub LogMessage(messageType As Server.MessageTypeEnum, messageCode As Integer, message As String, Optional source As String = "", Optional messageClass As Integer = 0) Implements IApplicationIntegration.LogMessage
-            runner.Log(CType(messageType, MessageTypeEnum), jobStep.StepNumber, message)
+            runner.Log(CType(messageType, MessageTypeEnum), jobStep.StepNumber, message, messageCode)
         End Sub
 
         Public Sub CaptureFileData(data() As Byte, fileName As String, originalPath As String, fileDate As Date) Implements IApplicationIntegration.CaptureFileData

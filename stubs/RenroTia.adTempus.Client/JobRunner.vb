@@ -175,14 +175,14 @@ Friend NotInheritable Class JobRunner
         Next
     End Sub
 
-    Private Sub Log(type As MessageTypeEnum, stepNumber As Integer, message As String)
+    Private Sub Log(type As MessageTypeEnum, stepNumber As Integer, message As String, Optional messageID As Integer = 0)
         scheduler.Store.Update(
             Sub(root)
                 Dim record As New XElement("Object", New XAttribute("Class", "LogEvent"), New XAttribute("OID", ClassTable.NewOID(GetType(LogEvent))))
                 root.Add(record)
                 SetFields(record, "RecordID", SchedulerStore.TakeNumber(root, "NextRecordID"), "MessageType", type,
                     "MessageTimestamp", Date.Now, "JobOID", job.OID, "ExecutionHistoryOID", instanceOID, "instanceID", instanceID,
-                    "StepNumber", stepNumber, "IsAlert", type = MessageTypeEnum.Error, "Message", message)
+                    "StepNumber", stepNumber, "IsAlert", type = MessageTypeEnum.Error, "Message", message, "MessageID", messageID)
             End Sub)
     End Sub
 End Class

@@ -14,18 +14,18 @@ Imports SQLServer = RenroTia.adTempus.SQLServerAddins
 Partial Public Class ConsoleTests
     Private Shared ReadOnly Brokers As Type() = {GetType(WebPageRequest.Broker), GetType(SQLServer.JobRunner.Broker), GetType(SQLServer.QueryRunner.Broker)}
 
-    ' Installs the add-ins as the README does (their brokers under HKLM by add-in ID), or removes them.
+    ' Installs the add-ins as the README does (their brokers under HKLM by add-in ID), or puts back what was there.
+    Private Shared ReadOnly RegisteredBefore As New Dictionary(Of String, Object)
+
     Private Shared Sub RegisterAddins(install As Boolean)
         For Each broker As Type In Brokers
             Dim key As String = "Software\RenroTia\adTempus\3.0\Addins\" & CType(Activator.CreateInstance(broker), CustomTaskBroker).AddinID
-            If Not install Then
-                Registry.LocalMachine.DeleteSubKeyTree(key, False)
-                Continue For
-            End If
             ' Closing the key writes it out, for the other programs.
             Using registration As RegistryKey = Registry.LocalMachine.CreateSubKey(key)
-                registration.SetValue("", broker.FullName & "," & broker.Assembly.Location)
+                If install Then RegisteredBefore(key) = registration.GetValue("")
+                registration.SetValue("", If(install, broker.FullName & "," & broker.Assembly.Location, If(RegisteredBefore(key), "")))
             End Using
+            If Not install AndAlso RegisteredBefore(key) Is Nothing Then Registry.LocalMachine.DeleteSubKeyTree(key)
         Next
     End Sub
 
