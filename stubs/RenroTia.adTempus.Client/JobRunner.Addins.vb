@@ -42,17 +42,6 @@ Partial Friend Class JobRunner
         End Try
     End Function
 
-    ''' <summary>Keeps a file that a step captured, with its content, under the run's instance.</summary>
-    Private Sub CaptureFile(stepNumber As Integer, data As Byte(), fileName As String, originalPath As String, fileDate As Date)
-        scheduler.Store.Update(
-            Sub(root)
-                Dim record As New XElement("Object", New XAttribute("Class", "CapturedFile"), New XAttribute("OID", ClassTable.NewOID(GetType(CapturedFile))))
-                root.Add(record)
-                SetFields(record, "ExecutionHistoryOID", instanceOID, "StepNumber", stepNumber, "OriginalFileName", fileName, "OriginalPath", originalPath,
-                    "FileDate", fileDate, "FileSizeLow", data.LongLength, "Contents", Convert.ToBase64String(data))
-            End Sub)
-    End Sub
-
     ''' <summary>The running step as the engine hands it to a task: the instance's IDs, checkpoint, variables, log
     ''' and captured files.</summary>
     Private NotInheritable Class StepIntegration
@@ -110,7 +99,7 @@ Partial Friend Class JobRunner
         End Sub
 
         Public Sub CaptureFileData(data() As Byte, fileName As String, originalPath As String, fileDate As Date) Implements IApplicationIntegration.CaptureFileData
-            runner.CaptureFile(jobStep.StepNumber, data, fileName, originalPath, fileDate)
+            runner.KeepCapturedFile(jobStep.StepNumber, data, fileName, originalPath, fileDate, "")
         End Sub
 
         ''' <summary>A token that names no variable of the run stays as it is.</summary>

@@ -174,8 +174,10 @@ Partial Public Class ConsoleTests
         Assert.Equal({"/page", "/hello"}, requested)
         Assert.Equal("hello", File.ReadAllText(saved))
         File.Delete(saved)
-        Dim captured As XElement = XElement.Load(store).Elements("Object").Single(Function(o) o.@Class = "CapturedFile")
-        Assert.Equal({Path.GetFileName(saved), "hello"}, {captured.@OriginalFileName, Text.Encoding.ASCII.GetString(Convert.FromBase64String(captured.@Contents))})
+        Dim captured As CapturedFile = CType(scheduler.GetObjectsForClass(ClassIDEnum.ExecutionHistoryItem)(0), ExecutionHistoryItem).CapturedFiles(0)
+        Dim contents As New MemoryStream()
+        captured.WriteContentsToStream(contents)
+        Assert.Equal({Path.GetFileName(saved), "hello"}, {captured.OriginalFileName, Text.Encoding.ASCII.GetString(contents.ToArray())})
         Assert.Contains(log, Function(m) m.StartsWith("The HTTP request failed") AndAlso m.EndsWith("(404)"))
     End Sub
 
