@@ -29,8 +29,8 @@ Partial Public Class ConsoleTests
         Next
     End Sub
 
-    ' Runs steps of the console (after File > Connect Server) with the add-ins installed; a step that returns an
-    ' action has it posted to the console, and the next step waits until it has ended (its dialogs closed).
+    ' Starts the console with the add-ins installed, connects this machine (File > Connect Server), then posts each
+    ' action to the console once the previous one has ended (its dialogs closed), and closes the console.
     Private Sub RunConsoleWithAddins(ParamArray actions As Action())
         RegisterAddins(True)
         Dim posted As Integer = 0, ended As Integer = 0, failure As Exception = Nothing
@@ -181,8 +181,8 @@ Partial Public Class ConsoleTests
         Assert.Contains(log, Function(m) m.StartsWith("The HTTP request failed") AndAlso m.EndsWith("(404)"))
     End Sub
 
-    ' 002: the SQL Server job task's page saves the server, job and login; there is no SQL Server here, so the run
-    ' fails with the connection error that the task reports.
+    ' 002: the SQL Server job task's page saves the server, job and login, the query task's its server; there is no
+    ' SQL Server here, so the run fails with the connection error that the job task reports.
     <Fact>
     Public Sub SQLServerJobTaskIsEditedAndItsRunReportsTheConnectionError()
         Dim login As CredentialProfile = scheduler.CreateObject(ClassIDEnum.CredentialProfile)
@@ -190,7 +190,7 @@ Partial Public Class ConsoleTests
         login.UserID = "sa"
         login.SetPassword("secret")
         login.Save()
-        Dim jobStep As JobStep = Nothing
+        Dim jobStep As JobStep = Nothing, queryStep As JobStep = Nothing
         RunConsoleWithAddins(
             Sub()
                 jobStep = EditAddinStep(New SQLServer.JobRunner.Broker(),
@@ -200,7 +200,9 @@ Partial Public Class ConsoleTests
                         Field(Of RadioButton)(dialog, "rbUseCredentials").Checked = True
                         Find(Of ComboBox)(Field(Of Control)(dialog, "CredentialProfileSelector1")).Single().SelectedIndex = 0
                     End Sub)
+                queryStep = EditAddinStep(New SQLServer.QueryRunner.Broker(), Sub(dialog) Field(Of TextBox)(dialog, "serverName").Text = "reports")
             End Sub)
+        Assert.Contains("<ServerName>reports</ServerName>", CType(queryStep.Task, CustomTask).TaskDefinition)
         Dim task As CustomTask = CType(jobStep.Task, CustomTask)
         Assert.Equal("Run SQL Server job ""Nightly"" on server ""127.0.0.1,1""", task.TaskDescription)
         Assert.Equal(login.OID, task.ReferencedObjects(0).OID)
