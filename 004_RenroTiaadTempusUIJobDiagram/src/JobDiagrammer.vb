@@ -164,8 +164,8 @@ Public Class JobDiagrammer
 
     ''' <summary>
     ''' Unlike conditions, the acting job is on the left and the target on the right, but the entry
-    ''' is still keyed by the target job. Only run, hold, unhold, freeze and unfreeze actions on
-    ''' local jobs are recorded.
+    ''' is still keyed by the target job. Only the actions on local jobs that JobSubGraph draws as
+    ''' links to the other job (start, terminate, enable, disable, update its condition) are recorded.
     ''' </summary>
     Private Sub AddJobActions(ByVal dependentJobOID As String, ByVal dependentStepOID As String, ByVal responses As IResponses)
         Dim i As Integer
@@ -178,8 +178,8 @@ Public Class JobDiagrammer
             For j = 0 To response.actions.Count - 1
                 action = response.actions.Item(j)
                 If TypeOf action Is IJobControlAction Then
-                    Dim jaction As IJobControlAction = CType(action, JobControlAction)
-                    If jaction.targetComputer.Length = 0 AndAlso (jaction.ControlType = JobControlActionsEnum.RunJob Or jaction.ControlType = JobControlActionsEnum.FreezeJob Or jaction.ControlType = JobControlActionsEnum.HoldJob Or jaction.ControlType = JobControlActionsEnum.UnfreezeJob Or jaction.ControlType = JobControlActionsEnum.UnholdJob) Then
+                    Dim jaction As IJobControlAction = CType(action, IJobControlAction)
+                    If jaction.targetComputer.Length = 0 AndAlso (jaction.ControlType = JobControlActionsEnum.jcStartJob Or jaction.ControlType = JobControlActionsEnum.jcTerminateJob Or jaction.ControlType = JobControlActionsEnum.jcEnableJob Or jaction.ControlType = JobControlActionsEnum.jcDisableJob Or jaction.ControlType = JobControlActionsEnum.jcUpdateJobCondition) Then
                         If jobdependencies.Contains(jaction.TargetJobOID) Then
                             dependents = jobdependencies(jaction.TargetJobOID)
                         Else

@@ -414,7 +414,7 @@ Public Class JobSubGraph
 
        Private Sub DrawAction(ByVal theStep As IJobStep, ByVal response As IResponse, ByVal eventDescription As String, ByVal theEvent As JobEventEnum, ByVal action As IAction, ByVal port As IGoPort, ByVal sourceNode As IGoNode, ByVal descriptionPrefix As String)
            If TypeOf action Is IJobControlAction Then
-               DrawJobControlAction(theStep, response, eventDescription, theEvent, CType(action, JobControlAction), port, sourceNode, descriptionPrefix)
+               DrawJobControlAction(theStep, response, eventDescription, theEvent, CType(action, IJobControlAction), port, sourceNode, descriptionPrefix)
            Else
                DrawGenericAction(theStep, response, eventDescription, theEvent, action, port, sourceNode, descriptionPrefix)
            End If

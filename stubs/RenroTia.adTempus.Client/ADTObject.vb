@@ -112,6 +112,17 @@ Public Class ADTObject
         Return If(m_Element.@Name, ClassName)
     End Function
 
+    ''' <summary>An enumeration value's name in words, without a je or jc prefix ("jcStartJob" gives "Start Job").</summary>
+    Friend Shared Function Words(value As [Enum]) As String
+        Return Text.RegularExpressions.Regex.Replace(value.ToString(), "^j[ec](?=[A-Z])|_|(?<=[a-z])(?=[A-Z])", " ").Trim()
+    End Function
+
+    ''' <summary>The description of the job with this OID, or the OID where this scheduler has no such job.</summary>
+    Friend Function JobDescription(oid As String) As String
+        Dim job As ADTObject = m_Scheduler.Load(oid)
+        Return If(job Is Nothing, oid, job.GetDescription())
+    End Function
+
     ''' <summary>An unsaved copy, with its dependent objects, under new OIDs.</summary>
     Public Function Duplicate() As IADTObject Implements IADTObject.Duplicate
         Dim copy As New XElement(m_Element)

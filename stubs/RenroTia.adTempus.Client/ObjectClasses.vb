@@ -844,6 +844,11 @@ Public Class JobCondition
             SetValue("TargetJobOID", value)
         End Set
     End Property
+
+    Public Overrides Function GetDescription() As String
+        Dim state As String() = {"is running", "is not running", "has succeeded", "has failed", "has completed"}
+        Return "Job " & JobDescription(TargetJobOID) & " " & state(ConditionType)
+    End Function
 End Class
 
 Public Interface IFileCondition
@@ -1035,6 +1040,10 @@ Public Class JobEventFilter
             SetValue("Event", value)
         End Set
     End Property
+
+    Public Overrides Function GetDescription() As String
+        Return Words([Event])
+    End Function
 End Class
 
 Public Interface IAction
@@ -1093,6 +1102,10 @@ Public Class JobControlAction
             SetValue("TargetStepOID", value)
         End Set
     End Property
+
+    Public Overrides Function GetDescription() As String
+        Return Words(ControlType) & If(TargetJobOID.Length = 0, "", " " & JobDescription(TargetJobOID))
+    End Function
 End Class
 
 Public Interface INotificationAction
