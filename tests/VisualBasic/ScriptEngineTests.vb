@@ -43,15 +43,15 @@ Public Class ScriptEngineTests
 
     ' The engine compiles scripts against the host assemblies beside the running program, so a script runs in
     ' a small program compiled into the test folder, which hands the script to RunScriptInJob.
-    Private Shared Function RunInJob(code As String) As String
+    Private Shared Function RunInJob(code As String, Optional language As String = "C#") As String
         Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
         Dim launcher As String = Path.Combine(folder, "scripthost.exe"), script As String = Path.GetTempFileName()
         File.WriteAllText(script, code)
         Dim options As New System.CodeDom.Compiler.CompilerParameters({}, launcher) With {.GenerateExecutable = True}
         Assert.False(New Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(options,
             "class P { static void Main(string[] a) { System.Reflection.Assembly.LoadFrom(@""" & GetType(ScriptEngineTests).Assembly.Location &
-            """).GetType(""" & GetType(ScriptEngineTests).FullName & """).GetMethod(""RunScriptInJob"").Invoke(null, new object[] { a[0] }); } }").Errors.HasErrors)
-        Dim info As New System.Diagnostics.ProcessStartInfo("mono", """" & launcher & """ """ & script & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+            """).GetType(""" & GetType(ScriptEngineTests).FullName & """).GetMethod(""RunScriptInJob"").Invoke(null, new object[] { a[0], a[1] }); } }").Errors.HasErrors)
+        Dim info As New System.Diagnostics.ProcessStartInfo("mono", """" & launcher & """ """ & script & """ " & language) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Using process = System.Diagnostics.Process.Start(info)
             RunInJob = process.StandardOutput.ReadToEnd().Trim()
         End Using
@@ -59,10 +59,10 @@ Public Class ScriptEngineTests
     End Function
 
     ' Prints the engine's messages, then the script's result, the job's result, checkpoint and variables, and its log.
-    Public Shared Sub RunScriptInJob(scriptFile As String)
+    Public Shared Sub RunScriptInJob(scriptFile As String, language As String)
         Dim job As New TestJob()
         job.Variables.Add("Region", "north", False)
-        Dim engine = Load(Scripting.ScriptEngine.CreateScriptEngine("C#", job), File.ReadAllText(scriptFile))
+        Dim engine = Load(Scripting.ScriptEngine.CreateScriptEngine(language, job), File.ReadAllText(scriptFile))
         For Each message In engine.Execute()
             Console.WriteLine(message.Text)
         Next
@@ -79,6 +79,13 @@ Public Class ScriptEngineTests
             "    adTempus.JobVariables[""Rows""] = ""12"";" & vbLf &
             "    adTempus.LogMessage(RenroTia.adTempus.Server.MessageTypeEnum.Warning, 7, ""done"");" & vbLf &
             "    return 42; } }"))
+    End Sub
+
+    <Fact>
+    Public Sub VisualBasicScriptErrorReportsItsLine()
+        Assert.Matches("^Script compilation error: 'nothere' is not declared.* \(Line 4,", RunInJob(
+            "Public Class UserScript" & vbLf & "  Inherits RenroTia.adTempus.ScriptEngine.UserScriptBase" & vbLf &
+            "  Public Overrides Function Run() As Object" & vbLf & "    Return nothere" & vbLf & "  End Function" & vbLf & "End Class", "VB.NET"))
     End Sub
 
     <Fact>
