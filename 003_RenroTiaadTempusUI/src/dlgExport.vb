@@ -1,5 +1,5 @@
 ''' <summary>
-''' Exports the jobs ticked in the server's job list, with what they use, to a file that the
+''' Exports the jobs and groups ticked in the server's list to a file that the
 ''' import wizard reads back (ImportExportFacility.ExportToXML).
 ''' </summary>
 Public Class dlgExport
@@ -21,6 +21,9 @@ Public Class dlgExport
             Dim items As New List(Of ListData)
             For Each j As IJob In Connection.Scheduler.GetObjectsForClass(ClassIDEnum.Job)
                 items.Add(New ListData(j, utils.FullyQualifiedJobName(j)))
+            Next
+            For Each g As JobGroup In Connection.Scheduler.GetObjectsForClass(ClassIDEnum.JobGroup)
+                If Not g.IsRootGroup Then items.Add(New ListData(g, utils.FullyQualifiedGroupName(g) & ""))
             Next
             items.Sort()
             jobList.Items.AddRange(items.ToArray)
@@ -47,7 +50,7 @@ Public Class dlgExport
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
             If jobList.CheckedItems.Count = 0 Then
-                ErrorHandling.ShowError("Select the jobs to export.", Me)
+                ErrorHandling.ShowError("Select the jobs and groups to export.", Me)
                 Exit Sub
             End If
             If fileName.Text.Trim.Length = 0 Then
@@ -67,7 +70,7 @@ Public Class dlgExport
                 If MsgBox("Save the export anyway?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Text) <> MsgBoxResult.Yes Then Exit Sub
             End If
             IO.File.WriteAllText(fileName.Text.Trim, xml)
-            ErrorHandling.ShowMessage(jobList.CheckedItems.Count & " job(s) exported to " & fileName.Text.Trim & ".", ADErrorSeverity.adSeverityInformation, "", Me)
+            ErrorHandling.ShowMessage(jobList.CheckedItems.Count & " object(s) exported to " & fileName.Text.Trim & ".", ADErrorSeverity.adSeverityInformation, "", Me)
             DialogResult = System.Windows.Forms.DialogResult.OK
             Close()
         Catch ex As Exception
@@ -103,7 +106,7 @@ Public Class dlgExport
         selectAll.Text = "Select all"
         Dim t As TableLayoutPanel = DialogLayout.Build(Me, "Export", New Size(460, 400), btnOK, btnCancel, btnHelp)
         btnOK.Text = "Export"
-        DialogLayout.AddField(t, "Jobs:", jobList, 250)
+        DialogLayout.AddField(t, "Jobs and groups:", jobList, 250)
         DialogLayout.AddField(t, "", selectAll)
         DialogLayout.AddField(t, "File:", fileName)
         DialogLayout.AddField(t, "", btnBrowse)

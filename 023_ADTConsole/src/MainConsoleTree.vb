@@ -587,6 +587,14 @@ Public Class MainConsoleTree
     End Property
 
     ''' <summary>
+    ''' Mono shows a node's ContextMenu on WM_CONTEXTMENU, before MouseUp has named the node; MouseUp shows it.
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        If m.Msg = &H7B Then Return
+        MyBase.WndProc(m)
+    End Sub
+
+    ''' <summary>
     ''' The menu belongs to the node under the pointer, which need not be the selected node.
     ''' </summary>
     Private Sub MainConsoleTree_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp

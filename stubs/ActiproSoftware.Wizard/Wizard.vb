@@ -274,6 +274,8 @@ Public Class Wizard
         Dim old As WizardPage = mySelected
         mySelected = page
         If page IsNot Nothing Then
+            ' The designer sets a page's Anchor and Size after adding it, which undoes the fill.
+            page.Dock = DockStyle.Fill
             page.Visible = True
             ApplyButtons(page)
         End If

@@ -321,9 +321,9 @@ End Enum
 Public Enum ADErrorSeverity
     adSeveritySuccess = 0
     msgSuccess = adSeveritySuccess
+    ADERROR_MESSAGE = adSeveritySuccess
     adSeverityInformation = 1
     ADERROR_INFORMATION = adSeverityInformation
-    ADERROR_MESSAGE = adSeverityInformation
     Info = adSeverityInformation
     Informational = adSeverityInformation
     msgInfo = adSeverityInformation

@@ -1,5 +1,8 @@
 ' Stand-in for the scheduler service's client library: export and import of scheduler objects. The export is
-' the store's own format: <ADTExport> holding a copy of each object's record (with its dependent objects).
+' <ObjectTransport schemaVersion="1"><AddOrUpdateObjects> holding one <object ClassName=".."><oid>..</oid>
+' <content>..</content></object> per object: its content holds an element per property of the object's record
+' (name, jobGroup, jobQueue, credentials and status as the template code reads them, the others under the
+' record's own names) and its dependent objects as the store keeps them. An empty or nil property is left out.
 ' An import reads such a text back into unsaved objects; each keeps its OID, so one that the store already
 ' holds is replaced when it is saved. The job history and security of an object are not exported.
 
@@ -10,24 +13,46 @@ Public Class ImportExportFacility
         Me.scheduler = scheduler
     End Sub
 
+    ' Record attributes that the export names otherwise.
+    Private Shared ReadOnly ContentNames As String(,) = {{"Name", "name"}, {"Group", "jobGroup"}, {"JobQueue", "jobQueue"}, {"Credentials", "credentials"}, {"Status", "status"}}
+
+    Private Shared Function ContentName(name As String, toContent As Boolean) As String
+        For i As Integer = 0 To ContentNames.GetUpperBound(0)
+            If ContentNames(i, If(toContent, 0, 1)) = name Then Return ContentNames(i, If(toContent, 1, 0))
+        Next
+        Return name
+    End Function
+
     Public Function ExportToXML(objs As ADTObjects, ByRef xml As String, options As Integer) As IADErrors
         Dim errors As New ADErrors
-        Dim export As New XElement("ADTExport")
+        Dim objects As New XElement("AddOrUpdateObjects")
         For Each obj As ADTObject In objs
             If obj.IsNew Then
                 errors.Add(ADErrorSeverity.adSeverityWarning, obj.GetDescription() & " has not been saved and is not exported.")
             Else
-                export.Add(New XElement(obj.m_Element))
+                Dim content As New XElement("content",
+                    obj.m_Element.Attributes().Where(Function(a) a.Name <> "Class" AndAlso a.Name <> "OID").Select(Function(a) New XElement(ContentName(a.Name.LocalName, True), a.Value)),
+                    obj.m_Element.Elements())
+                objects.Add(New XElement("object", New XAttribute("ClassName", obj.m_Element.@Class), New XElement("oid", obj.OID), content))
             End If
         Next
-        xml = export.ToString()
+        xml = New XElement("ObjectTransport", New XAttribute("schemaVersion", "1"), objects).ToString()
         Return errors
     End Function
 
     Public Function ParseXML(xml As String) As ImportParameters
         Dim parameters As New ImportParameters
-        For Each record As XElement In XElement.Parse(xml).Elements("Object")
-            Dim obj As ADTObject = ADTObject.Wrap(scheduler, New XElement(record), Nothing, True)
+        For Each item As XElement In XElement.Parse(xml).Elements("AddOrUpdateObjects").Elements("object")
+            Dim record As New XElement("Object", New XAttribute("Class", item.@ClassName), New XAttribute("OID", item.Element("oid").Value))
+            For Each field As XElement In item.Element("content").Elements()
+                If field.HasElements Then
+                    record.Add(New XElement(field))
+                ElseIf field.Value <> "" Then
+                    record.SetAttributeValue(ContentName(field.Name.LocalName, False), field.Value)
+                End If
+            Next
+            Dim obj As ADTObject = ADTObject.Wrap(scheduler, record, Nothing, True)
+            obj.MarkDirty()
             Dim state As ObjectImportStateEnum = ObjectImportStateEnum.NEW_OBJECT
             If scheduler.Store.Find(obj.OID) IsNot Nothing Then
                 state = ObjectImportStateEnum.ALREADY_EXISTS
