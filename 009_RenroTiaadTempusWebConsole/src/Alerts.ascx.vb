@@ -31,8 +31,6 @@ Partial Public Class Alerts
 
         lqp.SortOrder.Add(LogQueryParameters.LogMessageSortOrder.TimestampDesc)
 
-        FetchOptions.NoPrefetch.RequiredPermission = {SecurityPermission.ReadOnly}
-
         Dim logList As LogMessageCollection = connection.ReadOnlyDataContext.GetLogMessages(lqp)
 
         ' This 100 matches PageSize above; change both together.

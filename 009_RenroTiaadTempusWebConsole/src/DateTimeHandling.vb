@@ -10,4 +10,18 @@ Public Module DateTimeHandling
             Return ""
         End If
     End Function
+
+    ''' <summary>
+    ''' A length of time in seconds, as hours, minutes and seconds: 75 gives "0:01:15".
+    ''' </summary>
+    Function FormatSeconds(ByVal seconds As Integer) As String
+        Return FormatTimespan(TimeSpan.FromSeconds(seconds))
+    End Function
+
+    ''' <summary>
+    ''' A length of time as hours, minutes and seconds, with the fraction of a second when there is one.
+    ''' </summary>
+    Function FormatTimespan(ByVal span As TimeSpan) As String
+        Return span.ToString("g")
+    End Function
 End Module

@@ -19,18 +19,18 @@ Partial Public Class FailedJobs
         End If
         Dim lqp As New InstanceQueryParameters()
         ' Base set: these four statuses always count as failures.
-        lqp.Statuses.Add(JobState.NoSuchJob)
-        lqp.Statuses.Add(JobState.Terminate)
-        lqp.Statuses.Add(JobState.NoHosts)
-        lqp.Statuses.Add(JobState.NoResponse)
+        lqp.Statuses.Add(JobState.Failed)
+        lqp.Statuses.Add(JobState.Terminated)
+        lqp.Statuses.Add(JobState.Aborted)
+        lqp.Statuses.Add(JobState.StartFailed)
 
         ' Checking the box widens the query to warning statuses, including the zero JobState
         ' value.
         If cbIncludeWarning.Checked Then
-            lqp.Statuses.Add(JobState.Cancelled)
-            lqp.Statuses.Add(JobState.DeadlineViolation)
-            lqp.Statuses.Add(JobState.DependencyFailure)
-            lqp.Statuses.Add(JobState.JobInProgress)
+            lqp.Statuses.Add(JobState.FailedNonCritical)
+            lqp.Statuses.Add(JobState.TimedOut)
+            lqp.Statuses.Add(JobState.CompleteInDoubt)
+            lqp.Statuses.Add(JobState.Interrupted)
             lqp.Statuses.Add(CType(0, JobState))
         End If
 
@@ -41,8 +41,6 @@ Partial Public Class FailedJobs
         lqp.PageSize = 100
 
         lqp.SortOrder.Add(InstanceQueryParameters.HistorySortOrder.StartTimeDesc)
-
-        FetchOptions.NoPrefetch.RequiredPermission = {SecurityPermission.ReadOnly}
 
         Dim itemList As ExecutionHistoryItemCollection = connection.ReadOnlyDataContext.GetJobHistory(lqp)
 

@@ -206,11 +206,11 @@ Public MustInherit Class InstanceListItem
 
 
     ''' <summary>
-    ''' Orders by start time, earliest first. Both items need a StartTime, because .Value on an
-    ''' empty nullable throws InvalidOperationException.
+    ''' Orders by start time, earliest first. An item without a StartTime comes before those
+    ''' that have one.
     ''' </summary>
     Public Function CompareTo(other As InstanceListItem) As Integer Implements IComparable(Of InstanceListItem).CompareTo
-        Return (Me.StartTime.Value.CompareTo(other.StartTime.Value))
+        Return Nullable.Compare(Me.StartTime, other.StartTime)
     End Function
 End Class
 

@@ -138,8 +138,8 @@ Public Class InstanceList
 
                     ' View and Terminate navigate to dialog pages and carry no CommandArgument, so
                     ' the button handler ignores them.
-                    btnViewInstance.NavigateUrl = ResolveUrl(String.Format("~/dialogs/viewinstance.aspx?server={0}&instance={1}", Session.ServerAddress, Instance.OID.ToString()))
-                    btnTerminateInstance.NavigateUrl = ResolveUrl(String.Format("~/dialogs/terminatejob.aspx?server={0}&instance={1}", Session.ServerAddress, Instance.OID.ToString()))
+                    btnViewInstance.NavigateUrl = ResolveUrl(String.Format("~/dialogs/viewinstance.aspx?server={0}&instance={1}", Server.UrlEncode(Session.ServerAddress), Instance.OID.ToString()))
+                    btnTerminateInstance.NavigateUrl = ResolveUrl(String.Format("~/dialogs/terminatejob.aspx?server={0}&instance={1}", Server.UrlEncode(Session.ServerAddress), Instance.OID.ToString()))
 
                     ' Check security
                     If Instance.CanPerform(SecurityPermission.PerformUserJobStatusQuery) Then

@@ -166,7 +166,7 @@ Public Class JobList
         Dim logParams As New LogQueryParameters
         logParams.PageNumber = 1
         logParams.PageSize = Settings.JobMessageLimit
-        logParams.SortOrder.Add(LogQueryParameters.LogMessageSortOrder.Timestamp)
+        logParams.SortOrder.Add(LogQueryParameters.LogMessageSortOrder.TimestampDesc)
         logParams.TargetObjects.Add(Me.SelectedJobOID)
 
         Dim histList As ExecutionHistoryItemCollection = Nothing

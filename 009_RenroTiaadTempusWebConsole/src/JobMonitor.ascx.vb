@@ -158,10 +158,11 @@ Public Class JobMonitor
 
     ''' <summary>
     ''' A negative direction goes back in time, any other forward; the item value must parse as
-    ''' whole hours.
+    ''' whole hours. Before the selector is filled (the console shows the monitor before this
+    ''' control loads), the range ends at now.
     ''' </summary>
     Public Function GetRangeTime(cb As CheckBox, selector As DropDownList, direction As Integer) As DateTime
-        If Not cb.Checked Then
+        If Not cb.Checked OrElse selector.SelectedItem Is Nothing Then
             Return DateTime.Now
         End If
 

@@ -124,9 +124,10 @@ Public Class MessageList
             If s IsNot Nothing Then
                 Dim m As LogMessage = _
                         DirectCast((s.ReadOnlyDataContext.GetObject(SelectedMessageOID)), LogMessage)
+                If m Is Nothing Then Exit Sub
                 btnViewMessage.Enabled = True
                 btnViewMessage.NavigateUrl = _
-                        Me.ResolveUrl(String.Format("~/dialogs/viewmessage.aspx?server={0}&instance={1}", s.ServerAddress, _
+                        Me.ResolveUrl(String.Format("~/dialogs/viewmessage.aspx?server={0}&message={1}", Server.UrlEncode(s.ServerAddress), _
                                                     m.OID.ToString()))
                 ' Only unacknowledged alerts the user may acknowledge get the button. The OID
                 ' travels in CommandArgument and is read back in MessageListToolBar_ButtonClick.

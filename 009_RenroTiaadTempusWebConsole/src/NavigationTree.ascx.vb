@@ -28,7 +28,7 @@ Public Class NavigationTree
     Public Sub LoadTree()
         If treeLoaded = True Then Exit Sub
         connection = SessionManagement.GetSession
-        If Session Is Nothing Then Exit Sub
+        If connection Is Nothing Then Exit Sub
 
         Dim tnRoot As RadTreeNode = LoadGroups()
         tnRoot.Expanded = True

@@ -144,6 +144,13 @@ Public Class ExecutionHistoryItem
         UpdateRecord("Status", JobStatusEnum.ADT_STATUS_RUNNING)
     End Sub
 
+    ''' <summary>The run's history of each step that it ran (ExecutionHistoryStep).</summary>
+    Public ReadOnly Property Steps As ADTObjects
+        Get
+            Return GetChildren(Of ADTObjects)("Steps")
+        End Get
+    End Property
+
     ''' <summary>The files captured during the run: a program step's console output.</summary>
     Public ReadOnly Property CapturedFiles As ADTObjects
         Get
@@ -337,6 +344,12 @@ Public Class LogEvent
     Public Sub Acknowledge(flags As Integer) Implements ILogEvent.Acknowledge
         UpdateRecord("Acknowledged", True)
     End Sub
+
+    Public ReadOnly Property Acknowledged As Boolean
+        Get
+            Return GetValue("Acknowledged", False)
+        End Get
+    End Property
 
     Public Property MessageClass As Integer Implements ILogEvent.MessageClass
         Get

@@ -1,7 +1,7 @@
 ' Stand-in for the scheduler service's engine: it runs a job instance. There is no service, so the instance
 ' runs in the process that called ExecuteJob, on a foreground thread: that process lives on until the run
-' has ended (adtexec without /wait returns only then). The run writes its state into the instance's record
-' in the shared store, where every program sees it, and adds log events there. A program-execution step
+' has ended (adtexec without /wait returns only then). The run writes its state, and each step's, into the
+' instance's record in the shared store, where every program sees it, and adds log events there. A program-execution step
 ' starts its program with the job's variables (and ADJobInstance, the instance's OID) in its environment;
 ' another kind of step ends failed, with a log event that says so. A step whose window mode is Capture Console
 ' (5) has its program's output kept as a captured file of the instance. Terminate, from any program, marks the
@@ -18,6 +18,8 @@ Friend NotInheritable Class JobRunner
     Private ReadOnly instanceOID As String = ClassTable.NewOID(GetType(ExecutionHistoryItem))
     Private instanceID As Integer
     Private executionFailed As Boolean
+    ' The record of the step being run, inside the instance's.
+    Private stepOID As String
 
     Private Sub New(scheduler As Scheduler, job As Job)
         Me.scheduler = scheduler
@@ -83,7 +85,10 @@ Friend NotInheritable Class JobRunner
             For Each jobStep As JobStep In steps
                 If TerminateRequested() Then Exit For
                 Update("LastStepNumber", jobStep.StepNumber)
+                BeginStep(jobStep)
                 Dim succeeded As Boolean = RunStep(jobStep)
+                UpdateStep("Status", If(succeeded, JobStatusEnum.ADT_STATUS_SUCCESS, If(TerminateRequested(), JobStatusEnum.ADT_STATUS_ABORTED_BY_USER, JobStatusEnum.ADT_STATUS_ERROR)),
+                    "ExecutionFinish", Date.Now, "Checkpoint", scheduler.Store.Find(instanceOID).@LastCheckpoint)
                 Log(If(succeeded, MessageTypeEnum.Information, MessageTypeEnum.Error), jobStep.StepNumber,
                     "Step " & jobStep.StepNumber & If(succeeded, " succeeded.", " failed."))
                 If Not succeeded Then
@@ -131,10 +136,30 @@ Friend NotInheritable Class JobRunner
             Loop
             program.WaitForExit()
             If capture Then KeepCapturedOutput(jobStep, task, output.Result & errors.Result)
+            UpdateStep("Result", program.ExitCode)
             Log(MessageTypeEnum.Information, jobStep.StepNumber, "Step " & jobStep.StepNumber & ": """ & task.ExecutionTarget & """ exited with code " & program.ExitCode & ".")
             Return Not TerminateRequested() AndAlso Judge(task, program.ExitCode, jobStep.StepNumber)
         End Using
     End Function
+
+    ''' <summary>Adds the step's record to the instance's: its history (status, times, result) in this run.</summary>
+    Private Sub BeginStep(jobStep As JobStep)
+        stepOID = ClassTable.NewOID(GetType(ExecutionHistoryStep))
+        scheduler.Store.Update(
+            Sub(root)
+                Dim instance As XElement = scheduler.Store.Find(instanceOID)
+                If instance.Element("Steps") Is Nothing Then instance.Add(New XElement("Steps"))
+                Dim record As New XElement("Object", New XAttribute("Class", "ExecutionHistoryStep"), New XAttribute("OID", stepOID))
+                instance.Element("Steps").Add(record)
+                SetFields(record, "StepNumber", jobStep.StepNumber, "StepDescription", jobStep.Description,
+                    "Status", JobStatusEnum.ADT_STATUS_RUNNING, "ExecutionStart", Date.Now)
+            End Sub)
+    End Sub
+
+    ''' <summary>Sets fields (name, value, name, value...) of the record of the step being run.</summary>
+    Private Sub UpdateStep(ParamArray fields As Object())
+        scheduler.Store.Update(Sub(root) SetFields(scheduler.Store.Find(instanceOID).Element("Steps").Elements("Object").First(Function(r) r.@OID = stepOID), fields))
+    End Sub
 
     ''' <summary>Adds the step's console output to the instance as a captured file.</summary>
     Private Sub KeepCapturedOutput(jobStep As JobStep, task As ProgramExecutionTask, text As String)

@@ -1927,6 +1927,13 @@ Public Class CapturedFile
         End Get
     End Property
 
+    ''' <summary>The step of the run that captured the file.</summary>
+    Public ReadOnly Property StepNumber As Integer
+        Get
+            Return GetValue("StepNumber", 0)
+        End Get
+    End Property
+
     Public Sub WriteContentsToStream(s As IO.Stream)
         Dim contents As Byte() = Convert.FromBase64String(GetValue("Contents", ""))
         s.Write(contents, 0, contents.Length)
