@@ -135,7 +135,8 @@ Friend NotInheritable Class JobRunner
                 If TerminateRequested() Then program.Kill()
             Loop
             program.WaitForExit()
-            If capture Then KeepCapturedOutput(jobStep, task, output.Result & errors.Result)
+            ' The program's children may outlive it, holding its output open: a terminated step's output is not waited for.
+            If capture AndAlso Not TerminateRequested() Then KeepCapturedOutput(jobStep, task, output.Result & errors.Result)
             UpdateStep("Result", program.ExitCode)
             Log(MessageTypeEnum.Information, jobStep.StepNumber, "Step " & jobStep.StepNumber & ": """ & task.ExecutionTarget & """ exited with code " & program.ExitCode & ".")
             Return Not TerminateRequested() AndAlso Judge(task, program.ExitCode, jobStep.StepNumber)

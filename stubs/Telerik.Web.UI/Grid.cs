@@ -51,10 +51,21 @@ namespace Telerik.Web.UI
     public class GridItem
     {
         internal string[] Cells;
+        bool selected;
 
         public int ItemIndex { get; internal set; }
-        public bool Selected { get; set; }
         public GridTableView OwnerTableView { get; internal set; }
+
+        /// <summary>One row at a time is selected: selecting a row clears the others.</summary>
+        public bool Selected
+        {
+            get { return selected; }
+            set
+            {
+                if (value) foreach (GridDataItem other in OwnerTableView.Items) other.selected = false;
+                selected = value;
+            }
+        }
     }
 
     public class GridEditableItem : GridItem
@@ -136,7 +147,7 @@ namespace Telerik.Web.UI
 
         void Add(string[] cells, Hashtable keys, bool selected)
         {
-            Items.Items.Add(new GridDataItem { Cells = cells, ItemIndex = Items.Count, Selected = selected, OwnerTableView = MasterTableView });
+            Items.Items.Add(new GridDataItem { Cells = cells, ItemIndex = Items.Count, OwnerTableView = MasterTableView, Selected = selected });
             MasterTableView.DataKeyValues.Add(keys);
         }
 
