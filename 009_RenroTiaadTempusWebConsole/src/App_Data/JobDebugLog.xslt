@@ -12,8 +12,8 @@
   <xsl:template match="*">
     <div style="margin-left: 1em">
       <b><xsl:value-of select="name()" /></b>
-      <xsl:for-each select="@*"><xsl:text> </xsl:text><xsl:value-of select="name()" />=<xsl:value-of select="." /></xsl:for-each>
-      <xsl:if test="normalize-space(text())"><xsl:text>: </xsl:text><xsl:value-of select="text()" /></xsl:if>
+      <xsl:for-each select="@*"><xsl:value-of select="concat(' ', name(), '=', .)" /></xsl:for-each>
+      <xsl:if test="normalize-space(text())"><xsl:value-of select="concat(': ', text())" /></xsl:if>
       <xsl:apply-templates select="*" />
     </div>
   </xsl:template>
