@@ -218,6 +218,7 @@ Public Class WSHScriptEngine
         ' work whichever way the code was loaded.
         Me.CodeBlock = ReplaceCollectionReferences(library.ScriptBody)
 
+        Return True
     End Function
 
     ''' <summary>

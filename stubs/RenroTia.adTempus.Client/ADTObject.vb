@@ -219,7 +219,7 @@ Public Class ADTObject
 
     ''' <summary>Checks the object: one that has a name needs one, and an independent object's name is its own
     ''' among the objects of its class in the same group. Returns the gravest severity found.</summary>
-    Public Function Validate(errors As ADErrors) As ADErrorSeverity Implements IProvideValidation.Validate
+    Public Overridable Function Validate(errors As ADErrors) As ADErrorSeverity Implements IProvideValidation.Validate
         If Me.GetType().GetProperty("Name") Is Nothing Then Return ADErrorSeverity.adSeveritySuccess
         Dim name As String = If(m_Element.@Name, "")
         If name.Trim() = "" Then

@@ -3,16 +3,19 @@
 ' has ended (adtexec without /wait returns only then). The run writes its state into the instance's record
 ' in the shared store, where every program sees it, and adds log events there. A program-execution step
 ' starts its program with the job's variables (and ADJobInstance, the instance's OID) in its environment;
+' a script step, a script condition and a script response action run their script through the script
+' engine (RenroTia.adTempus.ScriptEngine, beside the program), loaded by name as the service loads it;
 ' another kind of step ends failed, with a log event that says so. Terminate, from any program, marks the
 ' record; the run then ends the step's program and the instance.
 Imports System.Diagnostics
+Imports System.Reflection
 Imports System.Threading
 
 Friend NotInheritable Class JobRunner
     Private ReadOnly scheduler As Scheduler
     Private ReadOnly job As Job
     Private ReadOnly steps As New List(Of JobStep)
-    Private ReadOnly variables As New Dictionary(Of String, String)
+    Private ReadOnly variables As New JobVariableDictionaryClass
     Private ReadOnly instanceOID As String = ClassTable.NewOID(GetType(ExecutionHistoryItem))
     Private instanceID As Integer
     Private executionFailed As Boolean
@@ -58,7 +61,7 @@ Friend NotInheritable Class JobRunner
 
     Private Sub AddVariables(list As ADTObjects)
         For Each variable As JobVariable In list
-            If variable.AddToEnvironment Then variables(variable.Name) = variable.Value
+            variables.Add(variable.Name, variable.Value, variable.AddToEnvironment)
         Next
     End Sub
 
@@ -78,18 +81,34 @@ Friend NotInheritable Class JobRunner
         Dim status As JobStatusEnum = JobStatusEnum.ADT_STATUS_SUCCESS
         Try
             Update("Status", JobStatusEnum.ADT_STATUS_RUNNING)
+            Respond(job.Responses, 0, "", JobEventEnum.JobStarted)
+            If Not ConditionsMet(job.Conditions, 0, "") Then
+                status = JobStatusEnum.ADT_STATUS_CONDITION_NOT_MET
+                Respond(job.Responses, 0, "", JobEventEnum.ConditionsFailed)
+                steps.Clear()
+            End If
             For Each jobStep As JobStep In steps
                 If TerminateRequested() Then Exit For
                 Update("LastStepNumber", jobStep.StepNumber)
+                If Not ConditionsMet(jobStep.Conditions, jobStep.StepNumber, jobStep.OID) Then
+                    Log(MessageTypeEnum.Warning, jobStep.StepNumber, "Step " & jobStep.StepNumber & " skipped: its conditions are not met.")
+                    Respond(jobStep.Responses, jobStep.StepNumber, jobStep.OID, JobEventEnum.ConditionsFailed)
+                    Continue For
+                End If
+                Respond(jobStep.Responses, jobStep.StepNumber, jobStep.OID, JobEventEnum.JobStepStarted, JobEventEnum.TaskStarted)
                 Dim succeeded As Boolean = RunStep(jobStep)
                 Log(If(succeeded, MessageTypeEnum.Information, MessageTypeEnum.Error), jobStep.StepNumber,
                     "Step " & jobStep.StepNumber & If(succeeded, " succeeded.", " failed."))
+                Respond(jobStep.Responses, jobStep.StepNumber, jobStep.OID, If(succeeded, JobEventEnum.TaskSucceeded, JobEventEnum.TaskFailed),
+                    JobEventEnum.TaskFinished, If(succeeded, JobEventEnum.JobStepEnded, JobEventEnum.JobStepFailed))
                 If Not succeeded Then
                     status = If(executionFailed, JobStatusEnum.ADT_STATUS_EXECUTION_FAIL, JobStatusEnum.ADT_STATUS_ERROR)
                     If job.StepExecutionRule = StepExecutionSequenceEnum.seqStopOnFailure Then Exit For
                 End If
             Next
             If TerminateRequested() Then status = JobStatusEnum.ADT_STATUS_ABORTED_BY_USER
+            Respond(job.Responses, 0, "", If(status = JobStatusEnum.ADT_STATUS_ABORTED_BY_USER, JobEventEnum.Aborted,
+                If(status = JobStatusEnum.ADT_STATUS_SUCCESS, JobEventEnum.JobSucceeded, JobEventEnum.JobFailed)), JobEventEnum.JobEnded)
         Catch ex As Exception
             status = JobStatusEnum.ADT_STATUS_ERROR
             Log(MessageTypeEnum.Error, 0, "The run failed: " & ex.Message)
@@ -100,6 +119,7 @@ Friend NotInheritable Class JobRunner
     End Sub
 
     Private Function RunStep(jobStep As JobStep) As Boolean
+        If TypeOf jobStep.Task Is ScriptExecutionTask Then Return RunScriptStep(jobStep, CType(jobStep.Task, ScriptExecutionTask))
         Dim task As ProgramExecutionTask = TryCast(jobStep.Task, ProgramExecutionTask)
         If task Is Nothing Then
             Log(MessageTypeEnum.Error, jobStep.StepNumber, "Step " & jobStep.StepNumber & ": the stand-in scheduler does not perform " &
@@ -108,8 +128,8 @@ Friend NotInheritable Class JobRunner
         End If
         Dim info As New ProcessStartInfo(task.ExecutionTarget, task.CommandLineParameters) With {
             .UseShellExecute = False, .WorkingDirectory = task.StartupDirectory}
-        For Each variable As KeyValuePair(Of String, String) In variables
-            info.EnvironmentVariables(variable.Key) = variable.Value
+        For i As Integer = 1 To variables.Count
+            If variables.IsInEnvironment(variables.Key(i)) Then info.EnvironmentVariables(variables.Key(i)) = variables(i)
         Next
         info.EnvironmentVariables("ADJobInstance") = instanceOID
         Dim program As Process
@@ -130,8 +150,102 @@ Friend NotInheritable Class JobRunner
         End Using
     End Function
 
-    ''' <summary>Whether the task's success criterion passes the exit code.</summary>
-    Private Function Judge(task As ProgramExecutionTask, code As Integer, stepNumber As Integer) As Boolean
+    ''' <summary>Runs the step's script; its result, read as the task's success criterion says, decides the step.</summary>
+    Private Function RunScriptStep(jobStep As JobStep, task As ScriptExecutionTask) As Boolean
+        Dim result As Object = Nothing
+        Dim engine As Object = NewScriptEngine(task.Script, task.ScriptFile, task.ScriptFileLanguage, jobStep.StepNumber, jobStep.OID)
+        If engine Is Nothing OrElse Not ExecuteScript(engine, jobStep.StepNumber, result) Then
+            executionFailed = True
+            Return False
+        End If
+        Log(MessageTypeEnum.Information, jobStep.StepNumber, "Step " & jobStep.StepNumber & ": the script's result is """ & CStr(result) & """.")
+        Select Case task.SuccessCriterion
+            Case SuccessCriterionEnum.ReportStepSuccess : Return True
+            Case SuccessCriterionEnum.ReportStepFail : Return False
+        End Select
+        Return IsNumeric(result) AndAlso Judge(task, CInt(result), jobStep.StepNumber)
+    End Function
+
+    ''' <summary>The script engine for a stored script, or for a script file in the given language, with its code
+    ''' loaded and a host that gives the script the job's variables, checkpoint and log; Nothing, logged, when the
+    ''' code can't be loaded.</summary>
+    Private Function NewScriptEngine(script As Script, scriptFile As String, language As String, stepNumber As Integer, stepOID As String) As Object
+        Dim engine As Object = CreateScriptEngine(If(script Is Nothing, language, script.ScriptLanguage), New ScriptTaskHost(Me, stepNumber, stepOID))
+        If If(script Is Nothing, engine.LoadFromFile(scriptFile), engine.LoadFromScript(script)) Then Return engine
+        Log(MessageTypeEnum.Error, stepNumber, "The script " & If(script Is Nothing, scriptFile, script.Name) & " could not be loaded.")
+        Return Nothing
+    End Function
+
+    ''' <summary>A script engine for the language, from the script engine library beside the program, loaded by name
+    ''' as the service loads it; host is the job step that the script runs in, or Nothing.</summary>
+    Friend Shared Function CreateScriptEngine(language As String, host As IJobSupport) As Object
+        Dim engineClass As Type = Assembly.Load("RenroTia.adTempus.ScriptEngine").GetType("RenroTia.adTempus.ScriptEngine.ScriptEngine", True)
+        Return engineClass.InvokeMember("CreateScriptEngine", BindingFlags.InvokeMethod Or BindingFlags.Public Or BindingFlags.Static, Nothing, Nothing, {language, host})
+    End Function
+
+    ''' <summary>Runs the engine's script and logs its messages: whether it ran without errors, and its result.</summary>
+    Private Function ExecuteScript(engine As Object, stepNumber As Integer, ByRef result As Object) As Boolean
+        Dim messages As [Shared].MessageCollection = engine.Execute()
+        For Each message As [Shared].Message In messages
+            Log(If(message.MessageType > [Shared].MessageType.Warning, MessageTypeEnum.Error, MessageTypeEnum.Warning), stepNumber, message.Text)
+        Next
+        result = engine.ScriptResult
+        Return messages.HighestSeverity() <= [Shared].MessageType.Warning
+    End Function
+
+    ''' <summary>Whether every condition is met; one that is not is checked again every second up to its wait limit
+    ''' (seconds; -1 without end). A script condition is met when its script's result is true; the stand-in
+    ''' evaluates no other kind of condition, and such a condition is not met.</summary>
+    Private Function ConditionsMet(conditions As IConditions, stepNumber As Integer, stepOID As String) As Boolean
+        For Each condition As Condition In conditions
+            Dim scriptCondition As ScriptCondition = TryCast(condition, ScriptCondition)
+            If scriptCondition Is Nothing Then
+                Log(MessageTypeEnum.Error, stepNumber, "The stand-in scheduler does not evaluate " & condition.ClassName & "s: the condition is not met.")
+                Return False
+            End If
+            Dim engine As Object = NewScriptEngine(scriptCondition.Script, "", "", stepNumber, stepOID)
+            Dim waitUntil As Date = Date.Now.AddSeconds(scriptCondition.WaitLimit)
+            Dim result As Object = Nothing
+            Do Until engine IsNot Nothing AndAlso ExecuteScript(engine, stepNumber, result) AndAlso IsTrue(result)
+                If engine Is Nothing OrElse scriptCondition.WaitLimit = 0 OrElse (scriptCondition.WaitLimit > 0 AndAlso Date.Now >= waitUntil) OrElse TerminateRequested() Then
+                    Log(MessageTypeEnum.Warning, stepNumber, "Condition """ & scriptCondition.Name & """ is not met.")
+                    Return False
+                End If
+                Update("Status", JobStatusEnum.ADT_STATUS_WAITING_FOR_CONDITION)
+                Thread.Sleep(1000)
+            Loop
+            Update("Status", JobStatusEnum.ADT_STATUS_RUNNING)
+        Next
+        Return True
+    End Function
+
+    Private Shared Function IsTrue(value As Object) As Boolean
+        Try
+            Return CBool(value)
+        Catch ex As InvalidCastException
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>Takes the actions of the enabled responses that answer one of the events: a script action runs its
+    ''' script; the stand-in performs no other kind of action, and says so in the log.</summary>
+    Private Sub Respond(responses As IResponses, stepNumber As Integer, stepOID As String, ParamArray events As JobEventEnum())
+        For Each response As Response In responses
+            If Not response.Enabled OrElse Not response.Events.Items.Any(Function(filter) events.Contains(CType(filter, JobEventFilter).Event)) Then Continue For
+            For Each action As ResponseAction In response.actions
+                Dim scriptAction As ScriptAction = TryCast(action, ScriptAction)
+                If scriptAction Is Nothing Then
+                    Log(MessageTypeEnum.Warning, stepNumber, "The stand-in scheduler does not perform " & action.ClassName & "s.")
+                    Continue For
+                End If
+                Dim engine As Object = NewScriptEngine(scriptAction.Script, "", "", stepNumber, stepOID)
+                If engine IsNot Nothing Then ExecuteScript(engine, stepNumber, Nothing)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Whether the task's (a program or script task's) success criterion passes the exit code.</summary>
+    Private Function Judge(task As Object, code As Integer, stepNumber As Integer) As Boolean
         Dim min As Integer = task.SuccessMinCode, max As Integer = task.SuccessMaxCode
         Select Case task.SuccessCriterion
             Case SuccessCriterionEnum.SucceedStep, SuccessCriterionEnum.ReportStepSuccess
@@ -182,4 +296,79 @@ Friend NotInheritable Class JobRunner
                     "StepNumber", stepNumber, "IsAlert", type = MessageTypeEnum.Error, "Message", message)
             End Sub)
     End Sub
+
+    ''' <summary>What a script that the run starts reaches of the job, as the service's script task hands it to the
+    ''' script engine: the IDs, the instance's checkpoint (its record's LastCheckpoint), the job's variables, the
+    ''' job's log, and the script's result.</summary>
+    Private NotInheritable Class ScriptTaskHost
+        Implements IJobSupport, IApplicationIntegration
+
+        Private ReadOnly runner As JobRunner
+        Private ReadOnly m_StepNumber As Integer
+        Private ReadOnly m_StepID As String
+
+        Public Sub New(runner As JobRunner, stepNumber As Integer, stepID As String)
+            Me.runner = runner
+            m_StepNumber = stepNumber
+            m_StepID = stepID
+        End Sub
+
+        Public Property ExecutionResult As Object = "" Implements IJobSupport.ExecutionResult
+
+        Public Function ApplicationIntegration() As IApplicationIntegration Implements IJobSupport.ApplicationIntegration
+            Return Me
+        End Function
+
+        Public Sub LogMessage(messageType As Server.MessageTypeEnum, messageClass As Integer, messageCode As Integer, message As String) Implements IJobSupport.LogMessage
+            runner.Log(CType(messageType, MessageTypeEnum), m_StepNumber, message)
+        End Sub
+
+        Public Sub LogJobMessage(messageType As Server.MessageTypeEnum, messageCode As Integer, message As String,
+                                 Optional source As String = "", Optional messageClass As Integer = 0) Implements IApplicationIntegration.LogMessage
+            runner.Log(CType(messageType, MessageTypeEnum), m_StepNumber, message)
+        End Sub
+
+        Public Property checkpoint As String Implements IApplicationIntegration.checkpoint
+            Get
+                Return If(runner.scheduler.Store.Find(runner.instanceOID).@LastCheckpoint, "")
+            End Get
+            Set(value As String)
+                runner.Update("LastCheckpoint", value)
+            End Set
+        End Property
+
+        Public ReadOnly Property JobID As String Implements IApplicationIntegration.JobID
+            Get
+                Return runner.job.OID
+            End Get
+        End Property
+
+        Public ReadOnly Property JobInstanceID As String Implements IApplicationIntegration.JobInstanceID
+            Get
+                Return runner.instanceOID
+            End Get
+        End Property
+
+        Public ReadOnly Property stepID As String Implements IApplicationIntegration.stepID
+            Get
+                Return m_StepID
+            End Get
+        End Property
+
+        Public ReadOnly Property StepNumber As Integer Implements IApplicationIntegration.StepNumber
+            Get
+                Return m_StepNumber
+            End Get
+        End Property
+
+        Public ReadOnly Property JobVariables As IJobVariableDictionary Implements IApplicationIntegration.JobVariables
+            Get
+                Return runner.variables
+            End Get
+        End Property
+
+        Public Sub CaptureFileData(data As Byte(), fileName As String, originalPath As String, fileDate As Date) Implements IApplicationIntegration.CaptureFileData
+            runner.Log(MessageTypeEnum.Warning, m_StepNumber, "The stand-in scheduler keeps no captured files: """ & fileName & """ was not captured.")
+        End Sub
+    End Class
 End Class

@@ -1245,6 +1245,27 @@ Public Class Script
             Return [Shared]
         End Get
     End Property
+
+    ''' <summary>Checks the script as every object is checked, then compiles its code with its libraries.</summary>
+    Public Overrides Function Validate(errors As ADErrors) As ADErrorSeverity
+        Return ValidateCode(MyBase.Validate(errors), ScriptLanguage, Function(engine) engine.LoadFromScript(Me), True, errors)
+    End Function
+
+    ''' <summary>Compiles VB.NET or C# code through the script engine (loaded as a job's run loads it): each compiler
+    ''' message, with its line, is an error or a warning. Code in the Windows Script languages is not checked: their
+    ''' script control is not here.</summary>
+    Friend Shared Function ValidateCode(severity As ADErrorSeverity, language As String, load As Func(Of Object, Object),
+                                        checkForEntryPoint As Boolean, errors As ADErrors) As ADErrorSeverity
+        If language <> "VB.NET" AndAlso language <> "C#" Then Return severity
+        Dim engine As Object = JobRunner.CreateScriptEngine(language, Nothing)
+        load(engine)
+        For Each message As Global.RenroTia.adTempus.Shared.Message In CType(engine.Validate(checkForEntryPoint), Global.RenroTia.adTempus.Shared.MessageCollection)
+            Dim found As ADErrorSeverity = If(message.MessageType > Global.RenroTia.adTempus.Shared.MessageType.Warning, ADErrorSeverity.adSeverityError, ADErrorSeverity.adSeverityWarning)
+            errors.Add(found, message.Text)
+            severity = CType(Math.Max(severity, found), ADErrorSeverity)
+        Next
+        Return severity
+    End Function
 End Class
 
 Public Interface IScriptLibrary
@@ -1294,6 +1315,11 @@ Public Class ScriptLibrary
             SetValue("References", value)
         End Set
     End Property
+
+    ''' <summary>Checks the library as every object is checked, then compiles its code (it needs no UserScript).</summary>
+    Public Overrides Function Validate(errors As ADErrors) As ADErrorSeverity
+        Return Script.ValidateCode(MyBase.Validate(errors), ScriptLanguage, Function(engine) engine.LoadFromScriptLibrary(Me), False, errors)
+    End Function
 End Class
 
 Public Interface ICredentialProfile

@@ -1,7 +1,7 @@
 ' Stand-in for the scheduler engine's script-task interfaces (RenroTia.adTempus.Server): what the engine hands
 ' a script engine while a job step runs (IJobSupport, IApplicationIntegration) and the job's variable
-' dictionary (IJobVariableDictionary / JobVariableDictionaryClass). The engine that implements the two
-' interfaces is the scheduler service, which is not in the repo; the dictionary is a real one.
+' dictionary (IJobVariableDictionary / JobVariableDictionaryClass). The client stand-in's job run implements
+' the two interfaces for the scripts it runs; the dictionary is a real one.
 
 ''' <summary>The type of a message that a running job logs; the values are the client's MessageTypeEnum's.</summary>
 Public Enum MessageTypeEnum
@@ -55,6 +55,7 @@ Public Class JobVariableDictionaryClass
 
     Private ReadOnly names As New List(Of String)
     Private ReadOnly values As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly environment As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
 
     Public ReadOnly Property Count As Integer Implements IJobVariableDictionary.Count
         Get
@@ -79,12 +80,18 @@ Public Class JobVariableDictionaryClass
         End Get
     End Property
 
-    ''' <summary>Sets the variable, adding it when it is new. The engine's job run puts the variables that are
-    ''' marked for the environment into its programs' environment; this dictionary runs no program.</summary>
+    ''' <summary>Sets the variable, adding it when it is new; one marked for the environment stays marked. The
+    ''' engine's job run puts the marked variables into its programs' environment.</summary>
     Public Sub Add(key As String, value As String, addToEnvironment As Boolean) Implements IJobVariableDictionary.Add
         If Not values.ContainsKey(key) Then names.Add(key)
         values(key) = value
+        If addToEnvironment Then environment.Add(key)
     End Sub
+
+    ''' <summary>Whether the variable goes into the environment of the job's programs.</summary>
+    Public Function IsInEnvironment(key As String) As Boolean
+        Return environment.Contains(key)
+    End Function
 
     Private Function VariableName(index As Object) As String
         If TypeOf index Is String Then Return CStr(index)

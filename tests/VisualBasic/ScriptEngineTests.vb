@@ -42,18 +42,22 @@ Public Class ScriptEngineTests
     End Function
 
     ' The engine compiles scripts against the host assemblies beside the running program, so a script runs in
-    ' a small program compiled into the test folder, which hands the script to RunScriptInJob.
-    Private Shared Function RunInJob(code As String, Optional language As String = "C#") As String
+    ' a small program compiled into the test folder, which hands the script to RunScriptInJob (or another method),
+    ' over a scheduler store of its own.
+    Private Shared Function RunInJob(code As String, Optional language As String = "C#", Optional method As String = "RunScriptInJob") As String
         Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
         Dim launcher As String = Path.Combine(folder, "scripthost.exe"), script As String = Path.GetTempFileName()
         File.WriteAllText(script, code)
         Dim options As New System.CodeDom.Compiler.CompilerParameters({}, launcher) With {.GenerateExecutable = True}
         Assert.False(New Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(options,
             "class P { static void Main(string[] a) { System.Reflection.Assembly.LoadFrom(@""" & GetType(ScriptEngineTests).Assembly.Location &
-            """).GetType(""" & GetType(ScriptEngineTests).FullName & """).GetMethod(""RunScriptInJob"").Invoke(null, new object[] { a[0], a[1] }); } }").Errors.HasErrors)
-        Dim info As New System.Diagnostics.ProcessStartInfo("mono", """" & launcher & """ """ & script & """ " & language) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+            """).GetType(""" & GetType(ScriptEngineTests).FullName & """).GetMethod(a[2]).Invoke(null, new object[] { a[0], a[1] }); } }").Errors.HasErrors)
+        Dim store As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        Dim info As New System.Diagnostics.ProcessStartInfo("mono", """" & launcher & """ """ & script & """ " & language & " " & method) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        info.EnvironmentVariables("ADTEMPUS_STORE") = store
         Using process = System.Diagnostics.Process.Start(info)
             RunInJob = process.StandardOutput.ReadToEnd().Trim()
+            File.Delete(store)
         End Using
         File.Delete(script)
     End Function
@@ -67,6 +71,17 @@ Public Class ScriptEngineTests
             Console.WriteLine(message.Text)
         Next
         Console.Write(String.Join(" ", engine.ScriptResult, job.ExecutionResult, job.checkpoint, job.Variables("rows"), job.Variables.Key(job.Variables.Count), String.Join(",", job.Logged)))
+    End Sub
+
+    ' Prints the gravest severity and the first message of the console's check of a script (Validation.ValidateObject),
+    ' which the scheduler's script object makes through the engine.
+    Public Shared Sub ValidateScript(scriptFile As String, language As String)
+        Dim script As RenroTia.adTempus.Client.Script = New RenroTia.adTempus.Client.Application().Connect("", "").CreateObject(RenroTia.adTempus.Client.ClassIDEnum.Script)
+        script.Name = "Check"
+        script.ScriptLanguage = language
+        script.ScriptBody = File.ReadAllText(scriptFile)
+        Dim errors As New RenroTia.adTempus.Client.ADErrors
+        Console.Write(CInt(script.Validate(errors)) & " " & errors(0).Description)
     End Sub
 
     <Fact>
@@ -83,9 +98,10 @@ Public Class ScriptEngineTests
 
     <Fact>
     Public Sub VisualBasicScriptErrorReportsItsLine()
-        Assert.Matches("^Script compilation error: 'nothere' is not declared.* \(Line 4,", RunInJob(
-            "Public Class UserScript" & vbLf & "  Inherits RenroTia.adTempus.ScriptEngine.UserScriptBase" & vbLf &
-            "  Public Overrides Function Run() As Object" & vbLf & "    Return nothere" & vbLf & "  End Function" & vbLf & "End Class", "VB.NET"))
+        Dim code As String = "Public Class UserScript" & vbLf & "  Inherits RenroTia.adTempus.ScriptEngine.UserScriptBase" & vbLf &
+            "  Public Overrides Function Run() As Object" & vbLf & "    Return nothere" & vbLf & "  End Function" & vbLf & "End Class"
+        Assert.Matches("^Script compilation error: 'nothere' is not declared.* \(Line 4,", RunInJob(code, "VB.NET"))
+        Assert.Matches("^8 Script compilation error: 'nothere' is not declared.* \(Line 4,", RunInJob(code, "VB.NET", "ValidateScript"))
     End Sub
 
     <Fact>
@@ -99,6 +115,8 @@ Public Class ScriptEngineTests
         Dim messages = engine.Execute()
         Assert.Contains("Script execution failed: The VBScript script engine is not available", messages(0).Text)
         Assert.Contains("Script compilation error", engine.Validate(True)(0).Text)
+        Dim library = New RenroTia.adTempus.Client.Application().Connect("", "").CreateObject(RenroTia.adTempus.Client.ClassIDEnum.ScriptLibrary)
+        Assert.True(Scripting.ScriptEngine.CreateScriptEngine("JScript", Nothing).LoadFromScriptLibrary(library))
     End Sub
 
     <Fact>
