@@ -312,10 +312,10 @@ Public Class ScriptEditor
             Dim retVal As New Text.StringBuilder
             Dim itm As String
             For Each itm In assemblyList.Items
-                retVal.Append(itm & Environment.NewLine)
+                retVal.Append(itm & vbNewLine)
             Next
-            ' Each name is followed by a newline, including the last one. The setter's
-            ' RemoveEmptyEntries absorbs the trailing one.
+            ' Each name is followed by a CRLF, including the last one, as the setter and the script
+            ' engine split the list. The setter's RemoveEmptyEntries absorbs the trailing one.
             Return retVal.ToString
         End Get
         Set(ByVal value As String)

@@ -120,6 +120,14 @@ Public Class ScriptEngineTests
     End Sub
 
     <Fact>
+    Public Sub ScriptEditorListsReferencesAsTheEngineSplitsThem()
+        Dim editor As New RenroTia.adTempus.UI.ScriptEditor()
+        editor.Language = "C#"
+        Assert.Equal({"RenroTia.adTempus.Client.dll", "RenroTia.adTempus.Server.dll"},
+            editor.AssemblyReferenceList.Split({ControlChars.CrLf}, StringSplitOptions.RemoveEmptyEntries))
+    End Sub
+
+    <Fact>
     Public Sub InjectedCodeIsThereForTheEditor()
         Assert.Contains("Class adTempus", Scripting.ScriptEngine.GetInjectedCode("VB.NET"))
     End Sub
