@@ -42,8 +42,8 @@ Partial Friend Class JobRunner
         End Try
     End Function
 
-    ''' <summary>The running step as the engine hands it to a task: the instance's IDs, checkpoint, variables, log
-    ''' and captured files.</summary>
+    ''' <summary>The running step as the engine hands it to a task or a script: the instance's IDs, checkpoint,
+    ''' variables, log and captured files. A script of the job itself (a job condition or response) has no step.</summary>
     Private NotInheritable Class StepIntegration
         Implements IApplicationIntegration
 
@@ -78,13 +78,13 @@ Partial Friend Class JobRunner
 
         Public ReadOnly Property stepID As String Implements IApplicationIntegration.stepID
             Get
-                Return jobStep.OID
+                Return If(jobStep Is Nothing, "", jobStep.OID)
             End Get
         End Property
 
         Public ReadOnly Property StepNumber As Integer Implements IApplicationIntegration.StepNumber
             Get
-                Return jobStep.StepNumber
+                Return If(jobStep Is Nothing, 0, jobStep.StepNumber)
             End Get
         End Property
 
@@ -95,11 +95,11 @@ Partial Friend Class JobRunner
         End Property
 
         Public Sub LogMessage(messageType As Server.MessageTypeEnum, messageCode As Integer, message As String, Optional source As String = "", Optional messageClass As Integer = 0) Implements IApplicationIntegration.LogMessage
-            runner.Log(CType(messageType, MessageTypeEnum), jobStep.StepNumber, message, messageCode)
+            runner.Log(CType(messageType, MessageTypeEnum), StepNumber, message, messageCode)
         End Sub
 
         Public Sub CaptureFileData(data() As Byte, fileName As String, originalPath As String, fileDate As Date) Implements IApplicationIntegration.CaptureFileData
-            runner.KeepCapturedFile(jobStep.StepNumber, data, fileName, originalPath, fileDate, "")
+            runner.KeepCapturedFile(StepNumber, data, fileName, originalPath, fileDate, "")
         End Sub
 
         ''' <summary>A token that names no variable of the run stays as it is.</summary>
