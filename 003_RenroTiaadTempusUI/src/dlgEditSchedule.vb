@@ -1,7 +1,7 @@
 ''' <summary>
 ''' One schedule of a schedule trigger: the times of day it fires at and the days it fires on (a
-''' date schedule, edited through dlgDateSchedule). OK writes the times back and validates the
-''' schedule; any other close reverts it.
+''' shared schedule, or its own date schedule, edited through dlgDateSchedule). OK writes the times
+''' back and validates the schedule; any other close reverts it.
 ''' </summary>
 Public Class dlgEditSchedule
     Inherits System.Windows.Forms.Form
@@ -21,10 +21,24 @@ Public Class dlgEditSchedule
     Private Sub dlgEditSchedule_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         UI_Utilities.SetControlStyles(Me)
         Try
-            If schedule.DateSchedule Is Nothing Then
-                schedule.DateSchedule = CType(Connection.Scheduler.CreateObject(ClassIDEnum.DateSchedule), DateSchedule)
-                schedule.DateSchedule.StartDateTime = Date.Today
+            sharedSchedule.Items.Add("(the days set here)")
+            For Each d As IADTObject In StandardObjectProvider.GetSharedSchedules(Connection)
+                sharedSchedule.AddObject(d)
+            Next
+            If schedule.DateSchedule IsNot Nothing AndAlso schedule.DateSchedule.Shared Then
+                For i As Integer = 1 To sharedSchedule.Items.Count - 1
+                    If CType(sharedSchedule.Items(i), UIShared.ADTObjectHolder).OID = schedule.DateSchedule.OID Then sharedSchedule.SelectedIndex = i
+                Next
+                ownDays = CType(Connection.Scheduler.CreateObject(ClassIDEnum.DateSchedule), DateSchedule)
+            Else
+                sharedSchedule.SelectedIndex = 0
+                If schedule.DateSchedule Is Nothing Then
+                    schedule.DateSchedule = CType(Connection.Scheduler.CreateObject(ClassIDEnum.DateSchedule), DateSchedule)
+                    schedule.DateSchedule.StartDateTime = Date.Today
+                End If
+                ownDays = schedule.DateSchedule
             End If
+            btnDates.Enabled = sharedSchedule.SelectedIndex <= 0
             ShowDescription()
             btnOK.Enabled = Not isReadOnly
         Catch ex As Exception
@@ -43,6 +57,14 @@ Public Class dlgEditSchedule
 
     Private Sub btnRemoveTime_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRemoveTime.Click
         If timeList.SelectedIndex >= 0 Then timeList.Items.RemoveAt(timeList.SelectedIndex)
+    End Sub
+
+    ''' <summary>The schedule runs on the shared schedule picked, or on its own days.</summary>
+    Private Sub sharedSchedule_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles sharedSchedule.SelectedIndexChanged
+        If ownDays Is Nothing Then Exit Sub
+        schedule.DateSchedule = If(sharedSchedule.SelectedIndex > 0, CType(sharedSchedule.SelectedObject, DateSchedule), ownDays)
+        btnDates.Enabled = sharedSchedule.SelectedIndex <= 0
+        ShowDescription()
     End Sub
 
     Private Sub btnDates_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDates.Click
@@ -90,6 +112,8 @@ Public Class dlgEditSchedule
     Friend WithEvents btnAddTime As Button
     Friend WithEvents btnRemoveTime As Button
     Friend WithEvents btnDates As Button
+    Friend WithEvents sharedSchedule As ObjectComboBox
+    Private ownDays As DateSchedule
     Friend WithEvents btnOK As Button
     Friend WithEvents btnCancel As Button
     Friend WithEvents btnHelp As Button
@@ -102,6 +126,8 @@ Public Class dlgEditSchedule
         btnAddTime = DialogLayout.NewButton("Add time")
         btnRemoveTime = DialogLayout.NewButton("Remove time")
         btnDates = DialogLayout.NewButton("Days...")
+        sharedSchedule = New ObjectComboBox
+        sharedSchedule.DropDownStyle = ComboBoxStyle.DropDownList
         btnOK = New Button
         btnCancel = New Button
         btnHelp = New Button
@@ -116,6 +142,7 @@ Public Class dlgEditSchedule
         DialogLayout.AddField(t, "Current schedule:", description)
         DialogLayout.AddField(t, "Time of day:", timePicker)
         DialogLayout.AddField(t, "New times:", DialogLayout.ListWithButtons(timeList, btnAddTime, btnRemoveTime), 150)
+        DialogLayout.AddField(t, "Days:", sharedSchedule)
         DialogLayout.AddField(t, "", btnDates)
     End Sub
 

@@ -71,6 +71,11 @@ Public Class dlgEditScript
         End Try
     End Sub
 
+    ''' <summary>A VB.NET library's module takes the name (ScriptEditor.ObjectNameChanged).</summary>
+    Private Sub objectName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles objectName.TextChanged
+        ScriptEditor1.ObjectNameChanged(objectName.Text.Trim)
+    End Sub
+
     Private Sub dlgEditScript_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Try
             If DialogResult <> System.Windows.Forms.DialogResult.OK AndAlso theObject.IsDirty AndAlso Not theObject.IsNew Then theObject.Revert()

@@ -26,13 +26,15 @@ Public Class dlgSchedulerOptions
                 AddSetting("Role", "Master server")
             ElseIf utils.TestFlag(sched.EngineMode, EngineModeEnum.em_Agent_Restricted) Then
                 AddSetting("Role", "Restricted agent")
-            Else
+            ElseIf utils.TestFlag(sched.EngineMode, EngineModeEnum.em_Slave) Then
                 AddSetting("Role", "Agent")
+            Else
+                AddSetting("Role", "Standalone server")
             End If
             AddSetting("Server time", CStr(sched.ServerTime))
             AddSetting("Logged in as", sched.ClientDomain & "\" & sched.ClientUser)
             AddSetting("Licensed", If(sched.IsLicensed, "Yes", "No"))
-            AddSetting("Licence", sched.LicenseInfo)
+            AddSetting(If(sched.IsLicensed, "Licence", "Evaluation ends"), sched.LicenseInfo)
             For Each key As String In New String() {"__DBSERVER", "__DBDATABASE"}
                 Dim opt As ServerOption = utils.GetServerOption(sched, key)
                 AddSetting(If(key = "__DBSERVER", "Database server", "Database"), If(opt Is Nothing, "", CStr(opt.Value)))

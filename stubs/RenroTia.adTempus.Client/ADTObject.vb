@@ -36,6 +36,8 @@ End Class
 ''' <summary>An object that has security settings: every scheduler object here.</summary>
 Public Interface IADTSecuredObject
     Inherits IADTObject
+    Function GetPermissions() As List(Of ADTACE)
+    Sub SetPermissions(entries As IEnumerable(Of ADTACE))
 End Interface
 
 ''' <summary>An object that the store keeps as a record of its own (job, group, queue...).</summary>
@@ -107,6 +109,21 @@ Public Class ADTObject
     Public Function CanPerform(action As SecurityActionsEnum) As Boolean Implements IADTObject.CanPerform
         Return True
     End Function
+
+    ''' <summary>The accounts that the object's security settings name, with the rights granted and denied them,
+    ''' as its record keeps them; saved with the object. Sign-in is a plain stand-in, so CanPerform does not
+    ''' consult them.</summary>
+    Public Function GetPermissions() As List(Of ADTACE) Implements IADTSecuredObject.GetPermissions
+        Return m_Element.Elements("Permissions").Elements("Ace").Select(Function(ace) New ADTACE With {
+            .Entity = New SecEntity(ace.@Name, ace.@Domain), .GrantMask = CInt(ace.@Grant), .DenyMask = CInt(ace.@Deny)}).ToList()
+    End Function
+
+    Public Sub SetPermissions(entries As IEnumerable(Of ADTACE)) Implements IADTSecuredObject.SetPermissions
+        m_Element.Element("Permissions")?.Remove()
+        m_Element.Add(New XElement("Permissions", entries.Select(Function(ace) New XElement("Ace", New XAttribute("Name", ace.Entity.Name),
+            New XAttribute("Domain", ace.Entity.Domain), New XAttribute("Grant", ace.GrantMask), New XAttribute("Deny", ace.DenyMask)))))
+        MarkDirty()
+    End Sub
 
     Public Overridable Function GetDescription() As String Implements IADTObject.GetDescription
         Return If(m_Element.@Name, ClassName)
@@ -217,10 +234,11 @@ Public Class ADTObject
         End Get
     End Property
 
-    ''' <summary>Checks the object: one that has a name needs one, and an independent object's name is its own
-    ''' among the objects of its class in the same group. Returns the gravest severity found.</summary>
+    ''' <summary>Checks the object: one that others share (a job, a shared schedule...) and that has a name needs one,
+    ''' its own among the objects of its class in the same group; a trigger's or a step's name may be left out.
+    ''' Returns the gravest severity found.</summary>
     Public Function Validate(errors As ADErrors) As ADErrorSeverity Implements IProvideValidation.Validate
-        If Me.GetType().GetProperty("Name") Is Nothing Then Return ADErrorSeverity.adSeveritySuccess
+        If Me.GetType().GetProperty("Name") Is Nothing OrElse Not IsShared Then Return ADErrorSeverity.adSeveritySuccess
         Dim name As String = If(m_Element.@Name, "")
         If name.Trim() = "" Then
             errors.Add(ADErrorSeverity.adSeverityError, "The " & ClassName & " needs a name.")

@@ -421,14 +421,15 @@ Public Enum FileConditionTypeEnum
     FileNotExists = 1
 End Enum
 
+''' <summary>What a schedule trigger does on a holiday; its values start at 1, as the trigger dialog maps them.</summary>
 Public Enum HolidayTreatmentEnum
-    eNoExecution = 0
-    eRunOnNearestBusinessDay = 1
-    eRunOnPreviousBusinessDay = 2
-    eRunOnNextBusinessDay = 3
-    eRunOnNearestNonHolidayDate = 4
-    eRunOnPreviousNonHolidayDate = 5
-    eRunOnNextNonHolidayDate = 6
+    eNoExecution = 1
+    eRunOnNearestBusinessDay = 2
+    eRunOnPreviousBusinessDay = 3
+    eRunOnNextBusinessDay = 4
+    eRunOnNearestNonHolidayDate = 5
+    eRunOnPreviousNonHolidayDate = 6
+    eRunOnNextNonHolidayDate = 7
 End Enum
 
 Public Enum JobConditionInstanceEnum

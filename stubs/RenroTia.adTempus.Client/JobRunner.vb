@@ -2,9 +2,10 @@
 ' runs in the process that called ExecuteJob, on a foreground thread: that process lives on until the run
 ' has ended (adtexec without /wait returns only then). The run writes its state into the instance's record
 ' in the shared store, where every program sees it, and adds log events there. A program-execution step
-' starts its program with the job's variables (and ADJobInstance, the instance's OID) in its environment;
-' another kind of step ends failed, with a log event that says so. Terminate, from any program, marks the
-' record; the run then ends the step's program and the instance.
+' starts its program with the job's variables (and ADJobInstance, the instance's OID) in its environment; a
+' notification step, and the notification actions of the job's and steps' responses, mail their message through
+' the server's notification options; another kind of step ends failed, with a log event that says so.
+' Terminate, from any program, marks the record; the run then ends the step's program and the instance.
 Imports System.Diagnostics
 Imports System.Threading
 
@@ -84,6 +85,7 @@ Friend NotInheritable Class JobRunner
                 Dim succeeded As Boolean = RunStep(jobStep)
                 Log(If(succeeded, MessageTypeEnum.Information, MessageTypeEnum.Error), jobStep.StepNumber,
                     "Step " & jobStep.StepNumber & If(succeeded, " succeeded.", " failed."))
+                Respond(jobStep.Responses, jobStep.StepNumber, JobEventEnum.JobStepEnded, If(succeeded, JobEventEnum.TaskSucceeded, JobEventEnum.JobStepFailed))
                 If Not succeeded Then
                     status = If(executionFailed, JobStatusEnum.ADT_STATUS_EXECUTION_FAIL, JobStatusEnum.ADT_STATUS_ERROR)
                     If job.StepExecutionRule = StepExecutionSequenceEnum.seqStopOnFailure Then Exit For
@@ -97,9 +99,57 @@ Friend NotInheritable Class JobRunner
         Update("Status", status, "ExecutionFinish", Date.Now)
         Log(If(status = JobStatusEnum.ADT_STATUS_SUCCESS, MessageTypeEnum.Information, MessageTypeEnum.Error), 0,
             "Job """ & job.Name & """ ended with status " & status.ToString() & ".")
+        Respond(job.Responses, 0, JobEventEnum.JobEnded, If(status = JobStatusEnum.ADT_STATUS_SUCCESS, JobEventEnum.JobSucceeded,
+            If(status = JobStatusEnum.ADT_STATUS_ABORTED_BY_USER, JobEventEnum.Aborted, JobEventEnum.JobFailed)))
     End Sub
 
+    ''' <summary>Performs the notification actions of the enabled responses that answer one of the events.</summary>
+    Private Sub Respond(responses As IResponses, stepNumber As Integer, ParamArray events As JobEventEnum())
+        For Each response As Response In responses
+            If Not response.Enabled OrElse Not response.Events.Items.Any(Function(f) events.Contains(CType(f, JobEventFilter).Event)) Then Continue For
+            For Each action As IAction In response.actions
+                If TypeOf action Is NotificationAction Then
+                    Notify(CType(action, NotificationAction).Recipients, "Job """ & job.Name & """: " & events.Last().ToString(),
+                        "Job """ & job.Name & """ (instance " & instanceID & ")" & If(stepNumber > 0, ", step " & stepNumber, "") & ": " & events.Last().ToString() & ".", stepNumber)
+                Else
+                    Log(MessageTypeEnum.Warning, stepNumber, "The stand-in scheduler does not perform " & action.ClassName & " responses.")
+                End If
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Mails the message to the enabled e-mail addresses of the recipients (a group's through its members)
+    ''' by the server's notification options; addresses of a messaging service provider are not served here.</summary>
+    Private Function Notify(recipients As ADTObjects, subject As String, body As String, stepNumber As Integer) As Boolean
+        Dim addresses As New List(Of String)
+        Dim pending As New Queue(Of IADTObject)(recipients.Items)
+        Dim seen As New HashSet(Of String)
+        Do While pending.Count > 0
+            Dim recipient As IADTObject = pending.Dequeue()
+            If Not seen.Add(recipient.OID) Then Continue Do
+            If TypeOf recipient Is NotificationGroup Then
+                For Each member As NotificationGroupMember In CType(recipient, NotificationGroup).Members
+                    If member.Recipient IsNot Nothing Then pending.Enqueue(member.Recipient)
+                Next
+            ElseIf TypeOf recipient Is NotificationIndividual Then
+                addresses.AddRange(CType(recipient, NotificationIndividual).Addresses.Items.Cast(Of NotificationAddress)().
+                    Where(Function(a) a.Enabled AndAlso a.Provider Is Nothing AndAlso a.Address <> "").Select(Function(a) a.Address))
+            End If
+        Loop
+        Try
+            If addresses.Count = 0 Then Throw New InvalidOperationException("none of the recipients has an e-mail address.")
+            scheduler.GetNotificationOptions().Send(String.Join(",", addresses.Distinct()), subject, body)
+            Log(MessageTypeEnum.Information, stepNumber, "Notification """ & subject & """ sent to " & String.Join(", ", addresses.Distinct()) & ".")
+            Return True
+        Catch ex As Exception
+            Log(MessageTypeEnum.Error, stepNumber, "Notification """ & subject & """ could not be sent: " & ex.Message)
+            Return False
+        End Try
+    End Function
+
     Private Function RunStep(jobStep As JobStep) As Boolean
+        Dim notification As NotificationTask = TryCast(jobStep.Task, NotificationTask)
+        If notification IsNot Nothing Then Return Notify(notification.Recipients, notification.NotificationSubject, notification.NotificationMessage, jobStep.StepNumber)
         Dim task As ProgramExecutionTask = TryCast(jobStep.Task, ProgramExecutionTask)
         If task Is Nothing Then
             Log(MessageTypeEnum.Error, jobStep.StepNumber, "Step " & jobStep.StepNumber & ": the stand-in scheduler does not perform " &

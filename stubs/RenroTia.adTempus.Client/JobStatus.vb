@@ -18,6 +18,7 @@ End Interface
 Public Class JobStatus
     Implements IJobStatus
     Friend Sub New(job As Job)
+        NextStart = ScheduleEngine.NextStart(job, Date.Now)
         Dim history As ExecutionHistoryItems = job.Instances()
         Status = JobStatusEnum.ADT_STATUS_UNKNOWN
         ExecutionStart = DBNull.Value
@@ -51,8 +52,8 @@ Public Class JobStatus
     Public ReadOnly Property TotalTime As Double Implements IJobStatus.TotalTime
     Public ReadOnly Property ExecutionStart As Object Implements IJobStatus.ExecutionStart
     Public ReadOnly Property ExecutionFinish As Object Implements IJobStatus.ExecutionFinish
-    ''' <summary>The stand-in runs no job before its time, so none has a next start: DBNull.</summary>
-    Public ReadOnly Property NextStart As Object = DBNull.Value Implements IJobStatus.NextStart
+    ''' <summary>When the schedule engine will start the job next (DBNull when no schedule trigger will).</summary>
+    Public ReadOnly Property NextStart As Object Implements IJobStatus.NextStart
     ''' <summary>Seconds; the stand-in does not measure a run's processor time apart from its length.</summary>
     Public ReadOnly Property KernelModeTime As Double Implements IJobStatus.KernelModeTime
     Public ReadOnly Property UserModeTime As Double Implements IJobStatus.UserModeTime

@@ -128,6 +128,14 @@ Public Class ScheduleTrigger
         Next
         Return False
     End Function
+
+    ''' <summary>Whether one of the schedules names the time of day, on a date its date schedule selects and
+    ''' the holiday set does not.</summary>
+    Friend Function FallsDue(moment As Date) As Boolean
+        If Holidays IsNot Nothing AndAlso Holidays.Includes(moment) Then Return False
+        Return Schedules.Cast(Of Schedule)().Any(Function(item) item.TimeCriterion IsNot Nothing AndAlso item.TimeCriterion.Includes(moment) AndAlso
+            (item.DateSchedule Is Nothing OrElse item.DateSchedule.Includes(moment)))
+    End Function
 End Class
 
 Public Interface IFileTrigger
@@ -644,7 +652,7 @@ Public Class SpecifyTimeCriterion
     End Sub
 
     ''' <summary>The times of day, "HH:mm:ss".</summary>
-    Private ReadOnly Property Times As String()
+    Friend ReadOnly Property Times As String()
         Get
             Return GetValue("Times", "").Split({","c}, StringSplitOptions.RemoveEmptyEntries)
         End Get
@@ -1861,15 +1869,29 @@ Public Class NotificationOptions
     ''' <summary>Sends a test message to the address through the mail server; the result says how it went.</summary>
     Private Shared Function SendTest(server As String, port As Integer, sender As String, user As String, password As String, address As Object) As IADError
         Try
-            Using client As New Net.Mail.SmtpClient(server, If(port = 0, 25, port))
-                If user <> "" Then client.Credentials = New Net.NetworkCredential(user, password)
-                client.Send(sender, CStr(address), "Notification test", "This is a test message from the scheduler.")
-            End Using
+            Deliver(server, port, sender, user, password, CStr(address), "Notification test", "This is a test message from the scheduler.")
             Return New ADError With {.Severity = ADErrorSeverity.adSeverityInformation, .Description = "The test message was sent to " & CStr(address) & "."}
         Catch ex As Exception
             Return New ADError With {.Severity = ADErrorSeverity.adSeverityError, .Description = "The test message could not be sent: " & ex.Message}
         End Try
     End Function
+
+    ''' <summary>Sends a job's notification to the addresses (comma-separated) through the primary mail server,
+    ''' or the backup one when that fails or none is set; throws when neither takes it.</summary>
+    Friend Sub Send(addresses As String, subject As String, body As String)
+        Try
+            Deliver(Server, Port, ReturnAddress, UserID, Password, addresses, subject, body)
+        Catch ex As Exception When BackupServer <> ""
+            Deliver(BackupServer, BackupPort, BackupReturnAddress, BackupUserID, BackupPassword, addresses, subject, body)
+        End Try
+    End Sub
+
+    Private Shared Sub Deliver(server As String, port As Integer, sender As String, user As String, password As String, addresses As String, subject As String, body As String)
+        Using client As New Net.Mail.SmtpClient(server, If(port = 0, 25, port))
+            If user <> "" Then client.Credentials = New Net.NetworkCredential(user, password)
+            client.Send(sender, addresses, subject, body)
+        End Using
+    End Sub
 End Class
 
 Public Interface ICapturedFile

@@ -45,6 +45,7 @@ Public Class Scheduler
     End Sub
 
     Private Sub AddWellKnownObjects(root As XElement)
+        If root.Attribute("Created") Is Nothing Then root.SetAttributeValue("Created", ADTObject.FormatValue(Date.Today))
         For i As Integer = 0 To WellKnownObjects.GetUpperBound(0)
             If Store.Find(WellKnownObjects(i, 0)) Is Nothing Then
                 root.Add(New XElement("Object", New XAttribute("Class", WellKnownObjects(i, 1)),
@@ -138,10 +139,17 @@ Public Class Scheduler
 
     ' ---- the server and the connection ----
 
-    ''' <summary>The stand-in is the master scheduler of this machine.</summary>
+    ''' <summary>The role that ADTEngineMode (021) sets for this machine's scheduler under HKLM (0 standalone,
+    ''' 1 master, 2 agent); standalone where none is set.</summary>
     Public ReadOnly Property EngineMode As EngineModeEnum Implements IScheduler.EngineMode
         Get
-            Return EngineModeEnum.em_Master
+            Using options As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Lanlefen Development\adTempus\Options")
+                Select Case CStr(options?.GetValue("EngineMode", "0"))
+                    Case "1" : Return EngineModeEnum.em_Master
+                    Case "2" : Return EngineModeEnum.em_Slave
+                    Case Else : Return 0
+                End Select
+            End Using
         End Get
     End Property
 
@@ -196,14 +204,19 @@ Public Class Scheduler
         Return GetType(SchedulerStore).Assembly.GetName().Version.ToString()
     End Function
 
+    ''' <summary>A server without a licence runs in evaluation mode: its licence text is the date the evaluation
+    ''' ends, thirty days after the store began (the date that the well-known objects were written).</summary>
     Public ReadOnly Property LicenseInfo As String
         Get
-            Return "Not licensed"
+            Dim began As String = Store.Read().Attribute("Created")?.Value
+            Return If(began Is Nothing, Date.Today, Date.Parse(began, Globalization.CultureInfo.InvariantCulture)).AddDays(30).ToShortDateString()
         End Get
     End Property
 
-    ''' <summary>Every read goes to the store as it stands, so there is no cache to prime, refresh or stop.</summary>
+    ''' <summary>Every read goes to the store as it stands, so there is no cache to prime, refresh or stop. Only
+    ''' the console primes it: its connection starts the engine that runs due jobs (ScheduleEngine) in its process.</summary>
     Public Sub PrimeCache()
+        ScheduleEngine.Start(Me)
     End Sub
 
     Public Sub RefreshObjects(flags As Integer)
@@ -239,11 +252,29 @@ Public Class Scheduler
         Return total
     End Function
 
-    ''' <summary>The objects that hold the target or name it (its OID stands in one of their fields); a job's runs
-    ''' and log events are its history, not references.</summary>
+    ''' <summary>The objects that hold the target or name it (its OID stands in one of their fields), each the
+    ''' innermost one (a group's member, a job's trigger), under the objects that hold it; a job's runs and log
+    ''' events are its history, not references.</summary>
     Public Function GetObjectReferences(target As IADTObject, flags As Integer) As IADTObjects
-        Return Query(Of ADTObjects)(Nothing, Function(record) record.@OID <> target.OID AndAlso record.@Class <> "ExecutionHistoryItem" AndAlso record.@Class <> "LogEvent" AndAlso
-            record.DescendantsAndSelf().Attributes().Any(Function(a) a.Value = target.OID AndAlso Not (a.Name = "OID" AndAlso a.Parent.Name = "Object")))
+        Dim found As ADTObjects = Query(Of ADTObjects)(Nothing, Function(record) record.@OID <> target.OID AndAlso record.@Class <> "ExecutionHistoryItem" AndAlso record.@Class <> "LogEvent" AndAlso
+            record.DescendantsAndSelf().Attributes().Any(Function(a) IsReference(a, target.OID)))
+        Dim holders As New ADTObjects
+        For Each top As ADTObject In found
+            For Each holder As XElement In top.m_Element.DescendantsAndSelf("Object").Where(Function(e) e.Attributes().Concat(e.Elements().Elements("Ref").Attributes()).Any(Function(a) IsReference(a, target.OID)))
+                holders.Add(WrapNested(top, holder))
+            Next
+        Next
+        Return holders
+    End Function
+
+    Private Shared Function IsReference(field As XAttribute, oid As String) As Boolean
+        Return field.Value = oid AndAlso Not (field.Name = "OID" AndAlso field.Parent.Name = "Object")
+    End Function
+
+    ''' <summary>The object of a record nested in top, with the objects that hold it as its parents.</summary>
+    Private Function WrapNested(top As ADTObject, record As XElement) As ADTObject
+        If record Is top.m_Element Then Return top
+        Return ADTObject.Wrap(Me, record, WrapNested(top, record.Ancestors("Object").First()), False)
     End Function
 
     Public Function GetDescriptionForObject(oid As String, serverName As String) As String
