@@ -5,9 +5,10 @@
 ' step starts its program with the job's variables (and ADJobInstance, the instance's OID) in its environment; a
 ' custom task step runs through its add-in (JobRunner.Addins.vb); a script step, a script condition and a script
 ' response action run their script through the script engine (RenroTia.adTempus.ScriptEngine, beside the
-' program), loaded by name as the service loads it; another kind of step ends failed, with a log
-' event that says so. A step whose window mode is Capture Console (5) has its program's output kept as a
-' captured file of the instance. Terminate, from any program, marks the
+' program), loaded by name as the service loads it; a notification step, and the notification actions of the
+' job's and steps' responses, mail their message through the server's notification options; another kind of
+' step ends failed, with a log event that says so. A step whose window mode is Capture Console (5) has its
+' program's output kept as a captured file of the instance. Terminate, from any program, marks the
 ' record; the run then ends the step's program and the instance.
 Imports System.Diagnostics
 Imports System.Reflection
@@ -126,9 +127,40 @@ Friend NotInheritable Class JobRunner
             "Job """ & job.Name & """ ended with status " & status.ToString() & ".")
     End Sub
 
+    ''' <summary>Mails the message to the enabled e-mail addresses of the recipients (a group's through its members)
+    ''' by the server's notification options; addresses of a messaging service provider are not served here.</summary>
+    Private Function Notify(recipients As ADTObjects, subject As String, body As String, stepNumber As Integer) As Boolean
+        Dim addresses As New List(Of String)
+        Dim pending As New Queue(Of IADTObject)(recipients.Items)
+        Dim seen As New HashSet(Of String)
+        Do While pending.Count > 0
+            Dim recipient As IADTObject = pending.Dequeue()
+            If Not seen.Add(recipient.OID) Then Continue Do
+            If TypeOf recipient Is NotificationGroup Then
+                For Each member As NotificationGroupMember In CType(recipient, NotificationGroup).Members
+                    If member.Recipient IsNot Nothing Then pending.Enqueue(member.Recipient)
+                Next
+            ElseIf TypeOf recipient Is NotificationIndividual Then
+                addresses.AddRange(CType(recipient, NotificationIndividual).Addresses.Items.Cast(Of NotificationAddress)().
+                    Where(Function(a) a.Enabled AndAlso a.Provider Is Nothing AndAlso a.Address <> "").Select(Function(a) a.Address))
+            End If
+        Loop
+        Try
+            If addresses.Count = 0 Then Throw New InvalidOperationException("none of the recipients has an e-mail address.")
+            scheduler.GetNotificationOptions().Send(String.Join(",", addresses.Distinct()), subject, body)
+            Log(MessageTypeEnum.Information, stepNumber, "Notification """ & subject & """ sent to " & String.Join(", ", addresses.Distinct()) & ".")
+            Return True
+        Catch ex As Exception
+            Log(MessageTypeEnum.Error, stepNumber, "Notification """ & subject & """ could not be sent: " & ex.Message)
+            Return False
+        End Try
+    End Function
+
     Private Function RunStep(jobStep As JobStep) As Boolean
         If TypeOf jobStep.Task Is CustomTask Then Return RunCustomTask(jobStep, CType(jobStep.Task, CustomTask))
         If TypeOf jobStep.Task Is ScriptExecutionTask Then Return RunScriptStep(jobStep, CType(jobStep.Task, ScriptExecutionTask))
+        Dim notification As NotificationTask = TryCast(jobStep.Task, NotificationTask)
+        If notification IsNot Nothing Then Return Notify(notification.Recipients, notification.NotificationSubject, notification.NotificationMessage, jobStep.StepNumber)
         Dim task As ProgramExecutionTask = TryCast(jobStep.Task, ProgramExecutionTask)
         If task Is Nothing Then
             Log(MessageTypeEnum.Error, jobStep.StepNumber, "Step " & jobStep.StepNumber & ": the stand-in scheduler does not perform " &
@@ -283,15 +315,21 @@ Friend NotInheritable Class JobRunner
         End Try
     End Function
 
-    ''' <summary>Takes the actions of the enabled responses that answer one of the events: a script action runs its
-    ''' script; the stand-in performs no other kind of action, and says so in the log.</summary>
+    ''' <summary>Takes the actions of the enabled responses that answer one of the events: a notification action mails its
+    ''' recipients, a script action runs its script; the stand-in performs no other kind of action, and says so in the log.</summary>
     Private Sub Respond(responses As IResponses, jobStep As JobStep, ParamArray events As JobEventEnum())
         For Each response As Response In responses
             If Not response.Enabled OrElse Not response.Events.Items.Any(Function(filter) events.Contains(CType(filter, JobEventFilter).Event)) Then Continue For
             For Each action As ResponseAction In response.actions
+                Dim stepNumber As Integer = If(jobStep Is Nothing, 0, jobStep.StepNumber)
+                If TypeOf action Is NotificationAction Then
+                    Notify(CType(action, NotificationAction).Recipients, "Job """ & job.Name & """: " & events.Last().ToString(),
+                        "Job """ & job.Name & """ (instance " & instanceID & ")" & If(stepNumber > 0, ", step " & stepNumber, "") & ": " & events.Last().ToString() & ".", stepNumber)
+                    Continue For
+                End If
                 Dim scriptAction As ScriptAction = TryCast(action, ScriptAction)
                 If scriptAction Is Nothing Then
-                    Log(MessageTypeEnum.Warning, If(jobStep Is Nothing, 0, jobStep.StepNumber), "The stand-in scheduler does not perform " & action.ClassName & "s.")
+                    Log(MessageTypeEnum.Warning, stepNumber, "The stand-in scheduler does not perform " & action.ClassName & "s.")
                     Continue For
                 End If
                 Dim engine As Object = NewScriptEngine(scriptAction.Script, "", "", jobStep)
