@@ -128,7 +128,7 @@ Public Class ConsoleSharedObjectTests
     End Sub
 
     ' New Script Library takes the library template of the language picked, its module named after the
-    ' library; a shared script takes the script template of its language.
+    ' library; a shared script takes the script template of its language. (Saving compiles them: ScriptJobTests.)
     <Fact>
     Public Sub LibrariesAndScriptsStartFromTheTemplateOfTheirLanguage()
         Dim library As ScriptLibrary = Scheduler.CreateObject(ClassIDEnum.ScriptLibrary)
@@ -136,18 +136,16 @@ Public Class ConsoleSharedObjectTests
             dialog.Show()
             dialog.objectName.Text = "Tools"
             dialog.ScriptEditor1.Language = "VB.NET"
-            dialog.btnOK.PerformClick()
+            Assert.Contains("Public Module Tools", dialog.ScriptEditor1.ScriptBody)
         End Using
-        Assert.Contains("Public Module Tools", CType(Scheduler.GetObject(library.OID), ScriptLibrary).ScriptBody)
         Dim script As Script = Scheduler.CreateObject(ClassIDEnum.Script)
         script.Shared = True
         Using dialog As New dlgEditScript(connection.Context, script)
             dialog.Show()
             dialog.objectName.Text = "Cleanup"
             dialog.ScriptEditor1.Language = "C#"
-            dialog.btnOK.PerformClick()
+            Assert.Contains("public class UserScript : UserScriptBase", dialog.ScriptEditor1.ScriptBody)
         End Using
-        Assert.Contains("public class UserScript : UserScriptBase", CType(Scheduler.GetObject(script.OID), Script).ScriptBody)
     End Sub
 
     ' Notification Setup: Test sends a message through the primary server typed in (a loopback listener of
