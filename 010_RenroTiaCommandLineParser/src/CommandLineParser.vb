@@ -886,7 +886,7 @@ End Class
        ''' <para>-flag will force this Boolean to the true state.</para>
        ''' <para>Normally, the value of "flag" is specified in the specific field.</para>
        ''' </remarks>
-       Public Sub New(ByVal flag As String, Optional ByVal required As Boolean = False, Optional ByVal usageHelpString As String = "")
+       Public Sub New(ByVal flag As String, ByVal required As Boolean, Optional ByVal usageHelpString As String = "")
            ' This string names BooleanArgument for anything that reads ArgumentClass, but the
            ' override below builds BooleanArgument directly and never looks the name up. The
            ' value description is empty because a Boolean takes no value text.

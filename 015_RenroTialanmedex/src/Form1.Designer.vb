@@ -39,6 +39,7 @@ Partial Class Form1
     Friend WithEvents cmdRemoveLicense As System.Windows.Forms.MenuItem
     Friend WithEvents cmdTempLicense As System.Windows.Forms.MenuItem
     Friend WithEvents cmdImportLicense As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuEnterLicense As System.Windows.Forms.MenuItem
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
@@ -61,6 +62,7 @@ Partial Class Form1
         Me.cmdRemoveLicense = New System.Windows.Forms.MenuItem
         Me.cmdTempLicense = New System.Windows.Forms.MenuItem
         Me.cmdImportLicense = New System.Windows.Forms.MenuItem
+        Me.mnuEnterLicense = New System.Windows.Forms.MenuItem
         Me.MenuItem7 = New System.Windows.Forms.MenuItem
         Me.mnuLicenseManagement = New System.Windows.Forms.MenuItem
         Me.MenuItem4 = New System.Windows.Forms.MenuItem
@@ -147,7 +149,7 @@ Partial Class Form1
         'MenuItem2
         '
         Me.MenuItem2.Index = 1
-        Me.MenuItem2.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cmdActivationWizard, Me.cmdRemoveLicense, Me.cmdTempLicense, Me.cmdImportLicense, Me.MenuItem7, Me.mnuLicenseManagement, Me.MenuItem4, Me.mnuHostInfo})
+        Me.MenuItem2.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cmdActivationWizard, Me.cmdRemoveLicense, Me.cmdTempLicense, Me.cmdImportLicense, Me.mnuEnterLicense, Me.MenuItem7, Me.mnuLicenseManagement, Me.MenuItem4, Me.mnuHostInfo})
         Me.MenuItem2.Text = "&License"
         '
         'cmdActivationWizard
@@ -190,6 +192,11 @@ Partial Class Form1
         '
         Me.mnuHostInfo.Index = 7
         Me.mnuHostInfo.Text = "&Host Information..."
+        '
+        'mnuEnterLicense
+        '
+        Me.mnuEnterLicense.Index = 4
+        Me.mnuEnterLicense.Text = "&Enter License..."
         '
         'MenuItem5
         '

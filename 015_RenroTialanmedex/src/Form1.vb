@@ -98,6 +98,8 @@ Friend Class Form1
 
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
         ' Every close path, including File > Exit, ends the whole application, not just this form.
+        ' Exit closes this form again, so the handler goes first (Mono's Exit does not guard against it).
+        RemoveHandler MyBase.Closing, AddressOf Form1_Closing
         Application.Exit()
 
     End Sub
@@ -126,7 +128,7 @@ Friend Class Form1
 
     End Sub
 
-    Private Sub mnuEnterLicense_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuEnterLicense_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuEnterLicense.Click
         Dim dlgEnter As New frmPasteLicense
         Dim result As System.Windows.Forms.DialogResult
         result = dlgEnter.ShowDialog(Me)

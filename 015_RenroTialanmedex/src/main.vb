@@ -53,7 +53,7 @@ Module main
     Private Function ProcessCommands(ByVal args() As String) As Integer
         Dim returnCode As Integer
 
-        With New CommandLineParser(args)
+        With New CommandLineParser.CommandLineParser(args)
             .AllowUnflaggedArguments = True
             .IgnoreUnrecognizedOptions = True
             .CaseSensitiveFlags = False
@@ -172,7 +172,7 @@ Module main
         End Try
     End Sub
 
-    Private Function ImportFiles(ByVal files As StringCollection) As Boolean
+    Private Function ImportFiles(ByVal files As List(Of String)) As Boolean
         Dim filename As String
         Dim success As Boolean = True
 

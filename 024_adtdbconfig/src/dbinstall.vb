@@ -20,7 +20,7 @@ Public Class dbinstall
     Dim doInstall As Boolean = False
     Delegate Sub ShowStatusDelegate(ByVal txt As String)
     Dim DoShowStatus As ShowStatusDelegate
-    Dim allSucceeded As Boolean = False
+    Friend allSucceeded As Boolean = False
     ''' <summary>
     ''' Set only by the MSDE upgrade page. It switches both the summary and the processing path to
     ''' the MSDE upgrade.

@@ -42,10 +42,10 @@ Module main
       <CommandLineEnumArgument("ui", False, GetType(UserInterfaceTypeEnum), "n|None (results written to log file)|s|Simple|a|Simple; auto-close when finished|e|Simple; auto-close on success|w|Wizard", "Specifies the type of user interface that will be displayed.")> _
       Public UserInterfaceType As UserInterfaceTypeEnum = UserInterfaceTypeEnum.Wizard
 
-      <CommandLineBooleanArgument("debugcommandline")> _
+      <CommandLineBooleanArgument("debugcommandline", False)> _
       Public DebugCommandLine As Boolean = False
 
-      <CommandLineBooleanArgument("suppressexitcode")> _
+      <CommandLineBooleanArgument("suppressexitcode", False)> _
       Public SuppressExitCode As Boolean = False
 
       <CommandLineBooleanArgument("installexpress", False, "Install SQL Server Express if not already present")> _
@@ -123,7 +123,7 @@ Module main
       wiz = New dbinstall()
       wiz.ShowDialog()
 
-      If (converter.Success) Then
+      If (wiz.allSucceeded) Then
          Return 0
       Else
          Return 8
@@ -137,7 +137,7 @@ Module main
       ui = New SimpleUI(options)
       ui.RunConversion(converter)
 
-      If (converter.Success) Then
+      If (ui.Success) Then
          Return 0
       Else
          Return 8

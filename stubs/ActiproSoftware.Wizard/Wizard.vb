@@ -242,6 +242,18 @@ Public Class Wizard
         End If
     End Sub
 
+    ''' <summary>
+    ''' When first shown, the pages fill the page area again (a designer's Anchor undocks them) and the
+    ''' buttons follow the settings that the pages were given after they were added.
+    ''' </summary>
+    Protected Overrides Sub OnCreateControl()
+        MyBase.OnCreateControl()
+        For Each p As WizardPage In myPages
+            p.Dock = DockStyle.Fill
+        Next
+        If mySelected IsNot Nothing Then ApplyButtons(mySelected)
+    End Sub
+
     Friend Sub PageAdded(ByVal page As WizardPage)
         page.SetWizard(Me)
         page.Visible = False

@@ -8,7 +8,7 @@ Public Class CommandLineParserTests
 
     Public Class Options
         <CommandLineBooleanArgument("wait", False, "Wait for the job.")> Public wait As Boolean = False
-        <CommandLineBooleanArgument("debug")> Public debug As Boolean = False
+        <CommandLineBooleanArgument("debug", False)> Public debug As Boolean = False
         <CommandLineStringArgument("server", False, "serverName", "Server to use.")> Public server As String = "local"
         <CommandLineIntegerArgument("count", False, "number", "How many runs.")> Public count As Integer = 1
         <CommandLineEnumArgument("mode", False, GetType(ModeEnum), "f|Fast|s|Slow", "Run mode.")> Public mode As ModeEnum = ModeEnum.Fast

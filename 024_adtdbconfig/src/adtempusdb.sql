@@ -1,0 +1,3 @@
+-- Creates the adTempus database. adtdbconfig runs this against master and fills in the token.
+CREATE DATABASE [%adtdatabasename%]
+GO
