@@ -587,6 +587,14 @@ Public Class MainConsoleTree
     End Property
 
     ''' <summary>
+    ''' Mono shows a node's own context menu when the right button goes down, and the release then
+    ''' goes to the menu, not to the tree: the menu's node is taken on the press as well.
+    ''' </summary>
+    Private Sub MainConsoleTree_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+        If e.Button = MouseButtons.Right AndAlso TypeOf GetNodeAt(e.X, e.Y) Is ConsoleTreeNode Then _ContextMenuSource = DirectCast(GetNodeAt(e.X, e.Y), ConsoleTreeNode)
+    End Sub
+
+    ''' <summary>
     ''' The menu belongs to the node under the pointer, which need not be the selected node.
     ''' </summary>
     Private Sub MainConsoleTree_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp

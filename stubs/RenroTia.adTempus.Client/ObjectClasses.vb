@@ -1174,7 +1174,7 @@ Public Class FileCaptureSpec
 End Class
 
 Public Interface IScript
-    Inherits IADTObject
+    Inherits IADTIndependentObject
     Property Name As String
     Property References As String
     Property ScriptBody As String
