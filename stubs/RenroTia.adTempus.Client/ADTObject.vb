@@ -129,6 +129,17 @@ Public Class ADTObject
         Return If(m_Element.@Name, ClassName)
     End Function
 
+    ''' <summary>An enumeration value's name in words, without a je or jc prefix ("jcStartJob" gives "Start Job").</summary>
+    Friend Shared Function Words(value As [Enum]) As String
+        Return Text.RegularExpressions.Regex.Replace(value.ToString(), "^j[ec](?=[A-Z])|_|(?<=[a-z])(?=[A-Z])", " ").Trim()
+    End Function
+
+    ''' <summary>The description of the job with this OID, or the OID where this scheduler has no such job.</summary>
+    Friend Function JobDescription(oid As String) As String
+        Dim job As ADTObject = m_Scheduler.Load(oid)
+        Return If(job Is Nothing, oid, job.GetDescription())
+    End Function
+
     ''' <summary>An unsaved copy, with its dependent objects, under new OIDs.</summary>
     Public Function Duplicate() As IADTObject Implements IADTObject.Duplicate
         Dim copy As New XElement(m_Element)
@@ -237,7 +248,7 @@ Public Class ADTObject
     ''' <summary>Checks the object: one that others share (a job, a shared schedule...) and that has a name needs one,
     ''' its own among the objects of its class in the same group; a trigger's or a step's name may be left out.
     ''' Returns the gravest severity found.</summary>
-    Public Function Validate(errors As ADErrors) As ADErrorSeverity Implements IProvideValidation.Validate
+    Public Overridable Function Validate(errors As ADErrors) As ADErrorSeverity Implements IProvideValidation.Validate
         If Me.GetType().GetProperty("Name") Is Nothing OrElse Not IsShared Then Return ADErrorSeverity.adSeveritySuccess
         Dim name As String = If(m_Element.@Name, "")
         If name.Trim() = "" Then

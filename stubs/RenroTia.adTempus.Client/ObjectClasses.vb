@@ -852,6 +852,11 @@ Public Class JobCondition
             SetValue("TargetJobOID", value)
         End Set
     End Property
+
+    Public Overrides Function GetDescription() As String
+        Dim state As String() = {"is running", "is not running", "has succeeded", "has failed", "has completed"}
+        Return "Job " & JobDescription(TargetJobOID) & " " & state(ConditionType)
+    End Function
 End Class
 
 Public Interface IFileCondition
@@ -1043,6 +1048,10 @@ Public Class JobEventFilter
             SetValue("Event", value)
         End Set
     End Property
+
+    Public Overrides Function GetDescription() As String
+        Return Words([Event])
+    End Function
 End Class
 
 Public Interface IAction
@@ -1101,6 +1110,10 @@ Public Class JobControlAction
             SetValue("TargetStepOID", value)
         End Set
     End Property
+
+    Public Overrides Function GetDescription() As String
+        Return Words(ControlType) & If(TargetJobOID.Length = 0, "", " " & JobDescription(TargetJobOID))
+    End Function
 End Class
 
 Public Interface INotificationAction
@@ -1253,6 +1266,27 @@ Public Class Script
             Return [Shared]
         End Get
     End Property
+
+    ''' <summary>Checks the script as every object is checked, then compiles its code with its libraries.</summary>
+    Public Overrides Function Validate(errors As ADErrors) As ADErrorSeverity
+        Return ValidateCode(MyBase.Validate(errors), ScriptLanguage, Function(engine) engine.LoadFromScript(Me), True, errors)
+    End Function
+
+    ''' <summary>Compiles VB.NET or C# code through the script engine (loaded as a job's run loads it): each compiler
+    ''' message, with its line, is an error or a warning. Code in the Windows Script languages is not checked: their
+    ''' script control is not here.</summary>
+    Friend Shared Function ValidateCode(severity As ADErrorSeverity, language As String, load As Func(Of Object, Object),
+                                        checkForEntryPoint As Boolean, errors As ADErrors) As ADErrorSeverity
+        If language <> "VB.NET" AndAlso language <> "C#" Then Return severity
+        Dim engine As Object = JobRunner.CreateScriptEngine(language, Nothing)
+        load(engine)
+        For Each message As Global.RenroTia.adTempus.Shared.Message In CType(engine.Validate(checkForEntryPoint), Global.RenroTia.adTempus.Shared.MessageCollection)
+            Dim found As ADErrorSeverity = If(message.MessageType > Global.RenroTia.adTempus.Shared.MessageType.Warning, ADErrorSeverity.adSeverityError, ADErrorSeverity.adSeverityWarning)
+            errors.Add(found, message.Text)
+            severity = CType(Math.Max(severity, found), ADErrorSeverity)
+        Next
+        Return severity
+    End Function
 End Class
 
 Public Interface IScriptLibrary
@@ -1302,6 +1336,11 @@ Public Class ScriptLibrary
             SetValue("References", value)
         End Set
     End Property
+
+    ''' <summary>Checks the library as every object is checked, then compiles its code (it needs no UserScript).</summary>
+    Public Overrides Function Validate(errors As ADErrors) As ADErrorSeverity
+        Return Script.ValidateCode(MyBase.Validate(errors), ScriptLanguage, Function(engine) engine.LoadFromScriptLibrary(Me), False, errors)
+    End Function
 End Class
 
 Public Interface ICredentialProfile
@@ -1364,6 +1403,11 @@ Public Class CredentialProfile
     Public Sub SetPassword(password As String) Implements ICredentialProfile.SetPassword
         SetValue("Password", password)
     End Sub
+
+    ''' <summary>The password, which a task that runs under the profile hands on (a web request's, a database login's).</summary>
+    Public Function GetPassword() As String
+        Return GetValue("Password", "")
+    End Function
 End Class
 
 Public Interface INotificationRecipient
@@ -1941,4 +1985,23 @@ Public Class CapturedFile
             SetValue("FileSizeLow", value)
         End Set
     End Property
+
+    ''' <summary>What was captured: "Console" for a program step's output.</summary>
+    Public ReadOnly Property CaptureType As String
+        Get
+            Return GetValue("CaptureType", "")
+        End Get
+    End Property
+
+    ''' <summary>The step of the run that captured the file.</summary>
+    Public ReadOnly Property StepNumber As Integer
+        Get
+            Return GetValue("StepNumber", 0)
+        End Get
+    End Property
+
+    Public Sub WriteContentsToStream(s As IO.Stream)
+        Dim contents As Byte() = Convert.FromBase64String(GetValue("Contents", ""))
+        s.Write(contents, 0, contents.Length)
+    End Sub
 End Class
