@@ -8,7 +8,7 @@ Public Class JobInventoryReportParameters
     Public SelectedJobs As List(Of IJob)
 
     Private context As UIShared.ClientContext
-    Private WithEvents jobList As New JobTreeView
+    Private WithEvents jobList As New JobTreeView With {.CheckBoxes = True}
     Private WithEvents btnOK As New Button
     Private WithEvents btnCancel As New Button
     Private WithEvents btnHelp As New Button

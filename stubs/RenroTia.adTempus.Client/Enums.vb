@@ -311,10 +311,10 @@ Public Enum MessageTypeEnum
     ChildFailed = [Error]
     msgError = [Error]
     adtError = [Error]
-    Failure = 16
-    ErrorSystem = Failure
-    msgFatal = Failure
-    adtFatal = Failure
+    Failure = [Error]
+    ErrorSystem = 16
+    msgFatal = ErrorSystem
+    adtFatal = ErrorSystem
 End Enum
 
 ''' <summary>How grave an ADError is.</summary>
