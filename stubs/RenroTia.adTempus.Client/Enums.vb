@@ -307,6 +307,7 @@ Public Enum MessageTypeEnum
     adtWarning = Warning
     [Error] = 8
     Error_Level = [Error]
+    ServerError = [Error]
     Fault = [Error]
     ChildFailed = [Error]
     msgError = [Error]
@@ -421,14 +422,15 @@ Public Enum FileConditionTypeEnum
     FileNotExists = 1
 End Enum
 
+''' <summary>What a schedule trigger does on a holiday; its values start at 1, as the trigger dialog maps them.</summary>
 Public Enum HolidayTreatmentEnum
-    eNoExecution = 0
-    eRunOnNearestBusinessDay = 1
-    eRunOnPreviousBusinessDay = 2
-    eRunOnNextBusinessDay = 3
-    eRunOnNearestNonHolidayDate = 4
-    eRunOnPreviousNonHolidayDate = 5
-    eRunOnNextNonHolidayDate = 6
+    eNoExecution = 1
+    eRunOnNearestBusinessDay = 2
+    eRunOnPreviousBusinessDay = 3
+    eRunOnNextBusinessDay = 4
+    eRunOnNearestNonHolidayDate = 5
+    eRunOnPreviousNonHolidayDate = 6
+    eRunOnNextNonHolidayDate = 7
 End Enum
 
 Public Enum JobConditionInstanceEnum
@@ -616,11 +618,20 @@ Public Enum JobEventEnum
     [Error] = 36
     Running = 37
     Ready = 38
+    SchedulePeriod_End = 39
     Unscheduled = 40
     Ended = 41
     Release = 42
+    BeginScan = 43
+    AbortJob = 44
+    EndScan = 45
+    BeginCheck = 46
+    BeginMirror = 47
     BeginUpdate = 48
+    BeginCapture = 49
     Success = 50
+    DriveCountMatch = 51
+    FinalStatus = 52
     jeStarted = JobStarted
     jeJobSucceeded = JobSucceeded
     jeJobFailed = JobFailed
