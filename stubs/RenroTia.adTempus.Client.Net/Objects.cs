@@ -237,7 +237,7 @@ namespace RenroTia.adTempus.Client
                     case O.MessageTypeEnum.Information: return MessageType.Information;
                     case O.MessageTypeEnum.Warning: return MessageType.Warning;
                     case O.MessageTypeEnum.Error: return MessageType.Error;
-                    case O.MessageTypeEnum.Failure: return MessageType.Critical;
+                    case O.MessageTypeEnum.ErrorSystem: return MessageType.Critical;
                     default: return MessageType.Debug;
                 }
             }
