@@ -587,11 +587,11 @@ Public Class MainConsoleTree
     End Property
 
     ''' <summary>
-    ''' Mono's tree shows the node's own menu before MouseUp is raised, so the node under the pointer is
-    ''' taken as the menu's source when the button goes down.
+    ''' Mono shows a node's ContextMenu on WM_CONTEXTMENU, before MouseUp has named the node; MouseUp shows it.
     ''' </summary>
-    Private Sub MainConsoleTree_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
-        If e.Button = MouseButtons.Right AndAlso TypeOf GetNodeAt(e.X, e.Y) Is ConsoleTreeNode Then _ContextMenuSource = DirectCast(GetNodeAt(e.X, e.Y), ConsoleTreeNode)
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        If m.Msg = &H7B Then Return
+        MyBase.WndProc(m)
     End Sub
 
     ''' <summary>

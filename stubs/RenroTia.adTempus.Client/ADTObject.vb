@@ -36,6 +36,8 @@ End Class
 ''' <summary>An object that has security settings: every scheduler object here.</summary>
 Public Interface IADTSecuredObject
     Inherits IADTObject
+    Function GetPermissions() As List(Of ADTACE)
+    Sub SetPermissions(entries As IEnumerable(Of ADTACE))
 End Interface
 
 ''' <summary>An object that the store keeps as a record of its own (job, group, queue...).</summary>
@@ -108,8 +110,34 @@ Public Class ADTObject
         Return True
     End Function
 
+    ''' <summary>The accounts that the object's security settings name, with the rights granted and denied them,
+    ''' as its record keeps them; saved with the object. Sign-in is a plain stand-in, so CanPerform does not
+    ''' consult them.</summary>
+    Public Function GetPermissions() As List(Of ADTACE) Implements IADTSecuredObject.GetPermissions
+        Return m_Element.Elements("Permissions").Elements("Ace").Select(Function(ace) New ADTACE With {
+            .Entity = New SecEntity(ace.@Name, ace.@Domain), .GrantMask = CInt(ace.@Grant), .DenyMask = CInt(ace.@Deny)}).ToList()
+    End Function
+
+    Public Sub SetPermissions(entries As IEnumerable(Of ADTACE)) Implements IADTSecuredObject.SetPermissions
+        m_Element.Element("Permissions")?.Remove()
+        m_Element.Add(New XElement("Permissions", entries.Select(Function(ace) New XElement("Ace", New XAttribute("Name", ace.Entity.Name),
+            New XAttribute("Domain", ace.Entity.Domain), New XAttribute("Grant", ace.GrantMask), New XAttribute("Deny", ace.DenyMask)))))
+        MarkDirty()
+    End Sub
+
     Public Overridable Function GetDescription() As String Implements IADTObject.GetDescription
         Return If(m_Element.@Name, ClassName)
+    End Function
+
+    ''' <summary>An enumeration value's name in words, without a je or jc prefix ("jcStartJob" gives "Start Job").</summary>
+    Friend Shared Function Words(value As [Enum]) As String
+        Return Text.RegularExpressions.Regex.Replace(value.ToString(), "^j[ec](?=[A-Z])|_|(?<=[a-z])(?=[A-Z])", " ").Trim()
+    End Function
+
+    ''' <summary>The description of the job with this OID, or the OID where this scheduler has no such job.</summary>
+    Friend Function JobDescription(oid As String) As String
+        Dim job As ADTObject = m_Scheduler.Load(oid)
+        Return If(job Is Nothing, oid, job.GetDescription())
     End Function
 
     ''' <summary>An unsaved copy, with its dependent objects, under new OIDs.</summary>
@@ -220,10 +248,10 @@ Public Class ADTObject
         End Get
     End Property
 
-    ''' <summary>Checks the object: one that others name (see IsShared) and that has a name needs one, and an
-    ''' independent object's name is its own among the objects of its class in the same group. Returns the gravest
-    ''' severity found.</summary>
-    Public Function Validate(errors As ADErrors) As ADErrorSeverity Implements IProvideValidation.Validate
+    ''' <summary>Checks the object: one that others share (a job, a shared schedule...) and that has a name needs one,
+    ''' its own among the objects of its class in the same group; a trigger's or a step's name may be left out.
+    ''' Returns the gravest severity found.</summary>
+    Public Overridable Function Validate(errors As ADErrors) As ADErrorSeverity Implements IProvideValidation.Validate
         If Me.GetType().GetProperty("Name") Is Nothing OrElse Not IsShared Then Return ADErrorSeverity.adSeveritySuccess
         Dim name As String = If(m_Element.@Name, "")
         If name.Trim() = "" Then

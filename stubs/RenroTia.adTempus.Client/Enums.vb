@@ -307,23 +307,24 @@ Public Enum MessageTypeEnum
     adtWarning = Warning
     [Error] = 8
     Error_Level = [Error]
+    ServerError = [Error]
     Fault = [Error]
     ChildFailed = [Error]
     msgError = [Error]
     adtError = [Error]
-    Failure = 16
-    ErrorSystem = Failure
-    msgFatal = Failure
-    adtFatal = Failure
+    Failure = [Error]
+    ErrorSystem = 16
+    msgFatal = ErrorSystem
+    adtFatal = ErrorSystem
 End Enum
 
 ''' <summary>How grave an ADError is.</summary>
 Public Enum ADErrorSeverity
     adSeveritySuccess = 0
     msgSuccess = adSeveritySuccess
+    ADERROR_MESSAGE = adSeveritySuccess
     adSeverityInformation = 1
     ADERROR_INFORMATION = adSeverityInformation
-    ADERROR_MESSAGE = adSeverityInformation
     Info = adSeverityInformation
     Informational = adSeverityInformation
     msgInfo = adSeverityInformation
@@ -421,6 +422,7 @@ Public Enum FileConditionTypeEnum
     FileNotExists = 1
 End Enum
 
+''' <summary>What a schedule trigger does on a holiday; its values start at 1, as the trigger dialog maps them.</summary>
 Public Enum HolidayTreatmentEnum
     eNoExecution = 1
     eRunOnNearestBusinessDay = 2
@@ -616,11 +618,20 @@ Public Enum JobEventEnum
     [Error] = 36
     Running = 37
     Ready = 38
+    SchedulePeriod_End = 39
     Unscheduled = 40
     Ended = 41
     Release = 42
+    BeginScan = 43
+    AbortJob = 44
+    EndScan = 45
+    BeginCheck = 46
+    BeginMirror = 47
     BeginUpdate = 48
+    BeginCapture = 49
     Success = 50
+    DriveCountMatch = 51
+    FinalStatus = 52
     jeStarted = JobStarted
     jeJobSucceeded = JobSucceeded
     jeJobFailed = JobFailed

@@ -328,13 +328,13 @@ Public Class ConsoleJobTests
 
         Dim server As ServerNode = Nothing
         Dim node As Func(Of TreeNode, String, TreeNode) = Function(parent, text) parent.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = text)
-        ' The user right-clicks the node (with another one selected) and picks the menu item.
+        ' The user right-clicks the node (with another one selected), which the tree's MouseUp names as the menu's
+        ' source, and picks the menu item.
         Dim use As Func(Of TreeNode, MenuItem, Boolean) =
             Function(target, item)
                 Dim tree As TreeView = ADTConsole.TheConsole.consoleTree
                 tree.SelectedNode = node(server, "Queues")
-                GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tree,
-                    {New MouseEventArgs(MouseButtons.Right, 1, target.Bounds.X + 2, target.Bounds.Y + 2, 0)})
+                GetType(MainConsoleTree).GetField("_ContextMenuSource", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(tree, target)
                 tree.BeginInvoke(New Action(AddressOf item.PerformClick))
                 Return True
             End Function
