@@ -70,9 +70,10 @@ Public Class SimpleUI
       ShowDialog()
    End Sub
 
-   Private Sub SimpleUI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+   Private Sub SimpleUI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
       If (Converter IsNot Nothing) Then
-         ' Started in Load, so the form exists before the thread's first Invoke.
+         ' Started once the form is shown, so it exists before the thread's first Invoke, and a run that
+         ' ends at once closes a dialog that is already open (under Mono, closing it while it opens fails).
          importThread = New Thread(AddressOf ImportThreadProc)
          importThread.Start()
       End If

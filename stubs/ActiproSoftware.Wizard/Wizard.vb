@@ -243,15 +243,14 @@ Public Class Wizard
     End Sub
 
     ''' <summary>
-    ''' When first shown, the pages fill the page area again (a designer's Anchor undocks them) and the
-    ''' buttons follow the settings that the pages were given after they were added.
+    ''' When first shown, the page shown since it was added fills the wizard again and the buttons follow
+    ''' the settings that the designer gave the pages after adding them.
     ''' </summary>
     Protected Overrides Sub OnCreateControl()
         MyBase.OnCreateControl()
-        For Each p As WizardPage In myPages
-            p.Dock = DockStyle.Fill
-        Next
-        If mySelected IsNot Nothing Then ApplyButtons(mySelected)
+        If mySelected Is Nothing Then Return
+        mySelected.Dock = DockStyle.Fill
+        ApplyButtons(mySelected)
     End Sub
 
     Friend Sub PageAdded(ByVal page As WizardPage)
@@ -286,6 +285,8 @@ Public Class Wizard
         Dim old As WizardPage = mySelected
         mySelected = page
         If page IsNot Nothing Then
+            ' The designer sets a page's Anchor and Size after adding it, which undoes the fill.
+            page.Dock = DockStyle.Fill
             page.Visible = True
             ApplyButtons(page)
         End If

@@ -307,6 +307,7 @@ Public Enum MessageTypeEnum
     adtWarning = Warning
     [Error] = 8
     Error_Level = [Error]
+    ServerError = [Error]
     Fault = [Error]
     ChildFailed = [Error]
     msgError = [Error]
@@ -321,9 +322,9 @@ End Enum
 Public Enum ADErrorSeverity
     adSeveritySuccess = 0
     msgSuccess = adSeveritySuccess
+    ADERROR_MESSAGE = adSeveritySuccess
     adSeverityInformation = 1
     ADERROR_INFORMATION = adSeverityInformation
-    ADERROR_MESSAGE = adSeverityInformation
     Info = adSeverityInformation
     Informational = adSeverityInformation
     msgInfo = adSeverityInformation
@@ -616,11 +617,20 @@ Public Enum JobEventEnum
     [Error] = 36
     Running = 37
     Ready = 38
+    SchedulePeriod_End = 39
     Unscheduled = 40
     Ended = 41
     Release = 42
+    BeginScan = 43
+    AbortJob = 44
+    EndScan = 45
+    BeginCheck = 46
+    BeginMirror = 47
     BeginUpdate = 48
+    BeginCapture = 49
     Success = 50
+    DriveCountMatch = 51
+    FinalStatus = 52
     jeStarted = JobStarted
     jeJobSucceeded = JobSucceeded
     jeJobFailed = JobFailed

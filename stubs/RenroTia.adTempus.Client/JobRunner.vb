@@ -1,11 +1,14 @@
 ' Stand-in for the scheduler service's engine: it runs a job instance. There is no service, so the instance
 ' runs in the process that called ExecuteJob, on a foreground thread: that process lives on until the run
-' has ended (adtexec without /wait returns only then). The run writes its state into the instance's record
-' in the shared store, where every program sees it, and adds log events there. A program-execution step
-' starts its program with the job's variables (and ADJobInstance, the instance's OID) in its environment;
-' another kind of step ends failed, with a log event that says so. Terminate, from any program, marks the
+' has ended (adtexec without /wait returns only then). The run writes its state, and each step's, into the
+' instance's record in the shared store, where every program sees it, and adds log events there. A program-execution
+' step starts its program with the job's variables (and ADJobInstance, the instance's OID) in its environment; a
+' custom task step runs through its add-in (JobRunner.Addins.vb); another kind of step ends failed, with a log
+' event that says so. A step whose window mode is Capture Console (5) has its program's output kept as a
+' captured file of the instance. Terminate, from any program, marks the
 ' record; the run then ends the step's program and the instance.
 Imports System.Diagnostics
+Imports System.Text
 Imports System.Threading
 
 Friend NotInheritable Class JobRunner
@@ -16,6 +19,8 @@ Friend NotInheritable Class JobRunner
     Private ReadOnly instanceOID As String = ClassTable.NewOID(GetType(ExecutionHistoryItem))
     Private instanceID As Integer
     Private executionFailed As Boolean
+    ' The record of the step being run, inside the instance's.
+    Private stepOID As String
 
     Private Sub New(scheduler As Scheduler, job As Job)
         Me.scheduler = scheduler
@@ -59,6 +64,7 @@ Friend NotInheritable Class JobRunner
     Private Sub AddVariables(list As ADTObjects)
         For Each variable As JobVariable In list
             If variable.AddToEnvironment Then variables(variable.Name) = variable.Value
+            jobVariables.Add(variable.Name, variable.Value, variable.AddToEnvironment)
         Next
     End Sub
 
@@ -81,7 +87,10 @@ Friend NotInheritable Class JobRunner
             For Each jobStep As JobStep In steps
                 If TerminateRequested() Then Exit For
                 Update("LastStepNumber", jobStep.StepNumber)
+                BeginStep(jobStep)
                 Dim succeeded As Boolean = RunStep(jobStep)
+                UpdateStep("Status", If(succeeded, JobStatusEnum.ADT_STATUS_SUCCESS, If(TerminateRequested(), JobStatusEnum.ADT_STATUS_ABORTED_BY_USER, JobStatusEnum.ADT_STATUS_ERROR)),
+                    "ExecutionFinish", Date.Now, "Checkpoint", scheduler.Store.Find(instanceOID).@LastCheckpoint)
                 Log(If(succeeded, MessageTypeEnum.Information, MessageTypeEnum.Error), jobStep.StepNumber,
                     "Step " & jobStep.StepNumber & If(succeeded, " succeeded.", " failed."))
                 If Not succeeded Then
@@ -100,14 +109,16 @@ Friend NotInheritable Class JobRunner
     End Sub
 
     Private Function RunStep(jobStep As JobStep) As Boolean
+        If TypeOf jobStep.Task Is CustomTask Then Return RunCustomTask(jobStep, CType(jobStep.Task, CustomTask))
         Dim task As ProgramExecutionTask = TryCast(jobStep.Task, ProgramExecutionTask)
         If task Is Nothing Then
             Log(MessageTypeEnum.Error, jobStep.StepNumber, "Step " & jobStep.StepNumber & ": the stand-in scheduler does not perform " &
                 If(jobStep.Task Is Nothing, "steps without a task", jobStep.Task.ClassName & " steps") & ".")
             Return False
         End If
+        Dim capture As Boolean = task.WindowMode = 5
         Dim info As New ProcessStartInfo(task.ExecutionTarget, task.CommandLineParameters) With {
-            .UseShellExecute = False, .WorkingDirectory = task.StartupDirectory}
+            .UseShellExecute = False, .WorkingDirectory = task.StartupDirectory, .RedirectStandardOutput = capture, .RedirectStandardError = capture}
         For Each variable As KeyValuePair(Of String, String) In variables
             info.EnvironmentVariables(variable.Key) = variable.Value
         Next
@@ -121,14 +132,57 @@ Friend NotInheritable Class JobRunner
             Return False
         End Try
         Using program
+            Dim output As Tasks.Task(Of String) = If(capture, program.StandardOutput.ReadToEndAsync(), Nothing)
+            Dim errors As Tasks.Task(Of String) = If(capture, program.StandardError.ReadToEndAsync(), Nothing)
             Do Until program.WaitForExit(250)
                 If TerminateRequested() Then program.Kill()
             Loop
             program.WaitForExit()
+            ' The program's children may outlive it, holding its output open: a terminated step's output is not waited for.
+            If capture AndAlso Not TerminateRequested() Then KeepCapturedOutput(jobStep, task, output.Result & errors.Result)
+            UpdateStep("Result", program.ExitCode)
             Log(MessageTypeEnum.Information, jobStep.StepNumber, "Step " & jobStep.StepNumber & ": """ & task.ExecutionTarget & """ exited with code " & program.ExitCode & ".")
             Return Not TerminateRequested() AndAlso Judge(task, program.ExitCode, jobStep.StepNumber)
         End Using
     End Function
+
+    ''' <summary>Adds the step's record to the instance's: its history (status, times, result) in this run.</summary>
+    Private Sub BeginStep(jobStep As JobStep)
+        stepOID = ClassTable.NewOID(GetType(ExecutionHistoryStep))
+        scheduler.Store.Update(
+            Sub(root)
+                Dim instance As XElement = scheduler.Store.Find(instanceOID)
+                If instance.Element("Steps") Is Nothing Then instance.Add(New XElement("Steps"))
+                Dim record As New XElement("Object", New XAttribute("Class", "ExecutionHistoryStep"), New XAttribute("OID", stepOID))
+                instance.Element("Steps").Add(record)
+                SetFields(record, "StepNumber", jobStep.StepNumber, "StepDescription", jobStep.Description,
+                    "Status", JobStatusEnum.ADT_STATUS_RUNNING, "ExecutionStart", Date.Now)
+            End Sub)
+    End Sub
+
+    ''' <summary>Sets fields (name, value, name, value...) of the record of the step being run.</summary>
+    Private Sub UpdateStep(ParamArray fields As Object())
+        scheduler.Store.Update(Sub(root) SetFields(scheduler.Store.Find(instanceOID).Element("Steps").Elements("Object").First(Function(r) r.@OID = stepOID), fields))
+    End Sub
+
+    ''' <summary>Adds the step's console output to the instance as a captured file.</summary>
+    Private Sub KeepCapturedOutput(jobStep As JobStep, task As ProgramExecutionTask, text As String)
+        KeepCapturedFile(jobStep.StepNumber, Encoding.UTF8.GetBytes(text), "Step " & jobStep.StepNumber & " console output.txt", task.ExecutionTarget, Date.UtcNow, "Console")
+    End Sub
+
+    ''' <summary>Adds a file that a step captured, with its content, to the instance.</summary>
+    Private Sub KeepCapturedFile(stepNumber As Integer, contents As Byte(), fileName As String, originalPath As String, fileDate As Date, captureType As String)
+        scheduler.Store.Update(
+            Sub(root)
+                Dim instance As XElement = scheduler.Store.Find(instanceOID)
+                If instance.Element("CapturedFiles") Is Nothing Then instance.Add(New XElement("CapturedFiles"))
+                Dim record As New XElement("Object", New XAttribute("Class", "CapturedFile"), New XAttribute("OID", ClassTable.NewOID(GetType(CapturedFile))))
+                instance.Element("CapturedFiles").Add(record)
+                SetFields(record, "OriginalFileName", fileName, "OriginalPath", originalPath,
+                    "FileDate", fileDate, "FileSizeLow", contents.Length, "CaptureType", captureType, "StepNumber", stepNumber,
+                    "Contents", Convert.ToBase64String(contents))
+            End Sub)
+    End Sub
 
     ''' <summary>Whether the task's success criterion passes the exit code.</summary>
     Private Function Judge(task As ProgramExecutionTask, code As Integer, stepNumber As Integer) As Boolean
@@ -172,14 +226,14 @@ Friend NotInheritable Class JobRunner
         Next
     End Sub
 
-    Private Sub Log(type As MessageTypeEnum, stepNumber As Integer, message As String)
+    Private Sub Log(type As MessageTypeEnum, stepNumber As Integer, message As String, Optional messageID As Integer = 0)
         scheduler.Store.Update(
             Sub(root)
                 Dim record As New XElement("Object", New XAttribute("Class", "LogEvent"), New XAttribute("OID", ClassTable.NewOID(GetType(LogEvent))))
                 root.Add(record)
                 SetFields(record, "RecordID", SchedulerStore.TakeNumber(root, "NextRecordID"), "MessageType", type,
                     "MessageTimestamp", Date.Now, "JobOID", job.OID, "ExecutionHistoryOID", instanceOID, "instanceID", instanceID,
-                    "StepNumber", stepNumber, "IsAlert", type = MessageTypeEnum.Error, "Message", message)
+                    "StepNumber", stepNumber, "IsAlert", type = MessageTypeEnum.Error, "Message", message, "MessageID", messageID)
             End Sub)
     End Sub
 End Class

@@ -844,6 +844,11 @@ Public Class JobCondition
             SetValue("TargetJobOID", value)
         End Set
     End Property
+
+    Public Overrides Function GetDescription() As String
+        Dim state As String() = {"is running", "is not running", "has succeeded", "has failed", "has completed"}
+        Return "Job " & JobDescription(TargetJobOID) & " " & state(ConditionType)
+    End Function
 End Class
 
 Public Interface IFileCondition
@@ -1035,6 +1040,10 @@ Public Class JobEventFilter
             SetValue("Event", value)
         End Set
     End Property
+
+    Public Overrides Function GetDescription() As String
+        Return Words([Event])
+    End Function
 End Class
 
 Public Interface IAction
@@ -1093,6 +1102,10 @@ Public Class JobControlAction
             SetValue("TargetStepOID", value)
         End Set
     End Property
+
+    Public Overrides Function GetDescription() As String
+        Return Words(ControlType) & If(TargetJobOID.Length = 0, "", " " & JobDescription(TargetJobOID))
+    End Function
 End Class
 
 Public Interface INotificationAction
@@ -1356,6 +1369,11 @@ Public Class CredentialProfile
     Public Sub SetPassword(password As String) Implements ICredentialProfile.SetPassword
         SetValue("Password", password)
     End Sub
+
+    ''' <summary>The password, which a task that runs under the profile hands on (a web request's, a database login's).</summary>
+    Public Function GetPassword() As String
+        Return GetValue("Password", "")
+    End Function
 End Class
 
 Public Interface INotificationRecipient
@@ -1919,4 +1937,23 @@ Public Class CapturedFile
             SetValue("FileSizeLow", value)
         End Set
     End Property
+
+    ''' <summary>What was captured: "Console" for a program step's output.</summary>
+    Public ReadOnly Property CaptureType As String
+        Get
+            Return GetValue("CaptureType", "")
+        End Get
+    End Property
+
+    ''' <summary>The step of the run that captured the file.</summary>
+    Public ReadOnly Property StepNumber As Integer
+        Get
+            Return GetValue("StepNumber", 0)
+        End Get
+    End Property
+
+    Public Sub WriteContentsToStream(s As IO.Stream)
+        Dim contents As Byte() = Convert.FromBase64String(GetValue("Contents", ""))
+        s.Write(contents, 0, contents.Length)
+    End Sub
 End Class
