@@ -43,13 +43,17 @@ Public Class DbConfigTests
         Assert.Equal("Command-line parameters:" & Environment.NewLine & "/debugcommandline" & Environment.NewLine & "/ui:n" & Environment.NewLine, texts(2))
     End Sub
 
-    ' /ui:s with /installexpress: the setup program is not here, so the window says so and waits to be closed.
+    ' The simple window: s waits to be closed, showing the steps (the setup program is not here); a closes by
+    ' itself, e when the steps succeed, and a restart alone reports its own outcome.
     <Fact>
-    Public Sub TheSimpleUIShowsTheStepsItRan()
+    Public Sub TheSimpleUIRunsTheChosenSteps()
         Dim texts As New List(Of String)
         Assert.Equal(8, RunMain(texts, Nothing, "/ui:s", "/installexpress"))
         Assert.Contains("The SQL Server setup program could not be started", texts(0))
         Assert.Contains("Setup Failed", texts(0))
+        Assert.Equal(8, RunMain(texts, Nothing, "/ui:a", "/installexpress"))
+        Assert.Equal(0, RunMain(texts, Nothing, "/ui:e", "/restartservice"))
+        Assert.Single(texts)
     End Sub
 
     ' The wizard (/ui:w, the default) walked to its last page with only "Configure adTempus to use the database":
@@ -83,17 +87,16 @@ Public Class DbConfigTests
                      Registry.LocalMachine.OpenSubKey(DatabaseKey).GetValue("connectionString"))
     End Sub
 
-    ' The steps without a window (n) or closing by themselves (a, e): the database step fails at its connection
-    ' (OleDb), the installer is missing, and a restart alone reports its own outcome.
+    ' Without a window, the database step fails at its connection: OleDb is not in Mono (run as adtdbconfig.exe,
+    ' whose config outlives the connection's finalizer).
     <Theory>
     <InlineData(8, "/ui:n /configuredb")>
     <InlineData(0, "/ui:n /configuredb /suppressexitcode")>
-    <InlineData(8, "/ui:a /installexpress")>
-    <InlineData(0, "/ui:e /restartservice")>
-    Public Sub TheStepsExitWithTheirOutcome(expected As Integer, args As String)
+    Public Sub TheDatabaseStepFailsAtItsConnection(expected As Integer, args As String)
         Using p As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "adtdbconfig.exe") & """ " & args) With {.UseShellExecute = False})
             Assert.True(p.WaitForExit(60000))
             Assert.Equal(expected, p.ExitCode)
         End Using
+        Assert.Null(Registry.LocalMachine.OpenSubKey(DatabaseKey))
     End Sub
 End Class

@@ -9,6 +9,10 @@ Imports System.Windows.Forms
 Friend NotInheritable Class Dialogs
 
     Public Shared Sub Run(ByVal act As Action, ByVal answer As Action(Of Form))
+        ' Mono's WinForms posts asynchronous completions to a control that the first thread to make a control
+        ' makes: let that be the test runner's thread, not the short-lived one below.
+        Using New Control()
+        End Using
         Dim failure As Exception = Nothing
         Dim thread As New Thread(
             Sub()
