@@ -212,11 +212,11 @@ Public Class dlgEditJob
             If jobQueue.SelectedItem IsNot Nothing Then job.JobQueue = CType(CType(jobQueue.SelectedItem, ADTObjectHolder).pObj, JobQueue)
             job.Credentials = jobCredentials.SelectedItem
             SaveVariables(variableGrid, job.JobVariables, Connection)
+            jobSecurity.Save()
 
             If Validation.ValidateObject(job) <> DialogResult.OK Then Exit Sub
             UI_Utilities.ShowHourglass(Me, True)
             job.Save()
-            jobSecurity.Save()
             DialogResult = System.Windows.Forms.DialogResult.OK
             Close()
         Catch ex As Exception

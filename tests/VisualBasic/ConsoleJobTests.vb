@@ -32,7 +32,7 @@ Public Class ConsoleJobTests
         Return parent.Controls.OfType(Of T)().Concat(parent.Controls.Cast(Of Control)().SelectMany(Function(c) Find(Of T)(c)))
     End Function
 
-    Private Shared Sub Press(form As Form, text As String)
+    Private Shared Sub Press(form As Control, text As String)
         Find(Of Button)(form).First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
     End Sub
 
@@ -72,7 +72,7 @@ Public Class ConsoleJobTests
     End Sub
 
     ' New Job: the empty name is refused; then a step, a trigger, a condition and a response, each from its menu
-    ' through its own editor, a variable and the account; OK saves them all, and they come back on reopening, where
+    ' through its own editor, a variable, the account and a permission removed; OK saves them all, and they come back on reopening, where
     ' Cancel drops an edit.
     <Fact>
     Public Sub TheJobEditorSavesEveryPageAndCancelDropsAnEdit()
@@ -80,6 +80,7 @@ Public Class ConsoleJobTests
         account.UserID = Environment.UserName
         account.Save()
         Dim job As Job = CType(Scheduler.CreateObject(ClassIDEnum.Job), Job)
+        job.SetPermissions({New ADTACE With {.Entity = CType(Scheduler.LookupAccount("", Environment.UserName), SecEntity)}})
         Using dialog As New dlgEditJob(connection.Context, job)
             Answering(
                 Sub()
@@ -87,6 +88,9 @@ Public Class ConsoleJobTests
                     dialog.btnOK.PerformClick()
                     dialog.jobName.Text = "Backup"
                     dialog.variableGrid.Rows.Add("TARGET", "/srv", True)
+                    dialog.tabs.SelectedIndex = 6
+                    dialog.jobSecurity.entries.Items(0).Selected = True
+                    Press(dialog.jobSecurity, "Remove")
                     CType(Find(Of ComboBox)(dialog.jobCredentials).Single(), ComboBox).SelectedIndex = 0
                     Choose(dialog.mnuNewStep, 4)
                     Choose(dialog.mnuNewTrigger, 6)
@@ -106,6 +110,7 @@ Public Class ConsoleJobTests
         Assert.Equal("stale", CType(saved.Steps(0).Task, TerminateProcessTask).ProcessName)
         Assert.Equal({"StartupTrigger", "FileCondition", "Response"}, {saved.Triggers(0).ClassName, saved.Conditions(0).ClassName, saved.Responses(0).ClassName})
         Assert.Equal(account.OID, saved.Credentials.OID)
+        Assert.Empty(saved.GetPermissions())
         Using dialog As New dlgEditJob(connection.Context, saved)
             Answering(
                 Sub()
