@@ -125,9 +125,16 @@ Public Class ADTObject
         MarkDirty()
     End Sub
 
+    ''' <summary>The object's name; without one, its kind in words ("Program Execution Task").</summary>
     Public Overridable Function GetDescription() As String Implements IADTObject.GetDescription
-        Return If(m_Element.@Name, ClassName)
+        Return If(m_Element.@Name, KindInWords)
     End Function
+
+    Friend ReadOnly Property KindInWords As String
+        Get
+            Return Text.RegularExpressions.Regex.Replace(ClassName, "(?<=[a-z])(?=[A-Z])|(?<=[A-Z])(?=[A-Z][a-z])", " ")
+        End Get
+    End Property
 
     ''' <summary>An enumeration value's name in words, without a je or jc prefix ("jcStartJob" gives "Start Job").</summary>
     Friend Shared Function Words(value As [Enum]) As String

@@ -39,6 +39,11 @@ Public Class Trigger
             SetValue("Enabled", value)
         End Set
     End Property
+
+    ''' <summary>The trigger's name, or else its kind in words ("Event Log Monitor").</summary>
+    Public Overrides Function GetDescription() As String
+        Return If(Name <> "", Name, KindInWords)
+    End Function
 End Class
 
 Public Interface IScheduleTrigger
@@ -127,6 +132,10 @@ Public Class ScheduleTrigger
             End If
         Next
         Return False
+    End Function
+
+    Public Overrides Function GetDescription() As String
+        Return If(Name <> "", Name, "Schedule " & String.Join("; ", Schedules.Cast(Of Schedule)().Select(Function(item) item.GetDescription())))
     End Function
 
     ''' <summary>Whether one of the schedules names the time of day, on a date its date schedule selects and
@@ -560,6 +569,12 @@ Public Class Schedule
             SetLinked("TimeCriterion", value)
         End Set
     End Property
+
+    ''' <summary>Its times of day and the shared schedule of its days, if it has one ("at 06:30 on Weekdays").</summary>
+    Public Overrides Function GetDescription() As String
+        Dim times As String = If(TimeCriterion Is Nothing, "", String.Join(", ", TimeCriterion.Times.Select(Function(t) t.Substring(0, 5))))
+        Return "at " & times & If(DateSchedule IsNot Nothing AndAlso DateSchedule.Shared, " on " & DateSchedule.Name, "")
+    End Function
 End Class
 
 Public Interface IDateSchedule

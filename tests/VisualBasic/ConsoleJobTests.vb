@@ -158,6 +158,7 @@ Public Class ConsoleJobTests
 
         Dim saved As ScheduleTrigger = CType(CType(New RenroTia.adTempus.Client.Application().Connect("", "").GetObject(job.OID), Job).Triggers(0), ScheduleTrigger)
         Assert.Equal("Weekends", saved.Holidays.Name)
+        Assert.Equal("Schedule at 06:30", saved.GetDescription())
         Assert.Equal(HolidayTreatmentEnum.eRunOnNextBusinessDay, saved.HolidayTreatment)
         Using dialog As New dlgEditSchedule(connection.Context, CType(saved.Schedules(0), Schedule))
             dialog.Show()
