@@ -27,7 +27,7 @@ Public Class dlgExecutionOptions
             If job IsNot Nothing Then
                 Text = "Run Job - " & job.Name
                 For Each st As IJobStep In job.Steps
-                    stepList.Items.Add(New ListData(st, st.StepNumber & ". " & st.Name), st.Enabled)
+                    stepList.Items.Add(New ListData(st, st.StepNumber & ". " & If(st.Name <> "" OrElse st.Task Is Nothing, st.Name, st.Task.GetDescription)), st.Enabled)
                 Next
             End If
             stepList.Enabled = (stepList.Items.Count > 0)

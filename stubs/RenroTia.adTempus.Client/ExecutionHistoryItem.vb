@@ -68,9 +68,10 @@ Public Class ExecutionHistoryItem
         End Set
     End Property
 
+    ''' <summary>Whether the run is under way: starting, running, waiting (for a condition...) or aborting.</summary>
     Public ReadOnly Property IsRunning As Boolean Implements IExecutionHistoryItem.IsRunning
         Get
-            Return Status = JobStatusEnum.ADT_STATUS_STARTING OrElse Status = JobStatusEnum.ADT_STATUS_RUNNING
+            Return Status >= JobStatusEnum.ADT_STATUS_STARTING AndAlso Status <= JobStatusEnum.ADT_STATUS_ABORTING
         End Get
     End Property
 
@@ -141,7 +142,7 @@ Public Class ExecutionHistoryItem
 
     Public Sub ReleaseWaitingInstance(flags As Integer, Optional a1 As String = Nothing) Implements IExecutionHistoryItem.ReleaseWaitingInstance
         If Not IsWaiting Then Throw New COMException("Instance " & instanceID & " is not waiting.")
-        UpdateRecord("Status", JobStatusEnum.ADT_STATUS_RUNNING)
+        UpdateRecord("Status", JobStatusEnum.ADT_STATUS_RUNNING, "Released", True)
     End Sub
 
     ''' <summary>The run's history of each step that it ran (ExecutionHistoryStep).</summary>

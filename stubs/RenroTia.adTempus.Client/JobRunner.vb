@@ -282,8 +282,9 @@ Friend NotInheritable Class JobRunner
     End Function
 
     ''' <summary>Whether every condition is met; one that is not is checked again every second up to its wait limit
-    ''' (seconds; -1 without end). A script condition is met when its script's result is true; the stand-in
-    ''' evaluates no other kind of condition, and such a condition is not met.</summary>
+    ''' (seconds; -1 without end), or until the user releases the waiting run (Force Execution), which then goes
+    ''' on. A script condition is met when its script's result is true; the stand-in evaluates no other kind of
+    ''' condition, and such a condition is not met.</summary>
     Private Function ConditionsMet(conditions As IConditions, jobStep As JobStep) As Boolean
         Dim stepNumber As Integer = If(jobStep Is Nothing, 0, jobStep.StepNumber)
         For Each condition As Condition In conditions
@@ -295,7 +296,8 @@ Friend NotInheritable Class JobRunner
             Dim engine As Object = NewScriptEngine(scriptCondition.Script, "", "", jobStep)
             Dim waitUntil As Date = Date.Now.AddSeconds(scriptCondition.WaitLimit)
             Dim result As Object = Nothing
-            Do Until engine IsNot Nothing AndAlso ExecuteScript(engine, jobStep, result) AndAlso IsTrue(result)
+            Do Until scheduler.Store.Find(instanceOID).Attribute("Released") IsNot Nothing OrElse
+                    (engine IsNot Nothing AndAlso ExecuteScript(engine, jobStep, result) AndAlso IsTrue(result))
                 If engine Is Nothing OrElse scriptCondition.WaitLimit = 0 OrElse (scriptCondition.WaitLimit > 0 AndAlso Date.Now >= waitUntil) OrElse TerminateRequested() Then
                     Log(MessageTypeEnum.Warning, stepNumber, "Condition """ & scriptCondition.Name & """ is not met.")
                     Return False

@@ -4,6 +4,7 @@ Imports RenroTia.adTempus.UI
 Imports RenroTia.WelroRio
 Imports Microsoft.Win32
 Imports ADTConsole
+Imports System.Diagnostics
 
 ' The console's jobs on jobs, groups and queues (issue 10), driven through the console's own dialogs (on a connection
 ' whose host is the console's window) over a store of the test's own: a timer answers each dialog as it comes to the
@@ -260,6 +261,34 @@ Public Class ConsoleJobTests
         Assert.Equal(0, found)
         Assert.Empty(messages)
         File.Delete(output)
+    End Sub
+
+    ' Force Execution on a run that waits for its script condition (run by adtexec) lets the run go on.
+    <Fact>
+    Public Sub ForceExecutionReleasesARunWaitingForItsCondition()
+        Dim job As Job = CType(Scheduler.CreateObject(ClassIDEnum.Job), Job)
+        job.Name = "Waiting"
+        Dim condition As ScriptCondition = CType(Scheduler.CreateObject(ClassIDEnum.ScriptCondition), ScriptCondition)
+        condition.Script = CType(Scheduler.CreateObject(ClassIDEnum.Script), Script)
+        condition.Script.ScriptLanguage = "C#"
+        condition.Script.ScriptBody = "public class UserScript : RenroTia.adTempus.ScriptEngine.UserScriptBase { public override object Run() { return false; } }"
+        condition.WaitLimit = -1
+        job.Conditions.Add(condition)
+        job.Save()
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "adtexec.exe") & """ Waiting /wait") With {.UseShellExecute = False}
+        Using adtexec As Process = Process.Start(info), host As New Form, history As New JobHistoryList
+            host.Controls.Add(history)
+            host.Show()
+            history.Initialize(connection.Context, "Test")
+            WaitFor(Function()
+                        history.ShowList(job)
+                        Return history.historyList.Items.Count = 1 AndAlso CType(history.historyList.Items(0), ListViewJobHistoryItem).instance.IsWaiting
+                    End Function)
+            history.historyList.Items(0).Selected = True
+            history.mnuForceExecution.PerformClick()
+            Assert.True(adtexec.WaitForExit(20000))
+            Assert.Equal(0, adtexec.ExitCode)
+        End Using
     End Sub
 
     ' The rules under Delete, Move and Duplicate Group: a job that another job's condition and response name is
