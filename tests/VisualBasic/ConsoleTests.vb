@@ -21,6 +21,10 @@ Public Class ConsoleTests
     Private ReadOnly job As Job
 
     Public Sub New()
+        ' Mono's WinForms posts every asynchronous completion to the thread that made the first control: let that be
+        ' the test runner's, which lives on, not a console thread that ends with its test.
+        Using New Control()
+        End Using
         Environment.SetEnvironmentVariable("ADTEMPUS_STORE", store)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
         MoveKey(ConsoleKey, AsideKey)
