@@ -12,6 +12,17 @@ Public Module util
         HttpContext.Current.Response.Redirect(url, True)
     End Sub
 
+    ''' <summary>The object that the request's query value names, read through the session's connection; without a
+    ''' session the browser goes to the login page, and there is none.</summary>
+    Public Function GetQueryObject(name As String) As Object
+        Dim connection As RenroTia.adTempus.Client.Scheduler = SessionManagement.GetSession
+        If connection Is Nothing Then
+            RedirectToLogin()
+            Return Nothing
+        End If
+        Return connection.ReadOnlyDataContext.GetObject(OID.ParseOID(GetQueryString(name, "")))
+    End Function
+
     Public Function GetQueryString(name As String, defaultValue As String) As String
         Return GetQueryString(HttpContext.Current, name, defaultValue)
     End Function

@@ -10,12 +10,7 @@ Partial Public Class runjob
     Protected Property Job As Job
 
     Protected Sub Page_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim connection As Scheduler = SessionManagement.GetSession
-        If connection Is Nothing Then
-            util.RedirectToLogin()
-            Exit Sub
-        End If
-        Job = TryCast(connection.ReadOnlyDataContext.GetObject(OID.ParseOID(util.GetQueryString("job", ""))), Job)
+        Job = TryCast(util.GetQueryObject("job"), Job)
         If Job Is Nothing OrElse Not Job.CanPerform(SecurityPermission.ScheduleRun) Then
             CType(Master, DialogMaster).ShowError("The job was not found, or you may not run it.", True)
             Exit Sub

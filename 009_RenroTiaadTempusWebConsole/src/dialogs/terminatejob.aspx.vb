@@ -10,12 +10,7 @@ Partial Public Class terminatejob
     Protected Property Instance As ExecutionHistoryItem
 
     Protected Sub Page_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim connection As Scheduler = SessionManagement.GetSession
-        If connection Is Nothing Then
-            util.RedirectToLogin()
-            Exit Sub
-        End If
-        Instance = TryCast(connection.ReadOnlyDataContext.GetObject(OID.ParseOID(util.GetQueryString("instance", ""))), ExecutionHistoryItem)
+        Instance = TryCast(util.GetQueryObject("instance"), ExecutionHistoryItem)
         If Instance Is Nothing OrElse Not Instance.CanPerform(SecurityPermission.PerformUserJobStatusQuery) Then
             CType(Master, DialogMaster).ShowError("The run was not found, or you may not terminate it.", True)
         ElseIf Not Instance.IsRunning Then

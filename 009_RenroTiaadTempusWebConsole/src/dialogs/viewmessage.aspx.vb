@@ -10,12 +10,7 @@ Public Class viewmessage
     Protected Property Message As LogMessage
 
     Protected Sub Page_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim connection As Scheduler = SessionManagement.GetSession
-        If connection Is Nothing Then
-            util.RedirectToLogin()
-            Exit Sub
-        End If
-        Message = TryCast(connection.ReadOnlyDataContext.GetObject(OID.ParseOID(util.GetQueryString("message", ""))), LogMessage)
+        Message = TryCast(util.GetQueryObject("message"), LogMessage)
         If Message Is Nothing Then
             CType(Master, DialogMaster).ShowError("The message was not found.", True)
         End If

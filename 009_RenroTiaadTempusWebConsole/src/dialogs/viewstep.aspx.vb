@@ -10,12 +10,7 @@ Partial Public Class viewstep
     Protected Property HistoryStep As ExecutionHistoryStep
 
     Protected Sub Page_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim connection As Scheduler = SessionManagement.GetSession
-        If connection Is Nothing Then
-            util.RedirectToLogin()
-            Exit Sub
-        End If
-        HistoryStep = TryCast(connection.ReadOnlyDataContext.GetObject(OID.ParseOID(util.GetQueryString("step", ""))), ExecutionHistoryStep)
+        HistoryStep = TryCast(util.GetQueryObject("step"), ExecutionHistoryStep)
         If HistoryStep Is Nothing Then
             CType(Master, DialogMaster).ShowError("The step was not found.", True)
             Exit Sub
