@@ -5,8 +5,9 @@ Imports CrystalDecisions.CrystalReports.Engine
 
 ''' <summary>
 ''' Built-in report of the runs of selected jobs in a period: one row per run with its start,
-''' finish, run time in seconds and status. The choices are made in the Job History report's
-''' parameter dialog; the rows go to the report as its data set.
+''' finish, run time in seconds and status. The jobs and the period are chosen in the Job History
+''' report's parameter dialog (its statuses, which no finished run has, are not used); the rows go
+''' to the report as its data set.
 ''' </summary>
 Public Class JobAccountingReportProvider
     Implements IReportProvider
@@ -78,7 +79,6 @@ Public Class JobAccountingReportProvider
                         If run.ExecutionStart Is Nothing OrElse run.ExecutionFinish Is Nothing Then Continue For
                         Dim started As Date = CDate(run.ExecutionStart)
                         If started < Choices.StartDate OrElse started > Choices.EndDate Then Continue For
-                        If Choices.IncludeStatuses.Count > 0 AndAlso Not Choices.IncludeStatuses.Contains(run.Status) Then Continue For
                         Dim finished As Date = CDate(run.ExecutionFinish)
                         runs.Rows.Add(job.Name, run.instanceID, started, finished, (finished - started).TotalSeconds, GetJobStatusDescription(run.Status))
                     Next

@@ -178,6 +178,7 @@ Public Class dlgCredentialProfile
                             End If
                         End If
                         CType(Me.credentials, ICredentialProfile).UserID = Me.GetFullUserName
+                        CType(Me.credentials, ICredentialProfile).Description = Me.credentialDescription.Text
                         If Me.password.Text <> Me.originalPassword Then
                             CType(Me.credentials, ICredentialProfile).SetPassword(Me.password.Text)
                         End If

@@ -86,12 +86,13 @@ Public Class dlgScriptExecutionTask
 
             ScriptSelector1.CodeTemplateID = "task"
             ScriptSelector1.Connection = Connection
+            ' Lists the shared scripts, also for a new step.
+            ScriptSelector1.Script = task.Script
 
             ' A non-null Script means a stored script; otherwise the task is treated as an
             ' external file.
             If Not task.Script Is Nothing Then
                 internalScript.Checked = True
-                ScriptSelector1.Script = task.Script
             Else
                 externalScript.Checked = True
                 scriptFileName.Text = task.ScriptFile

@@ -50,13 +50,14 @@ Friend Class Form1
                 Dim wizard As LicenseRequestWizard = New LicenseRequestWizard(Me, False)
                 wizard.ShowDialog(Me)
                 ' Closing triggers Form1_Closing, which exits the application. A startup action
-                ' therefore ends the program once its wizard is dismissed.
-                Me.Close()
+                ' therefore ends the program once its wizard is dismissed. The close waits until the
+                ' form is shown: Mono's Application.Run fails on a form closed in its Load.
+                BeginInvoke(New MethodInvoker(AddressOf Close))
             Case ActivateOrEvaluate.SelectedButtonEnum.RequestTemporary
                 ShowHourglass(True)
                 Dim twizard As LicenseRequestWizard = New LicenseRequestWizard(Me, True)
                 twizard.ShowDialog(Me)
-                Me.Close()
+                BeginInvoke(New MethodInvoker(AddressOf Close))
         End Select
 
     End Sub

@@ -417,7 +417,8 @@ Partial Public Class dlgConsole
 
     Private Sub cmCreateTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmCreateTemplate.Click
         Dim dlg As New CreateTemplate(GetSelectedServerNode.Server.Context)
-        dlg.ShowDialog(Me)
+        ' The saved template is offered (New Job from Template) in this session too.
+        If dlg.ShowDialog(Me) = DialogResult.OK Then TemplateManager.ScanFolder(userTemplatePath)
     End Sub
 
 #End Region

@@ -109,8 +109,8 @@ namespace RenroTia.adTempus.Client
             messages = context.GetLogMessages(logParameters);
         }
 
-        /// <summary>The variables that the job's runs get: those of its groups, from the root down (a nearer group's
-        /// variable of the same name wins).</summary>
+        /// <summary>The variables that the job's runs get: those of its groups, from the root down, then its own (a nearer
+        /// group's or the job's variable of the same name wins).</summary>
         public IEnumerable<JobVariable> GetJobVariables()
         {
             var groups = new List<O.JobGroup>();
@@ -119,6 +119,7 @@ namespace RenroTia.adTempus.Client
             foreach (O.JobGroup group in groups)
                 foreach (O.JobVariable variable in group.JobVariables)
                     variables[variable.Name] = Wrap<JobVariable>(variable);
+            foreach (O.JobVariable variable in OlderJob.JobVariables) variables[variable.Name] = Wrap<JobVariable>(variable);
             return variables.Values.ToList();
         }
     }

@@ -446,15 +446,15 @@ End Enum
 
 ''' <summary>What a job condition waits for; the diagram's jct names are the same conditions.</summary>
 Public Enum JobConditionTypeEnum
-    JobConditionJobMustBeRunning = 0
+    JobConditionJobMustBeRunning = 1
     jctStarted = JobConditionJobMustBeRunning
-    JobConditionJobMustNotBeRunning = 1
+    JobConditionJobMustNotBeRunning = 2
     jctReadyToRun = JobConditionJobMustNotBeRunning
-    JobConditionJobMustHaveRun = 2
+    JobConditionJobMustHaveRun = 3
     jctSucceeded = JobConditionJobMustHaveRun
-    JobConditionJobMustHaveFailed = 3
+    JobConditionJobMustHaveFailed = 4
     jctFailed = JobConditionJobMustHaveFailed
-    JobConditionJobMustHaveCompleted = 4
+    JobConditionJobMustHaveCompleted = 5
     jctComplete = JobConditionJobMustHaveCompleted
 End Enum
 

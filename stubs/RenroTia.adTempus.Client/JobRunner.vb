@@ -22,6 +22,8 @@ Friend NotInheritable Class JobRunner
     Private ReadOnly instanceOID As String = ClassTable.NewOID(GetType(ExecutionHistoryItem))
     Private instanceID As Integer
     Private executionFailed As Boolean
+    ' The run's options (IgnoreJobLevelConditions, IgnoreStepLevelConditions).
+    Private flags As ADTJobExecutionOptionsType
     ' The record of the step being run, inside the instance's.
     Private stepOID As String
 
@@ -42,7 +44,7 @@ Friend NotInheritable Class JobRunner
             Throw New COMException("Queue """ & queue.Name & """ of job """ & job.Name & """ is held.")
         End If
 
-        Dim runner As New JobRunner(scheduler, job)
+        Dim runner As New JobRunner(scheduler, job) With {.flags = flags}
         For Each jobStep As JobStep In job.Steps
             If If(options.StepsToExecute.Count > 0, options.StepsToExecute.Contains(jobStep.OID), jobStep.Enabled) Then runner.steps.Add(jobStep)
         Next
@@ -88,7 +90,7 @@ Friend NotInheritable Class JobRunner
         Try
             Update("Status", JobStatusEnum.ADT_STATUS_RUNNING)
             Respond(job.Responses, Nothing, JobEventEnum.JobStarted)
-            If Not ConditionsMet(job.Conditions, Nothing) Then
+            If Not flags.HasFlag(ADTJobExecutionOptionsType.IgnoreJobLevelConditions) AndAlso Not ConditionsMet(job.Conditions, Nothing) Then
                 status = JobStatusEnum.ADT_STATUS_CONDITION_NOT_MET
                 Respond(job.Responses, Nothing, JobEventEnum.ConditionsFailed)
                 steps.Clear()
@@ -97,7 +99,7 @@ Friend NotInheritable Class JobRunner
                 If TerminateRequested() Then Exit For
                 Update("LastStepNumber", jobStep.StepNumber)
                 BeginStep(jobStep)
-                If Not ConditionsMet(jobStep.Conditions, jobStep) Then
+                If Not flags.HasFlag(ADTJobExecutionOptionsType.IgnoreStepLevelConditions) AndAlso Not ConditionsMet(jobStep.Conditions, jobStep) Then
                     UpdateStep("Status", JobStatusEnum.ADT_STATUS_CONDITION_NOT_MET, "ExecutionFinish", Date.Now)
                     Log(MessageTypeEnum.Warning, jobStep.StepNumber, "Step " & jobStep.StepNumber & " skipped: its conditions are not met.")
                     Respond(jobStep.Responses, jobStep, JobEventEnum.ConditionsFailed)
@@ -125,7 +127,7 @@ Friend NotInheritable Class JobRunner
         End Try
         Update("Status", status, "ExecutionFinish", Date.Now)
         Log(If(status = JobStatusEnum.ADT_STATUS_SUCCESS, MessageTypeEnum.Information, MessageTypeEnum.Error), 0,
-            "Job """ & job.Name & """ ended with status " & status.ToString() & ".")
+            "Job """ & job.Name & """ ended with status " & DeclaredName(status) & ".")
     End Sub
 
     ''' <summary>Mails the message to the enabled e-mail addresses of the recipients (a group's through its members)
@@ -310,6 +312,11 @@ Friend NotInheritable Class JobRunner
         Return True
     End Function
 
+    ''' <summary>The first name that the enum declares for the value: ToString may give any of its aliases.</summary>
+    Private Shared Function DeclaredName(value As [Enum]) As String
+        Return value.GetType().GetFields(BindingFlags.Public Or BindingFlags.Static).First(Function(field) field.GetValue(Nothing).Equals(value)).Name
+    End Function
+
     Private Shared Function IsTrue(value As Object) As Boolean
         Try
             Return CBool(value)
@@ -322,12 +329,14 @@ Friend NotInheritable Class JobRunner
     ''' recipients, a script action runs its script; the stand-in performs no other kind of action, and says so in the log.</summary>
     Private Sub Respond(responses As IResponses, jobStep As JobStep, ParamArray events As JobEventEnum())
         For Each response As Response In responses
-            If Not response.Enabled OrElse Not response.Events.Items.Any(Function(filter) events.Contains(CType(filter, JobEventFilter).Event)) Then Continue For
+            ' The events that the response answers, of those passed.
+            Dim answered As JobEventEnum() = events.Where(Function(jobEvent) response.Events.Items.Any(Function(filter) CType(filter, JobEventFilter).Event = jobEvent)).ToArray()
+            If Not response.Enabled OrElse answered.Length = 0 Then Continue For
             For Each action As ResponseAction In response.actions
                 Dim stepNumber As Integer = If(jobStep Is Nothing, 0, jobStep.StepNumber)
                 If TypeOf action Is NotificationAction Then
-                    Notify(CType(action, NotificationAction).Recipients, "Job """ & job.Name & """: " & events.Last().ToString(),
-                        "Job """ & job.Name & """ (instance " & instanceID & ")" & If(stepNumber > 0, ", step " & stepNumber, "") & ": " & events.Last().ToString() & ".", stepNumber)
+                    Notify(CType(action, NotificationAction).Recipients, "Job """ & job.Name & """: " & DeclaredName(answered(0)),
+                        "Job """ & job.Name & """ (instance " & instanceID & ")" & If(stepNumber > 0, ", step " & stepNumber, "") & ": " & DeclaredName(answered(0)) & ".", stepNumber)
                     Continue For
                 End If
                 Dim scriptAction As ScriptAction = TryCast(action, ScriptAction)

@@ -816,7 +816,7 @@ Public Class JobCondition
 
     Public Property ConditionType As JobConditionTypeEnum Implements IJobCondition.ConditionType
         Get
-            Return GetValue("ConditionType", CType(0, JobConditionTypeEnum))
+            Return GetValue("ConditionType", JobConditionTypeEnum.JobConditionJobMustBeRunning)
         End Get
         Set(value As JobConditionTypeEnum)
             SetValue("ConditionType", value)
@@ -870,7 +870,7 @@ Public Class JobCondition
 
     Public Overrides Function GetDescription() As String
         Dim state As String() = {"is running", "is not running", "has succeeded", "has failed", "has completed"}
-        Return "Job " & JobDescription(TargetJobOID) & " " & state(ConditionType)
+        Return "Job " & JobDescription(TargetJobOID) & " " & state(ConditionType - 1)
     End Function
 End Class
 

@@ -2,7 +2,7 @@
 // Mono. System.Web's ApplicationHost makes the site's application domain (the site's pages, its web.config and
 // its bin/ folder, into which this program copies itself), and an HttpListener on 127.0.0.1 hands each request
 // to HttpRuntime there, headers, cookies and posted forms included. Pages compile at run time in their
-// language, as under IIS.
+// language, as under IIS. When System.Web unloads the site's domain (web.config or bin/ changed), the site starts again.
 //
 //     WebHost.exe <site folder>       (the port is the appSetting "Port" of WebHost.exe.config)
 using System;
@@ -28,10 +28,19 @@ namespace WebHost
                 return 1;
             }
             int port = int.Parse(ConfigurationManager.AppSettings["Port"]);
-            Start(args[0], port);
+            WebHost host = Start(args[0], port);
             Console.WriteLine("Serving " + Path.GetFullPath(args[0]) + " at http://127.0.0.1:" + port + "/ (Ctrl+C ends).");
-            Thread.Sleep(Timeout.Infinite);
-            return 0;
+            // System.Web unloads the site's domain when web.config or bin/ changes; the site then starts again.
+            while (true)
+            {
+                Thread.Sleep(1000);
+                try { host.Alive(); }
+                catch (AppDomainUnloadedException)
+                {
+                    host = Start(args[0], port);
+                    Console.WriteLine("The site restarted.");
+                }
+            }
         }
 
         /// <summary>Makes the site's application domain and listens on the port; returns the host there.</summary>
@@ -52,11 +61,14 @@ namespace WebHost
             return null;
         }
 
+        public void Alive() { }
+
         void Listen(int port)
         {
             listener = new HttpListener();
             listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
             listener.Start();
+            AppDomain.CurrentDomain.DomainUnload += (sender, e) => listener.Close();
             new Thread(() =>
             {
                 while (listener.IsListening)

@@ -263,6 +263,45 @@ Public Class ConsoleJobTests
         File.Delete(output)
     End Sub
 
+    ' A job condition's rule, picked in its dialog, is the one saved, described and shown again on reopening.
+    <Fact>
+    Public Sub AJobConditionKeepsTheRulePicked()
+        Dim target As Job = NewJob("Target", Nothing), job As Job = NewJob("Waiting", Nothing)
+        Dim condition As JobCondition = CType(Scheduler.CreateObject(ClassIDEnum.JobCondition), JobCondition)
+        Answering(
+            Sub()
+                Using dialog As New dlgJobCondition(connection.Context, job, condition)
+                    dialog.Show()
+                    dialog.rule.SelectedIndex = 2
+                    dialog.JobSelector.SelectedJobOID = target.OID
+                    dialog.btnOK.PerformClick()
+                End Using
+                Using dialog As New dlgJobCondition(connection.Context, job, condition)
+                    dialog.Show()
+                    Assert.Equal(2, dialog.rule.SelectedIndex)
+                End Using
+            End Sub)
+        Assert.Equal(JobConditionTypeEnum.JobConditionJobMustHaveRun, condition.ConditionType)
+        Assert.Equal("Job Target has succeeded", condition.GetDescription())
+        Assert.Empty(messages)
+    End Sub
+
+    ' Run with "Ignore job conditions": the job's own condition, which is not met, is not checked, and the run succeeds.
+    <Fact>
+    Public Sub IgnoreJobConditionsRunsAJobWhoseConditionIsNotMet()
+        Dim job As Job = NewJob("Conditional", Nothing)
+        job.Conditions.Add(Scheduler.CreateObject(ClassIDEnum.FileCondition))
+        job.Save()
+        Using options As New dlgExecutionOptions(connection.Context, job)
+            options.Show()
+            options.ignoreJobConditions.Checked = True
+            options.btnOK.PerformClick()
+            job.ExecuteJob(options.ExecutionOptions)
+        End Using
+        WaitFor(Function() job.GetStatus(True).TotalExecutions = 1)
+        Assert.Equal(JobStatusEnum.ADT_STATUS_SUCCESS, job.GetStatus(True).Status)
+    End Sub
+
     ' Force Execution on a run that waits for its script condition (run by adtexec) lets the run go on.
     <Fact>
     Public Sub ForceExecutionReleasesARunWaitingForItsCondition()
@@ -275,7 +314,7 @@ Public Class ConsoleJobTests
         condition.WaitLimit = -1
         job.Conditions.Add(condition)
         job.Save()
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "adtexec.exe") & """ Waiting /wait") With {.UseShellExecute = False}
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "adtexec.exe") & """ Waiting /wait /ignorejobconditions no") With {.UseShellExecute = False}
         Using adtexec As Process = Process.Start(info), host As New Form, history As New JobHistoryList
             host.Controls.Add(history)
             host.Show()

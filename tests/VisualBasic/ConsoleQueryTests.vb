@@ -1,6 +1,5 @@
 Imports System.Threading
 Imports System.Windows.Forms
-Imports System.Xml
 Imports Microsoft.Win32
 Imports ADTConsole
 Imports RenroTia.adTempus.Client
@@ -93,12 +92,12 @@ Partial Public Class ConsoleTests
         Assert.Empty(acknowledged)
         Assert.True(CType(bad.GetExecutionHistory(0, 0)(0), ExecutionHistoryItem).StatusAcknowledged)
         Assert.Equal({"Failed"}, history)
-        Assert.Equal({"Job ""Bad"" ended with status Error.", "Step 1 failed."}, log)
+        Assert.Equal({"Job ""Bad"" ended with status ADT_STATUS_ERROR.", "Step 1 failed."}, log)
         Assert.Equal(log, alerts)
     End Sub
 
     ' Reports, when reporting is installed: the built-in providers are listed, and the Job Accounting report, run from
-    ' the panel with all jobs ticked in its parameters, shows both runs in the report viewer.
+    ' the panel with all jobs and all statuses ticked in its parameters, shows both runs in the report viewer.
     <Fact>
     Public Sub TheJobAccountingReportShowsTheRuns()
         SaveJob("Good", "/bin/true", Nothing, True)
@@ -111,6 +110,7 @@ Partial Public Class ConsoleTests
             Sub()
                 For Each parameters As JobHistoryReportParameters In System.Windows.Forms.Application.OpenForms.OfType(Of JobHistoryReportParameters)().ToList()
                     parameters.btnSelectAll.PerformClick()
+                    Find(Of JobStatusSelector)(parameters).Single().hqSelectAllStatuses.PerformClick()
                     parameters.OK_Button.PerformClick()
                 Next
                 For Each viewer As dlgReportViewer In System.Windows.Forms.Application.OpenForms.OfType(Of dlgReportViewer)().ToList()
@@ -227,26 +227,60 @@ Partial Public Class ConsoleTests
         Assert.Equal("/bin/true", CType(imported.Steps(0).Task, ProgramExecutionTask).ExecutionTarget)
     End Sub
 
-    ' Create Job Template's export, made a template, gives through the template manager a new unsaved job named after
-    ' the template, with the job's step, in the root group.
+    ' Create Job Template (Tools) saves the job as a template in the user's folder, which the group menus offer in the
+    ' same session; through the template manager it gives a new unsaved job named after the template, with the job's
+    ' step, in the root group.
     <Fact>
     Public Sub AJobTemplateMakesANewJob()
         Dim group As JobGroup = scheduler.CreateObject(ClassIDEnum.JobGroup)
         group.Name = "Nightly"
         group.Save()
         Dim source As Job = SaveJob("Good", "/bin/true", group, False)
-        Dim xml As String = ""
-        scheduler.GetImportExportFacility().ExportToXML(New ADTObjects From {source}, xml, 0)
-        Dim template As New JobTemplate With {.Name = "Good"}
-        Dim dom As New XmlDocument
-        dom.LoadXml(template.CreateTemplateFromExport(xml, source.OID))
-
-        Dim made As Job = CType(New TemplateManager().CreateInstance(New JobTemplate(dom.DocumentElement("Template")), Connection().Context), Job)
-        Assert.True(made.IsNew)
-        Assert.NotEqual(source.OID, made.OID)
-        Assert.Equal("{Template " & template.ID & "}Good", made.Name)
-        Assert.True(made.Group.IsRootGroup)
-        Assert.Equal("/bin/true", CType(made.Steps(0).Task, ProgramExecutionTask).ExecutionTarget)
+        Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "adTempus", "templates")
+        Dim offered As Boolean
+        Dim answer As System.Windows.Forms.Timer = Nothing
+        ' Answers the template dialog, on the console's thread.
+        Dim answerDialog As EventHandler =
+            Sub()
+                For Each dialog As CreateTemplate In System.Windows.Forms.Application.OpenForms.OfType(Of CreateTemplate)().ToList()
+                    answer.Stop()
+                    dialog.sourceJob.SelectedItem = dialog.sourceJob.Items.Cast(Of ListData)().Single(Function(i) CType(i.value, Job).OID = source.OID)
+                    dialog.btnOK.PerformClick()
+                Next
+            End Sub
+        Try
+            RunConsole(
+                Function()
+                    TheConsole.BeginInvoke(New Action(AddressOf TheConsole.mnuConnectServer.PerformClick))
+                    Return True
+                End Function,
+                Function()
+                    If ServerNode() Is Nothing Then Return False
+                    TheConsole.SelectNode(ServerNode())
+                    answer = New System.Windows.Forms.Timer With {.Interval = 200}
+                    AddHandler answer.Tick, answerDialog
+                    answer.Start()
+                    TheConsole.BeginInvoke(New Action(AddressOf TheConsole.cmCreateTemplate.PerformClick))
+                    Return True
+                End Function,
+                Function()
+                    offered = TheConsole.TemplateManager.HasTemplatesForType("job")
+                    TheConsole.Close()
+                    Return True
+                End Function)
+            Assert.True(offered)
+            Dim manager As New TemplateManager
+            manager.ScanFolder(folder)
+            Dim template As JobTemplate = manager.Templates.Values.Single(Function(t) t.Name = "Good")
+            Dim made As Job = CType(manager.CreateInstance(template, Connection().Context), Job)
+            Assert.True(made.IsNew)
+            Assert.NotEqual(source.OID, made.OID)
+            Assert.Equal("{Template " & template.ID & "}Good", made.Name)
+            Assert.True(made.Group.IsRootGroup)
+            Assert.Equal("/bin/true", CType(made.Steps(0).Task, ProgramExecutionTask).ExecutionTarget)
+        Finally
+            File.Delete(Path.Combine(folder, "Good.xml"))
+        End Try
     End Sub
 
     ' Find and Replace on a group finds the text in its job's program step and saves the replaced value.

@@ -107,7 +107,7 @@ Public Class ConsoleSharedObjectTests
         End Using
     End Sub
 
-    ' A new credential profile, with an account on its own security tab, is saved on OK.
+    ' A new credential profile, with its comments and an account on its own security tab, is saved on OK.
     <Fact>
     Public Sub ACredentialProfileIsSavedWithItsSecurity()
         Dim profile As CredentialProfile = Scheduler.CreateObject(ClassIDEnum.CredentialProfile)
@@ -116,6 +116,7 @@ Public Class ConsoleSharedObjectTests
             dialog.userID.Text = Environment.UserName
             dialog.password.Text = "secret"
             dialog.passwordConfirm.Text = "secret"
+            dialog.credentialDescription.Text = "Night batch"
             dialog.TabControl1.SelectedTab = dialog.tabSecurity
             AnswerWith(Of AddSecEntity)(Sub(d) d.lookupName.Text = Environment.UserName, Function(d) d.OK)
             dialog.SecurityTab1.btnAdd.PerformClick()
@@ -124,7 +125,25 @@ Public Class ConsoleSharedObjectTests
         Dim saved As CredentialProfile = Scheduler.GetObject(profile.OID)
         Assert.Equal(Environment.UserName, saved.UserID)
         Assert.True(saved.VerifyPassword("secret", False))
+        Assert.Equal("Night batch", saved.Description)
         Assert.Equal(Environment.UserName, saved.GetPermissions().Single().Entity.Name)
+    End Sub
+
+    ' A new "Run a script" step offers the shared scripts beside one of its own.
+    <Fact>
+    Public Sub ANewScriptStepOffersTheSharedScripts()
+        Dim script As Script = Scheduler.CreateObject(ClassIDEnum.Script)
+        script.Name = "Cleanup"
+        script.ScriptLanguage = "VBScript"
+        script.Shared = True
+        script.Save()
+        Dim jobStep As JobStep = Scheduler.CreateObject(ClassIDEnum.JobStep)
+        jobStep.Task = Scheduler.CreateObject(ClassIDEnum.ScriptExecutionTask)
+        Using dialog As New dlgScriptExecutionTask(jobStep, Scheduler.CreateObject(ClassIDEnum.Job), connection.Context)
+            dialog.Show()
+            Assert.Equal({"(None)", "(Script for this item)", "Cleanup"}, dialog.ScriptSelector1.Controls.OfType(Of ComboBox)().Single().Items.Cast(Of Object)().Select(Function(item) item.ToString()))
+        End Using
+        Assert.Empty(messages)
     End Sub
 
     ' New Script Library takes the library template of the language picked, its module named after the

@@ -92,9 +92,9 @@ Public Class ScriptJobTests
         response.actions.Add(action)
         job.Responses.Add(response)
         job.Save()
-        Assert.Equal(6, AdtExec("Guarded /wait /variables Go=no"))
+        Assert.Equal(6, AdtExec("Guarded /wait /ignorejobconditions no /variables Go=no"))
         Assert.DoesNotContain("responded", Logged())
-        Assert.Equal(0, AdtExec("Guarded /wait /variables Go=yes"))
+        Assert.Equal(0, AdtExec("Guarded /wait /ignorejobconditions no /variables Go=yes"))
         Assert.Contains("responded", Logged())
     End Sub
 End Class

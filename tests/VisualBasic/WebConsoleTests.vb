@@ -185,12 +185,19 @@ Public Class WebConsoleTests
         Assert.Contains("<th>Runs</th><td>1</td>", page)
     End Sub
 
+    ' The job's own variable is offered, its value winning over the group's of the same name.
     <Fact>
     Public Sub RunsAJobWithTheVariableValuesEntered()
         Dim job As Job = SaveJob("Backup", "test $TARGET = disk")
+        Dim variable As JobVariable = scheduler.CreateObject(ClassIDEnum.JobVariable)
+        variable.Name = "TARGET"
+        variable.Value = "shelf"
+        job.JobVariables.Add(variable)
+        job.Save()
         OpenNightly()
         ClickRow("jobGrid", 0)
         [Get](Link("runjob.aspx"))
+        Assert.Matches("<th>TARGET</th>\s*<td><input [^>]*value=""shelf""", page)
         Post(New Dictionary(Of String, String) From {{"newValue", "disk"}, {"btnRun", "Run"}})
         Assert.Contains("The job \Nightly\Backup was started.", page)
         WaitFor(Function() job.GetStatus(True).TotalExecutions = 1)
@@ -214,10 +221,10 @@ Public Class WebConsoleTests
         Run(SaveJob("Fails", "exit 3"))
         LogIn("secret")
         [Get]("console.aspx?node=Alerts")
-        Assert.Contains("Job &quot;Fails&quot; ended with status Error.", page)
+        Assert.Contains("Job &quot;Fails&quot; ended with status ADT_STATUS_ERROR.", page)
         ClickRow("messageGrid", 0)
         ClickLink("Acknowledge")
-        Assert.DoesNotContain("Job &quot;Fails&quot; ended with status Error.", page)
+        Assert.DoesNotContain("Job &quot;Fails&quot; ended with status ADT_STATUS_ERROR.", page)
         Assert.Contains("Step 1 failed.", page)
         Click("btnAcknowledgeAll")
         Assert.Contains("No records to display.", page)
