@@ -2,7 +2,8 @@
 // Mono. System.Web's ApplicationHost makes the site's application domain (the site's pages, its web.config and
 // its bin/ folder, into which this program copies itself), and an HttpListener on 127.0.0.1 hands each request
 // to HttpRuntime there, headers, cookies and posted forms included. Pages compile at run time in their
-// language, as under IIS. When System.Web unloads the site's domain (web.config or bin/ changed), the site starts again.
+// language, as under IIS. When System.Web unloads the site's domain (web.config or bin/ changed), the site
+// starts again.
 //
 //     WebHost.exe <site folder>       (the port is the appSetting "Port" of WebHost.exe.config)
 using System;
