@@ -34,11 +34,7 @@ Partial Public Class ConsoleTests
     Private Sub RunConsoleWithAddins(ParamArray actions As Action())
         RegisterAddins(True)
         Dim posted As Integer = 0, ended As Integer = 0, failure As Exception = Nothing
-        Dim steps As New List(Of Func(Of Boolean)) From {
-            Function()
-                TheConsole.BeginInvoke(New Action(AddressOf TheConsole.mnuConnectServer.PerformClick))
-                Return True
-            End Function}
+        Dim steps As New List(Of Func(Of Boolean)) From {New Func(Of Boolean)(AddressOf ConnectServer)}
         For Each action As Action In actions
             steps.Add(Function()
                           If ended < posted OrElse If(ServerNode()?.Nodes.Count, 0) < 2 Then Return False

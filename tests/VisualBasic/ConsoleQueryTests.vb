@@ -46,10 +46,7 @@ Partial Public Class ConsoleTests
         Dim failed, acknowledged, history, log, alerts As String()
         Dim server As ADTConsole.ServerNode = Nothing
         RunConsole(
-            Function()
-                TheConsole.BeginInvoke(New Action(AddressOf TheConsole.mnuConnectServer.PerformClick))
-                Return True
-            End Function,
+            AddressOf ConnectServer,
             Function()
                 server = CType(ServerNode(), ADTConsole.ServerNode)
                 If server?.FailedJobNode Is Nothing Then Return False
@@ -128,10 +125,7 @@ Partial Public Class ConsoleTests
             "<ADTConsoleSettings><Folders><Reports>" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "reports") & "</Reports></Folders></ADTConsoleSettings>")
         Try
             RunConsole(
-                Function()
-                    TheConsole.BeginInvoke(New Action(AddressOf TheConsole.mnuConnectServer.PerformClick))
-                    Return True
-                End Function,
+                AddressOf ConnectServer,
                 Function()
                     Dim server As ADTConsole.ServerNode = CType(ServerNode(), ADTConsole.ServerNode)
                     If server?.ReportsNode Is Nothing Then Return False
@@ -142,9 +136,7 @@ Partial Public Class ConsoleTests
                     Dim panel As ReportPanel = Find(Of ReportPanel)(TheConsole).Single()
                     reports = Texts(panel.reportView, 0)
                     panel.reportView.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "Job Accounting Report").Selected = True
-                    answer = New System.Windows.Forms.Timer With {.Interval = 200}
-                    AddHandler answer.Tick, answerDialogs
-                    answer.Start()
+                    answer = StartTimer(answerDialogs)
                     TheConsole.BeginInvoke(New Action(AddressOf panel.mnuRunReport.PerformClick))
                     Return True
                 End Function,
@@ -198,18 +190,13 @@ Partial Public Class ConsoleTests
             End Sub
         Try
             RunConsole(
-                Function()
-                    TheConsole.BeginInvoke(New Action(AddressOf TheConsole.mnuConnectServer.PerformClick))
-                    Return True
-                End Function,
+                AddressOf ConnectServer,
                 Function()
                     Dim server As TreeNode = ServerNode()
                     If server Is Nothing OrElse server.Nodes.Count < 2 Then Return False
                     TheConsole.SelectNode(server)
                     Environment.SetEnvironmentVariable("ADTEMPUS_STORE", store & ".empty.xml")
-                    Dim walker As New System.Windows.Forms.Timer With {.Interval = 200}
-                    AddHandler walker.Tick, walk
-                    walker.Start()
+                    StartTimer(walk)
                     TheConsole.BeginInvoke(New Action(AddressOf TheConsole.mnuDataImport.PerformClick))
                     Return True
                 End Function,
@@ -250,16 +237,11 @@ Partial Public Class ConsoleTests
             End Sub
         Try
             RunConsole(
-                Function()
-                    TheConsole.BeginInvoke(New Action(AddressOf TheConsole.mnuConnectServer.PerformClick))
-                    Return True
-                End Function,
+                AddressOf ConnectServer,
                 Function()
                     If ServerNode() Is Nothing Then Return False
                     TheConsole.SelectNode(ServerNode())
-                    answer = New System.Windows.Forms.Timer With {.Interval = 200}
-                    AddHandler answer.Tick, answerDialog
-                    answer.Start()
+                    answer = StartTimer(answerDialog)
                     TheConsole.BeginInvoke(New Action(AddressOf TheConsole.cmCreateTemplate.PerformClick))
                     Return True
                 End Function,

@@ -113,6 +113,19 @@ Public Class ConsoleTests
         If failure IsNot Nothing Then Throw failure
     End Sub
 
+    ' The first step: File > Connect Server, posted, since Mono fires no tick while a tick's handler waits in a dialog.
+    Private Shared Function ConnectServer() As Boolean
+        TheConsole.BeginInvoke(New Action(AddressOf TheConsole.mnuConnectServer.PerformClick))
+        Return True
+    End Function
+
+    ' A timer on the calling step's (the console's) thread that calls tick every 200 ms, to answer the dialogs the step opens.
+    Private Shared Function StartTimer(tick As EventHandler) As System.Windows.Forms.Timer
+        StartTimer = New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler StartTimer.Tick, tick
+        StartTimer.Start()
+    End Function
+
     Private Function ServerNode() As TreeNode
         Return FindNode(FindNode(TheConsole.consoleTree.Nodes, "adTempus Servers").Nodes, Environment.MachineName)
     End Function
@@ -126,11 +139,7 @@ Public Class ConsoleTests
         Dim queues As String() = Nothing
 
         RunConsole(
-            Function()
-                ' Posted, since Mono fires no tick while a tick's handler waits in a dialog.
-                TheConsole.BeginInvoke(New Action(AddressOf TheConsole.mnuConnectServer.PerformClick))
-                Return True
-            End Function,
+            AddressOf ConnectServer,
             Function()
                 Dim server As TreeNode = ServerNode()
                 If server Is Nothing OrElse FindNode(server.Nodes, "Jobs") Is Nothing Then Return False
