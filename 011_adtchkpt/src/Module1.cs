@@ -155,8 +155,9 @@ namespace adtchkpt
 
                 // Are we dealing with a commandline option?
                 // these are options starting with a -  or /
-                if ((CurrArg.ToCharArray()[0] == '-') |
-                    (CurrArg.ToCharArray()[0] == '/'))
+                if ((CurrArg.Length > 0) &&
+                    ((CurrArg.ToCharArray()[0] == '-') |
+                     (CurrArg.ToCharArray()[0] == '/')))
                 {
 
                     int j;

@@ -51,6 +51,8 @@ public class AdtChkptTests
         Assert.Equal("Loaded", instance.LastCheckpoint);
         Assert.Equal(2, AdtChkpt("-q -i " + instance.OID + " Started Loaded", out _));
         Assert.Equal(0, AdtChkpt("-q -i " + instance.OID + " Started", out _));
+        // An empty argument, as from an empty shell variable, is a candidate like any other.
+        Assert.Equal(2, AdtChkpt("-q -i " + instance.OID + " \"\" Loaded", out _));
     }
 
     [Fact]
