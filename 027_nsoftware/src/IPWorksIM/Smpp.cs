@@ -38,9 +38,9 @@ namespace nsoftware.IPWorksIM
 		internal SmppEngine obj;
 
 		/// <summary>
-		/// These indexers are returned as they stand by the RecipientAddress and RecipientType
-		/// properties, and their setters replace them with whatever the caller assigns, including
-		/// null.
+		/// These indexers are returned by the RecipientAddress and RecipientType properties, which
+		/// create one bound to obj when none is set, and their setters replace them with whatever
+		/// the caller assigns, including null.
 		/// </summary>
 		private RecipientAddressIndexer _RecipientAddress;
 		private RecipientTypeIndexer _RecipientType;
@@ -375,6 +375,8 @@ namespace nsoftware.IPWorksIM
 		public class RecipientAddressIndexer
 		{
 			private SmppEngine obj;
+			public RecipientAddressIndexer() {}
+			internal RecipientAddressIndexer(SmppEngine obj) { this.obj = obj; }
 			/// <summary>
 			/// The index is passed straight to the engine; out-of-range indexes surface as
 			/// IPWorksIMException only if the engine raises a CoreException.
@@ -410,6 +412,7 @@ namespace nsoftware.IPWorksIM
 		{
 			get
 			{
+				if (this._RecipientAddress == null) this._RecipientAddress = new RecipientAddressIndexer(obj);
 				return this._RecipientAddress;
 			}
 			set
@@ -445,6 +448,8 @@ namespace nsoftware.IPWorksIM
 		public class RecipientTypeIndexer
 		{
 			private SmppEngine obj;
+			public RecipientTypeIndexer() {}
+			internal RecipientTypeIndexer(SmppEngine obj) { this.obj = obj; }
 			/// <summary>
 			/// Recipient types are kept as ints by the engine and cast to SmppRecipientTypes on the
 			/// way out, with no check that the value is defined.
@@ -480,6 +485,7 @@ namespace nsoftware.IPWorksIM
 		{
 			get
 			{
+				if (this._RecipientType == null) this._RecipientType = new RecipientTypeIndexer(obj);
 				return this._RecipientType;
 			}
 			set
