@@ -166,7 +166,7 @@ namespace nsoftware.core
 
 		internal static int LastIndexOf(byte[] data, byte[] pattern)
 		{
-			return LastIndexOf(data, pattern, data.Length, - 1);
+			return LastIndexOf(data, pattern, data.Length - 1, - 1);
 		}
 
         internal int LastIndexOf(byte[] pattern, int start)
