@@ -866,7 +866,7 @@ internal class StreamConnection:ipi51a
 		// ensure that the buffer is big enough to contain one more byte than the
 		// desired recieve size. this is necessary to accomodate the response as
 		// it receives the maximum amount of data
-		if (buffer.Length + 1 < maxLineLength)
+		if (buffer.Length < maxLineLength + 1)
 		{
 			byte[] grown=new byte[maxLineLength + 1];
 			
