@@ -714,7 +714,7 @@ namespace nsoftware.core {
             break;
         case 316:
             message = nsoftware.core.j2cs.ipi51f.a("MessageSet cannot be empty for this Action.");
-            storederrorcode = IPPORT_ERROR_MESSAGE_SET_EMPTY;
+            storederrorcode = IPPORT_ERROR_NO_SELECTED_MAILBOX;
             break;
         case 280:
             message = nsoftware.core.j2cs.ipi51f.a("Invalid PartIdx index.");
