@@ -170,10 +170,10 @@ namespace nsoftware.core {
       lock(ip) {
         if(state == StateDisconnected || state == StateDisconnecting) {
           firewallType = value;
-          // The default port is filled in only when none has been set. A tunnel gets 1080; every
-          // other type gets 80.
+          // The default port is filled in only when none has been set. A tunnel gets 80; every
+          // other type gets 1080.
           if(firewallPort == 0) {
-            firewallPort = value == FirewallTunnel ? 1080 : 80;
+            firewallPort = value == FirewallTunnel ? 80 : 1080;
           }
         }
         else {
@@ -587,12 +587,11 @@ namespace nsoftware.core {
         // digit.
         if(line.Length == 0 || line[0] == '\r') {
           try {
-            // A 2xx status opens the tunnel. A 4xx status fails with the status text. Any other
-            // status is ignored here.
+            // A 2xx status opens the tunnel. Any other status fails with the status text.
             if(tunnelStatus[9] == '2') {
               FinishConnect();
             }
-            else if(tunnelStatus[9] == '4') {
+            else {
               throw(new ipi51aa(118, ipi51r.b(tunnelStatus)));
             }
           }
@@ -791,9 +790,9 @@ namespace nsoftware.core {
           if(reply[1] == 0) {
             socks5Step = 4;
             // After the 4-byte header comes the bound address. Type 1 (IPv4) leaves 4 address
-            // bytes plus 2 port bytes, read here as 5 more. Otherwise byte 4 is a name length,
-            // which is read plus 2.
-            socket.c(reply[3] == 1 ? 5 : (reply[4] + 2));
+            // bytes plus 2 port bytes, read here as 5 more. Type 4 (IPv6) leaves 16 plus 2, read
+            // as 17 more. Otherwise byte 4 is a name length, which is read plus 2.
+            socket.c(reply[3] == 1 ? 5 : (reply[3] == 4 ? 17 : (reply[4] + 2)));
           }
           else {
             socks5Step = 0;
