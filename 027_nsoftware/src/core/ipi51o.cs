@@ -34,12 +34,12 @@ byte[] copy=new byte[(int)(length)];j2cs.ipi51v.a((Array)buffer,offset,(Array)co
 }public int o(){int result=format;return result;}public void g(int value){format=value;}public int aa(){int result=totalSize;return result;
 }public void c(int value){}public j2cs.ipi51f n(){j2cs.ipi51f result=fileMode;return result;}public void b(j2cs.ipi51f value){fileMode=
 value!=null?value:ipi51h.l;}private j2cs.ipi51f ShiftAndFill(int start,int keep){j2cs.ipi51v.a((Array)inBuffer,start,(Array)inBuffer,0,keep);int read=input.b(inBuffer,keep,63-
-keep);if(read==-1){read=0;}j2cs.ipi51f text=ipi51r.a(inBuffer,0,read+keep);return text;}internal j2cs.ipi51f ParseUUHeader(){j2cs.ipi51j nameBuilder=null;int pos,rest;
+keep);if(read==-1){read=0;}for(int i=keep+read;i<63;i++){inBuffer[i]=96;}j2cs.ipi51f text=ipi51r.a(inBuffer,0,read+keep);return text;}internal j2cs.ipi51f ParseUUHeader(){j2cs.ipi51j nameBuilder=null;int pos,rest;
 // The header is parsed as a state machine: find "begin ", then read the mode up to a space, then
 // the name up to a newline. When "begin " is not found, the last 5 characters are kept across the
 // refill so a split marker still matches. If only those 5 remain, nothing new was read and the
 // input has no header.
-int state=1;j2cs.ipi51f target=ipi51r.c(decodedData);j2cs.ipi51f text=this.ShiftAndFill(0,0);do{switch(state){case 1:if((pos=text.f("begin "))!=-1){state=
+int state=1;j2cs.ipi51f target=activeOperation==1?ipi51r.c(decodedData):ipi51h.l;j2cs.ipi51f text=this.ShiftAndFill(0,0);do{switch(state){case 1:if((pos=text.f("begin "))!=-1){state=
 2;rest=text.d()-(pos+6);text=this.ShiftAndFill(pos+6,rest);}else{text=this.ShiftAndFill(text.d()-5,5);if(text.d()==5){throw new 
 ipi51aa(1);}}break;case 2:if((pos=text.f(" "))!=-1){fileMode=j2cs.ipi51f.a(text.a(0,pos));state=3;rest=text.d()-(pos+1);nameBuilder=new 
 j2cs.ipi51j();text=this.ShiftAndFill(pos+1,rest);}else{state=1;}break;case 3:if((pos=text.f("\n"))!=-1){rest=text.d()-(pos+1);this.ShiftAndFill(pos+1,rest);
@@ -109,16 +109,16 @@ j2cs.ipi51f.a("begin "),fileMode),j2cs.ipi51f.a(" ")),fileName),ipi51h.o)));int 
 inBuffer[count]=0;outBuffer[0]=(byte)(count+32);readPos=0;writePos=1;while(readPos<count){int value=inBuffer[readPos]>>2;outBuffer[writePos++]=(byte)(value==0?96:
 value+32);value=(inBuffer[readPos]&3)<<4|(inBuffer[readPos+1]&255)>>4;outBuffer[writePos++]=(byte)(value==0?96:value+32);value=(inBuffer[readPos+1]&15)<<2|(inBuffer[
 readPos+2]&255)>>6;outBuffer[writePos++]=(byte)(value==0?96:value+32);value=inBuffer[readPos+2]&63;outBuffer[writePos++]=(byte)(value==0?96:value+32);readPos+=3;}
-// The loop stops at a line that starts with '`', which is a zero-length line. Each group of 4
+// The loop stops at a line that starts with '`' or a space, which is a zero-length line. Each group of 4
 // characters yields 3 bytes, but only count bytes are written. After a line, an LF or a CRLF is
 // skipped, the rest is shifted to the front and the freed tail is refilled. Any failure here,
 // including an index past the buffer, is reported as ipi51aa(1).
 outBuffer[writePos++]=13;outBuffer[writePos++]=10;output.a(outBuffer,0,writePos);}output.a(ipi51r.c(j2cs.ipi51f.a("`\r\nend\r\n")));}internal void DecodeUU(){try{while
-(inBuffer[0]!=96){int count=inBuffer[0]-32;readPos=1;writePos=0;while(writePos<count){int c1,c2,c3,c4;c1=inBuffer[readPos++];c1=c1==96?0:c1-32;c2=
+(inBuffer[0]!=96&&inBuffer[0]!=32){int count=inBuffer[0]-32;readPos=1;writePos=0;while(writePos<count){int c1,c2,c3,c4;c1=inBuffer[readPos++];c1=c1==96?0:c1-32;c2=
 inBuffer[readPos++];c2=c2==96?0:c2-32;outBuffer[writePos++]=(byte)((c1<<2)+(c2>>4));c3=inBuffer[readPos++];c3=c3==96?0:c3-32;outBuffer[writePos++]
 =(byte)((c2<<4)+(c3>>2));c4=inBuffer[readPos++];c4=c4==96?0:c4-32;outBuffer[writePos++]=(byte)((c3<<6)+c4);}output.a(outBuffer,
 0,count);if(inBuffer[readPos]==10){readPos++;}else if(inBuffer[readPos]==13&&inBuffer[readPos+1]==10){readPos+=2;}if(readPos<63){j2cs.ipi51v.a((Array)inBuffer,readPos,(Array)inBuffer,0,63-
-readPos);}input.b(inBuffer,63-readPos,readPos);}}catch(System.Exception){throw new ipi51aa(1);}}private static bool IsQPSafe(int 
+readPos);}int read=input.b(inBuffer,63-readPos,readPos);if(read==-1){read=0;}for(int i=63-readPos+read;i<63;i++){inBuffer[i]=96;}}}catch(System.Exception){throw new ipi51aa(1);}}private static bool IsQPSafe(int 
 ch){bool result=ch>=32&&ch<=60||ch>=62&&ch<=126||ch==9;return result;}private void FlushQPLine(){int breakPos=75;bufferIndex=
 1-bufferIndex;byte[] next=lineBuffers[bufferIndex];if(writePos>76){for(int i=73;i<writePos-2;i++){if(outBuffer[i]==61){breakPos=i;break;}}writePos-=breakPos;j2cs.ipi51v.a(
 (Array)outBuffer,breakPos,(Array)next,0,writePos);outBuffer[breakPos++]=61;}else if(writePos>0){breakPos=writePos;writePos=0;byte last=outBuffer[breakPos-1];if(last==32||last==9){outBuffer[breakPos-1
