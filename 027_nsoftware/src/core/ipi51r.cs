@@ -224,7 +224,7 @@ namespace nsoftware.core
           }
           catch (System.Exception)
           {
-            continue;
+            break;
           }
         }
       }
@@ -362,11 +362,11 @@ namespace nsoftware.core
         {
         }
 
-        // Skips past "?=". One following space is also skipped, so the space between adjacent
-        // encoded words is dropped.
+        // Skips past "?=". One following space is also skipped when another encoded word follows,
+        // so the space between adjacent encoded words is dropped.
         position += 2;
 
-        if (header.b(" ", position) == position)
+        if (header.b(" ", position) == position && header.b("=?", position + 1) == position + 1)
         {
           position++;
         }
@@ -400,6 +400,7 @@ namespace nsoftware.core
 
         if (separator == -1)
         {
+          separator = start;
           break;
         }
 
@@ -490,9 +491,9 @@ namespace nsoftware.core
       }
 
       int found;
-      // The search starts at the current position, and a match at offset 0 also ends the loop. The
-      // leading-dot case above handles the start of the data instead.
-      while ((found = data.c(lineDot, position)) > 0)
+      // The search starts at the current position, and a match at offset 0 is handled too. The
+      // leading-dot case above handles a dot at the very start of the data.
+      while ((found = data.c(lineDot, position)) >= 0)
       {
         output.e(data.b(position, found)).e(lineDot).e(dot);
         position = found + 2;
