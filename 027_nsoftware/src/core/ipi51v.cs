@@ -185,10 +185,10 @@ namespace nsoftware.core {
         }
 
         public void e(int value) {
-            // The upper bound is inclusive, so an index equal to the table length is accepted.
+            // The upper bound is exclusive, so an index equal to the table length is refused.
             // Later indexing of serviceTypes relies on this value.
-            if (value < 0 || value > serviceTypes.Length) {
-                ipi51f description = ipi51f.a("service type must be between 0 and " + serviceTypes.Length);
+            if (value < 0 || value >= serviceTypes.Length) {
+                ipi51f description = ipi51f.a("service type must be between 0 and " + (serviceTypes.Length - 1));
                 throw new ipi51ah(664, description);
             }
             serviceTypeIndex = value;
@@ -226,15 +226,15 @@ namespace nsoftware.core {
         }
 
         public void b(int index, ipi51f address) {
-            // The check accepts an index equal to recipientCount as well as the indices below it.
-            if (index < 0 || index > recipientCount) {
+            // The check accepts only the indices below recipientCount.
+            if (index < 0 || index >= recipientCount) {
                 throw new ipi51ah(666);
             }
             recipients[index] = address;
         }
 
         public ipi51f g(int index) {
-            if (index < 0 || index > recipientCount) {
+            if (index < 0 || index >= recipientCount) {
                 throw new ipi51ah(666);
             }
             ipi51f result = recipients[index];
@@ -242,7 +242,7 @@ namespace nsoftware.core {
         }
 
         public void a(int index, int type) {
-            if (index < 0 || index > recipientCount) {
+            if (index < 0 || index >= recipientCount) {
                 throw new ipi51ah(666);
             }
             if (type != 0 && type != 1) {
@@ -253,7 +253,7 @@ namespace nsoftware.core {
         }
 
         public int b(int index) {
-            if (index < 0 || index > recipientCount) {
+            if (index < 0 || index >= recipientCount) {
                 throw new ipi51ah(666);
             }
             int result = recipientTypes[index];
@@ -682,7 +682,7 @@ namespace nsoftware.core {
         }
 
         /// <summary>
-        /// On disconnect, the bound flag is cleared, and this happens only when a listener exists.
+        /// On disconnect, the bound flag is cleared whether or not a listener exists.
         /// </summary>
         public override void b(ipi51aa error) {
             if (listener != null) {
@@ -692,8 +692,8 @@ namespace nsoftware.core {
                 else {
                     listener.b(0, ipi51f.a("OK."));
                 }
-                bound = false;
             }
+            bound = false;
         }
 
         /// <summary>
