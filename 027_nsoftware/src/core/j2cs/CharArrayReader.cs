@@ -33,9 +33,8 @@ namespace nsoftware.core.j2cs {
     {
       char[] cur = new char[count];
 
-      // The offset passed here applies to the temporary array, which has only count slots, so a
-      // nonzero offset can overrun it.
-      count = Read(cur, offset, count);
+      // The temporary array is filled from its start; the offset applies only to the output array.
+      count = Read(cur, 0, count);
       if (count == -1)
       {
         return -1;
@@ -43,7 +42,7 @@ namespace nsoftware.core.j2cs {
 
       for (int i = 0; i < count; i++)
       {
-        bytes[offset + i] = (byte)cur[offset + i];
+        bytes[offset + i] = (byte)cur[i];
       }
       return count;
     }
