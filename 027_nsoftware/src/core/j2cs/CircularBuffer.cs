@@ -21,6 +21,7 @@ namespace nsoftware.core.j2cs {
     internal CircularBuffer(byte[] data)
     {
       Append(data);
+      empty = length == 0;
     }
 
     public void SetDelimiter(byte[] newDelimiter)
@@ -126,7 +127,7 @@ namespace nsoftware.core.j2cs {
       }
       else if (head == length) 
       {
-        return capacity;
+        return 0;
       }
       else if (head < length) 
       {
