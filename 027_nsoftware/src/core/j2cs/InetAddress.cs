@@ -5,13 +5,13 @@ namespace nsoftware.core.j2cs {
   internal class InetAddress {
 
     /// <summary>
-    /// The local host name is computed but Resolve receives the original host, so an empty host
-    /// reaches Parse and Dns.Resolve as is.
+    /// An empty host is replaced by the local host name, and that name is what Resolve receives,
+    /// so an empty host never reaches Parse and Dns.Resolve as is.
     /// </summary>
     internal static IPAddress GetByNameOrLocal(ConstString host)
     {
       ConstString localHost = host.Length() > 0 ? host : ConstString.Wrap(Dns.GetHostName());
-      return Resolve(host);
+      return Resolve(localHost);
     }
 
     internal static IPAddress GetByName(ConstString host)
