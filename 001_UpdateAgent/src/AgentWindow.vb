@@ -74,6 +74,10 @@ Public Class AgentWindow
         NotifyIcon1.Visible = False
     End Sub
 
+    Private Sub AgentWindow_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
+        NotifyIcon1.Dispose()
+    End Sub
+
     Private Sub AgentWindow_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The form only hosts the tray icon and the worker thread, so it is never shown.
         Me.Hide()
@@ -111,7 +115,7 @@ Public Class AgentWindow
         ' After the viewer closes, the agent exits if it has been disabled. Otherwise it either
         ' closes or checks again at once.
         If Not Settings.AgentEnabled() Then
-            Application.Exit()
+            CloseAgent()
         ElseIf Not keepAgentRunning Then
             CloseAgent()
         Else
