@@ -139,17 +139,18 @@ Public Class Executor
 
         ' SQL Server Agent job procedures live in msdb, so the connection goes there whatever
         ' database the server defaults to.
-        connectionString.Append("Data Source=%1;Database=msdb;")
-        connectionString.Replace("%1", serverName)
+        Dim builder As New SqlClient.SqlConnectionStringBuilder()
+        builder.DataSource = serverName
+        builder.InitialCatalog = "msdb"
         ' If the credential OID is empty, or the profile lookup returned Nothing, userID stays
         ' empty and the connection falls back to Windows authentication.
         If userID.Length > 0 Then
-            connectionString.Append("User ID=%2;Password=%3")
-            connectionString.Replace("%2", userID)
-            connectionString.Replace("%3", password)
+            builder.UserID = userID
+            builder.Password = password
         Else
-            connectionString.Append("Integrated Security=SSPI")
+            builder.IntegratedSecurity = True
         End If
+        connectionString.Append(builder.ConnectionString)
 
         Try
             log.Info("Opening connection to server " & serverName)
@@ -163,6 +164,7 @@ Public Class Executor
             Return
         End Try
 
+        Try
         ' Snapshot the job's last run date and time before starting it, so the wait loop can tell
         ' when this run has finished. A Nothing result means the query failed or returned no rows,
         ' and the job is never started.
@@ -209,6 +211,13 @@ Public Class Executor
         ' Status is checked every 5 seconds.
         While True
             currStatus = GetJobStatus(jobName)
+            If currStatus Is Nothing Then
+                TaskResult = "JobStatusUnknown"
+                TaskSucceeded = False
+                ResultMessage = "adTempus could not read the status of SQL Server job """ & jobName & """"
+                Host.LogMessage(MessageTypeEnum.Information, 12006, ResultMessage)
+                Return
+            End If
             If currStatus.LastRunDate <> status.LastRunDate OrElse
                 currStatus.LastRunTime <> status.LastRunTime Then
 
@@ -246,6 +255,9 @@ Public Class Executor
         End Select
         Host.LogMessage(MessageTypeEnum.Information, 12006, ResultMessage)
 
+        Finally
+            connection.Close()
+        End Try
 
     End Sub
 
