@@ -172,8 +172,8 @@ Public Class AddSecEntity
                 Else
                     thisKey = ".\" & thisEntry.Name
                 End If
-                If Not resolvedNames.Contains(thisKey) Then
-                    resolvedNames.Add(thisKey, thisEntry)
+                resolvedNames.Item(thisKey) = thisEntry
+                If Not NameInText(newText, thisKey) Then
                     If newText.Length > 0 Then newText &= "; "
                     newText &= thisKey
                 End If
@@ -184,6 +184,14 @@ Public Class AddSecEntity
             isValidated = savedIsValidated
         End If
     End Sub
+
+    Private Function NameInText(ByVal text As String, ByVal key As String) As Boolean
+        Dim part As String
+        For Each part In Split(text, ";")
+            If part.Trim() = key Then Return True
+        Next part
+        Return False
+    End Function
 
     Private Sub lookupName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lookupName.TextChanged
         ' Mark that the entered names must be validated again
