@@ -61,10 +61,28 @@ Public Class CreateObjectFromTemplate
 
         Dim matches As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(str, "<[^>]+>.+</[^>]+>")
 
-        If matches.Count > 0 Then Return str
+        If matches.Count > 0 Then Return System.Text.RegularExpressions.Regex.Replace(str, "<[^<>]*>|<", AddressOf SafeTag)
 
         Return "<p>" & System.Net.WebUtility.HtmlEncode(str).Replace(Environment.NewLine, "</p><p>") & "</p>"
 
+    End Function
+
+    ' Plain formatting tags kept from documentation written in HTML; every other tag is dropped.
+    Private Shared ReadOnly AllowedTags() As String = {"p", "br", "b", "i", "u", "em", "strong", "ul", "ol", "li", "h1", "h2", "h3", "h4", "pre", "code", "table", "tr", "td", "th", "div", "span", "a"}
+
+    ' Rebuilds an allowed tag without attributes (a link keeps only an http/https href) and drops
+    ' any other tag, so script, frames, objects and event attributes never reach the page.
+    Private Function SafeTag(ByVal m As System.Text.RegularExpressions.Match) As String
+        If m.Value = "<" Then Return "&lt;"
+        Dim t As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(m.Value, "^<(/?)([a-z][a-z0-9]*)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        If Not t.Success Then Return ""
+        Dim tag As String = t.Groups(2).Value.ToLowerInvariant()
+        If Array.IndexOf(AllowedTags, tag) < 0 Then Return ""
+        If tag = "a" AndAlso t.Groups(1).Value.Length = 0 Then
+            Dim h As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(m.Value, "\shref\s*=\s*[""']?(https?://[^""'\s<>]+)", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            If h.Success Then Return "<a href=""" & System.Net.WebUtility.HtmlEncode(h.Groups(1).Value) & """ target=""_blank"">"
+        End If
+        Return "<" & t.Groups(1).Value & tag & ">"
     End Function
 
 End Class
