@@ -185,6 +185,10 @@ Public Class ListViewAgentItem
 
             SubItems.Add(stError)
         Catch ex As Exception
+            Do While SubItems.Count < 5
+                SubItems.Add("")
+            Loop
+            SubItems.Add(ex.Message)
         End Try
     End Sub
 
