@@ -30,7 +30,8 @@ Public Class DataGridCustomBoolColumn
       g.FillRectangle(backBrush, bounds)
       ' Centres horizontally with a 7-pixel offset: X=100 and Width=40 give 100+20-7=113.
       Dim x As Integer = CInt(bounds.X + bounds.Width / 2.0 - 7.0)
-      If CBool(GetColumnValueAtRow(source, rowNum)) Then
+      Dim cellValue As Object = GetColumnValueAtRow(source, rowNum)
+      If Not IsDBNull(cellValue) AndAlso CBool(cellValue) Then
         ' The image top sits one pixel below the cell top.
         g.DrawImageUnscaled(checkedImage, x, bounds.Y + 1)
       Else
