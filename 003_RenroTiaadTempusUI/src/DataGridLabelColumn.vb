@@ -37,17 +37,17 @@ Friend Class DataGridLabelColumn
 
   Protected Overrides Sub Paint(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal source As CurrencyManager, ByVal rowNum As Integer)
     ' The two overloads without brushes do not clear the background first.
-    DrawText(g, bounds, CStr(GetColumnValueAtRow(source, rowNum)))
+    DrawText(g, bounds, System.Convert.ToString(GetColumnValueAtRow(source, rowNum)))
   End Sub
 
   Protected Overrides Sub Paint(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal source As CurrencyManager, ByVal rowNum As Integer, ByVal alignToRight As Boolean)
-    DrawText(g, bounds, CStr(GetColumnValueAtRow(source, rowNum)))
+    DrawText(g, bounds, System.Convert.ToString(GetColumnValueAtRow(source, rowNum)))
   End Sub
 
   Protected Overrides Sub Paint(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal source As CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As Brush, ByVal foreBrush As Brush, ByVal alignToRight As Boolean)
     ' Clears the cell first so earlier text does not show through.
-    g.FillRegion(backBrush, New Region(bounds))
-    DrawText(g, bounds, CStr(GetColumnValueAtRow(source, rowNum)))
+    g.FillRectangle(backBrush, bounds)
+    DrawText(g, bounds, System.Convert.ToString(GetColumnValueAtRow(source, rowNum)))
   End Sub
 
   ''' <summary>
