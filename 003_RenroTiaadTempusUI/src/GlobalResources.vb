@@ -46,7 +46,7 @@ Public Module GlobalResources
         Dim s, key2 As String
         Dim i As Integer
 
-        s = GetResourceManager().GetString(key)
+        s = GetStringResource(key)
 
         For i = 0 To tokens.GetUpperBound(0)
             key2 = "%" & i + 1
@@ -144,9 +144,9 @@ Public Module GlobalResources
         resStream = asm.GetManifestResourceStream([nameSpace] & "." & resourceName)
         If resStream Is Nothing Then Return ""
 
-        Dim sr As New StreamReader(resStream)
-
-        Return sr.ReadToEnd()
+        Using sr As New StreamReader(resStream)
+            Return sr.ReadToEnd()
+        End Using
     End Function
 
 End Module
