@@ -65,7 +65,7 @@ Public Class JobInventoryReportProvider
 
         Public Function GatherParameters() As Boolean Implements IReportProviderInstance.GatherParameters
             Try
-                Dim dialog As New JobInventoryReportParameters(Context)
+                Using dialog As New JobInventoryReportParameters(Context)
                 ' Passes this instance's own list object, so whatever the dialog places in it is
                 ' the list SetData reports on.
                 dialog.SelectedJobs = Me.SelectedJobs
@@ -77,6 +77,7 @@ Public Class JobInventoryReportProvider
                 End If
 
                 Return True
+                End Using
 
             Catch ex As Exception
                 ErrorHandling.ShowError(ex)
