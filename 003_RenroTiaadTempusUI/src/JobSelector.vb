@@ -47,7 +47,7 @@ Public Class JobSelector
     ''' keeps the previous job.
     ''' </summary>
     Protected Overridable Sub OnSelectButtonClick()
-        Dim myDialog As New dlgSelectJob(Context, permissions)
+        Using myDialog As New dlgSelectJob(Context, permissions)
         myDialog.SelectedJobOID = m_SelectedJobOID
         myDialog.ExcludedJobs = ExcludedJobs
         If myDialog.ShowDialog(Me) = DialogResult.OK Then
@@ -56,6 +56,7 @@ Public Class JobSelector
             jobName.Text = m_SelectedJob.GetDescription
             RaiseSelectionChanged()
         End If
+        End Using
     End Sub
 
     Private Sub btnSelectJob_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectJob.Click
@@ -77,6 +78,7 @@ Public Class JobSelector
             ' Nothing or an empty string clears the OID and the shown name but does not raise
             ' SelectionChanged.
             If Value Is Nothing OrElse Value.Length = 0 Then
+                m_SelectedJob = Nothing
                 m_SelectedJobOID = ""
                 jobName.Text = ""
             Else
