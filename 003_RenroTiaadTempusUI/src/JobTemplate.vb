@@ -88,7 +88,8 @@ Public Class JobTemplate
             Return transform
         End If
         Dim primaryObjectOID As String = XMLUtilities.GetXMLAttribute(objectsElement, "primaryObject")
-        Dim nameElement As XmlElement = CType(objectsElement.SelectSingleNode("object[oid='" & primaryObjectOID & "']/content/name"), XmlElement)
+        Dim workElement As XmlElement = CType(objectsElement.CloneNode(True), XmlElement)
+        Dim nameElement As XmlElement = CType(workElement.SelectSingleNode("object[oid='" & primaryObjectOID & "']/content/name"), XmlElement)
         If nameElement IsNot Nothing Then
             ' Prepends "{Template <ID>}" to the primary object's name. This must happen before
             ' the InnerXml copy below, or the prefix would not reach the output.
@@ -97,7 +98,7 @@ Public Class JobTemplate
 
         Dim strOid As String
         Dim strNewOid As String
-        Dim objectTransportXml As New StringBuilder(objectsElement.InnerXml)
+        Dim objectTransportXml As New StringBuilder(workElement.InnerXml)
         Dim oidNodes As XmlNodeList = objectsElement.SelectNodes("object/oid")
         Dim element As XmlElement
         For Each element In oidNodes
@@ -122,10 +123,12 @@ Public Class JobTemplate
 
         Dim tempVariable As JobTemplateVariable
         ' Runs after the OID rewrite, so a value containing an old OID is not rewritten.
-        ' StringBuilder.Replace throws on an empty TextToReplace. An empty Value deletes the
+        ' Variables with an empty TextToReplace are skipped. An empty Value deletes the
         ' placeholder text.
         For Each tempVariable In Variables
-            objectTransportXml.Replace(tempVariable.TextToReplace, tempVariable.Value)
+            If Not String.IsNullOrEmpty(tempVariable.TextToReplace) Then
+                objectTransportXml.Replace(tempVariable.TextToReplace, tempVariable.Value)
+            End If
         Next
 
         Dim schemaVersion As String = XMLUtilities.GetXMLAttribute(objectsElement, "schemaVersion")
@@ -162,6 +165,7 @@ Public Class JobTemplate
         Dim strClass As String
         Dim objectNodes As XmlNodeList = srcObjects.SelectNodes("object")
         Dim element As XmlElement
+        Dim removeList As New List(Of XmlElement)
         For Each element In objectNodes
             strClass = XMLUtilities.GetXMLAttribute(element, "ClassName")
             Select Case strClass
@@ -169,9 +173,12 @@ Public Class JobTemplate
                 ' credentials and status are cleared, and group and queue references are
                 ' reset, below.
                 Case "CredentialProfile", "JobQueue", "JobGroup", "JobStatus"
-                    element.ParentNode.RemoveChild(element)
+                    removeList.Add(element)
                     Continue For
             End Select
+        Next
+        For Each element In removeList
+            element.ParentNode.RemoveChild(element)
         Next
 
         ' Then clear appropriate references

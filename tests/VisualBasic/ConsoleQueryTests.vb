@@ -260,6 +260,10 @@ Partial Public Class ConsoleTests
             Assert.Equal("{Template " & template.ID & "}Good", made.Name)
             Assert.True(made.Group.IsRootGroup)
             Assert.Equal("/bin/true", CType(made.Steps(0).Task, ProgramExecutionTask).ExecutionTarget)
+            ' A second job from the same template is named alike, and a variable with no text to replace is passed over.
+            Assert.Equal(made.Name, CType(manager.CreateInstance(template, Connection().Context), Job).Name)
+            template.Variables.Add(New JobTemplateVariable())
+            Assert.NotNull(manager.CreateInstance(template, Connection().Context))
         Finally
             File.Delete(Path.Combine(folder, "Good.xml"))
         End Try
