@@ -101,7 +101,12 @@ Public Class JobTreeView
                     remainingJobs.Add(newJob.OID, newJob)
                     If existingJobs.ContainsKey(newJob.OID) Then
                         Dim updateJob As JobNode = CType(existingJobs.Item(newJob.OID), JobNode)
-                        updateJob.Refresh()
+                        Dim wasSelected As Boolean = updateJob.IsSelected
+                        Dim newNode As JobNode = New JobNode(newJob)
+                        newNode.Checked = updateJob.Checked
+                        Me.Nodes.Insert(updateJob.Index, newNode)
+                        Me.Nodes.Remove(updateJob)
+                        If wasSelected AndAlso newNode.TreeView IsNot Nothing Then newNode.TreeView.SelectedNode = newNode
                     Else
                         Me.Nodes.Add(New JobNode(CType(thisJob, IJob)))
                     End If
