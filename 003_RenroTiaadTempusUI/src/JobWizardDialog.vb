@@ -133,6 +133,7 @@ Public Class JobWizardDialog
         ' and its result becomes the wizard's DialogResult.
         Me.Hide()
         Me.DialogResult = dlgEdit.ShowDialog(Owner)
+        dlgEdit.Dispose()
         Me.Close()
     End Sub
 
