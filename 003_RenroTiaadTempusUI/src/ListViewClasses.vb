@@ -168,7 +168,7 @@ Public Class ListViewJobItem
                 JobStatusEnum.Completed_RetriesExhausted, _
                 JobStatusEnum.Completed_TimeExpired, _
                 JobStatusEnum.Completed_NeverRun
-              MyBase.ImageIndex = ActiveJobIconIndex
+              MyBase.ImageIndex = 0
 
             Case Else
               MyBase.ImageIndex = 0
