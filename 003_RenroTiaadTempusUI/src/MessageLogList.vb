@@ -274,7 +274,11 @@ Public Class MessageLogList
         If lvJobEvents.SelectedItems.Count > 0 Then
             Dim Item As ListViewJobEventItem = CType(lvJobEvents.SelectedItems(0), ListViewJobEventItem)
             detail = New dlgEventDetail(Connection, Item.ev)
-            detail.ShowDialog()
+            Try
+                detail.ShowDialog()
+            Finally
+                detail.Dispose()
+            End Try
         End If
     End Sub
 
