@@ -141,6 +141,7 @@ Public Module ObjectEditor
 
             Case ClassIDEnum.CredentialProfile
                 With New dlgCredentialProfile(dlgCredentialProfile.CredentialActionEnum.EditCredentials, obj, connection)
+                    .isReadOnly = isReadOnly
                     Return .ShowDialog()
                 End With
             Case ClassIDEnum.Job
@@ -196,7 +197,7 @@ Public Module ObjectEditor
     End Function
 
     ''' <summary>
-    ''' Shows what refers to targetObject, for viewing only. If an exception occurs it is swallowed,
+    ''' Shows what refers to targetObject, for viewing only. If an exception occurs it is shown,
     ''' and the result is the default DialogResult.None.
     ''' </summary>
     Public Function ShowObjectReferences(ByVal connection As ClientContext, ByVal targetObject As RenroTia.adTempus.Client.IADTObject, ByVal parentWindow As IWin32Window) As DialogResult
@@ -225,7 +226,7 @@ Public Module ObjectEditor
             End With
 
         Catch ex As Exception
-            'ignore
+            ShowError(ex.Message)
         Finally
             utils.ReleaseCOMObject(schedulerLock)
             UI_Utilities.ShowHourglass(False)
@@ -263,7 +264,7 @@ Public Module ObjectEditor
             End With
 
         Catch ex As Exception
-            'ignore
+            ShowError(ex.Message)
         Finally
             utils.ReleaseCOMObject(schedulerLock)
             UI_Utilities.ShowHourglass(False)
@@ -314,7 +315,7 @@ Public Module ObjectEditor
             End With
 
         Catch ex As Exception
-            'ignore
+            ShowError(ex.Message)
         Finally
             utils.ReleaseCOMObject(schedulerLock)
             UI_Utilities.PopWaitCursor()
@@ -353,7 +354,7 @@ Public Module ObjectEditor
             End With
 
         Catch ex As Exception
-            'ignore
+            ShowError(ex.Message)
         Finally
             utils.ReleaseCOMObject(schedulerLock)
             UI_Utilities.ShowHourglass(False)

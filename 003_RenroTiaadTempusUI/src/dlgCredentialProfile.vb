@@ -24,7 +24,7 @@ Public Class dlgCredentialProfile
     Private connection As ClientContext
     Private m_VerifyAccount As Boolean = True
     Private allProfiles As New Dictionary(Of String, CredentialProfile)
-    Private isReadOnly As Boolean = False
+    Friend isReadOnly As Boolean = False
 
     Public Sub New(ByVal action As CredentialActionEnum, ByVal credentialProfile As CredentialProfile, ByVal ClientContext As ClientContext)
         Me.InitializeComponent()
@@ -290,8 +290,8 @@ Public Class dlgCredentialProfile
                     Me.password.Select()
 
                 Case CredentialActionEnum.EditCredentials
-                    ' Without ModifyAttributes the dialog becomes view-only and OK is disabled.
-                    If Not Me.credentials.CanPerform(SecurityActionsEnum.ModifyAttributes) Then
+                    ' Opened read-only, or without ModifyAttributes, the dialog becomes view-only and OK is disabled.
+                    If Me.isReadOnly OrElse Not Me.credentials.CanPerform(SecurityActionsEnum.ModifyAttributes) Then
                         Me.isReadOnly = True
                         Me.OK_Button.Enabled = False
                         Me.domain.Enabled = False
