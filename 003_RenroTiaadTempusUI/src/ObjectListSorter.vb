@@ -16,7 +16,7 @@ Public Class ObjectListSorter
             If y Is Nothing Then Return 0
             Return -1
         ElseIf y Is Nothing Then
-            Return -1
+            Return 1
         End If
 
         ' x and y already neither null
