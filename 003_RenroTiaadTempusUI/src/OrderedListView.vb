@@ -171,6 +171,7 @@ Public Class OrderedListView
         btnDelete.Enabled = False
         btnMoveDown.Enabled = False
         btnMoveUp.Enabled = False
+        btnAdd.Enabled = Not IsReadOnly
 
         If SelectedIndex < 0 Then Exit Sub
         btnEdit.Enabled = True
