@@ -17,7 +17,7 @@ Public Module RecipientEditor
                 Return dlg.DialogResult
             Case CS.ClassIDEnum.wfNotificationAddress
                 Dim dlg = New dlgNotificationAddress(connection, recipient)
-                dlg.isReadOnly = True
+                If isReadOnly Then dlg.isReadOnly = True
                 dlg.ShowDialog(parent)
                 Return dlg.DialogResult
             Case CS.ClassIDEnum.wfNotificationGroup
