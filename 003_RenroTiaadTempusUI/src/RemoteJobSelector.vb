@@ -43,9 +43,9 @@ Public Class RemoteJobSelector
 
         If dlg.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
 
-        ' This assigns the field, not SelectedServerName, so m_SelectedServer is not looked up
+        ' This assigns SelectedServerName, so m_SelectedServer is looked up
         ' again here.
-        m_ComputerName = dlg.SelectedServerName
+        SelectedServerName = dlg.SelectedServerName
         Me.jobName.Text = dlg.SelectedJob.GetDescription
         m_SelectedJobOID = dlg.SelectedJob.OID
         m_SelectedJob = dlg.SelectedJob
