@@ -77,7 +77,11 @@ Public Class ReportManager
             ' error ends the registry scan quietly, keeping reports already loaded.
             For Each keyname In key.GetSubKeyNames
                 subKey = key.OpenSubKey(keyname, False)
-                value = CStr(subKey.GetValue("", ""))
+                Try
+                    value = CStr(subKey.GetValue("", ""))
+                Finally
+                    If subKey IsNot Nothing Then subKey.Close()
+                End Try
                 If value.Length > 0 Then
                     LoadReportDefinitions(value, True)
                 End If
@@ -85,6 +89,8 @@ Public Class ReportManager
 
         Catch ex As Exception
             '' registry scan just failed
+        Finally
+            key.Close()
         End Try
     End Sub
 
