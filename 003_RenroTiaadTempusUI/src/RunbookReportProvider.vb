@@ -80,10 +80,11 @@ Implements IReportProvider
         '''</summary>
         Public Function GatherParameters() As Boolean Implements IReportProviderInstance.GatherParameters
             Try
-                Dim dlg As New RunbookReportParameters(context, Me)
-                ' Any result other than OK, including Cancel, stops generation.
-                If dlg.ShowDialog <> DialogResult.OK Then Return False
-                Return True
+                Using dlg As New RunbookReportParameters(context, Me)
+                    ' Any result other than OK, including Cancel, stops generation.
+                    If dlg.ShowDialog <> DialogResult.OK Then Return False
+                    Return True
+                End Using
             Catch ex As Exception
                 ' Errors raised by the dialog are shown here and treated as a cancel.
                 ShowError(ex, Nothing)
