@@ -11,10 +11,11 @@ Module SMSProviderImport
     Public Function ImportProvider(ByVal parent As Form, ByVal provider As IMessagingServiceProvider, ByVal providertype As MessagingServiceTypeEnum) As Boolean
         Try
             ' get the provider import node
-            Dim dlg As New dlgSMSProviderImport(providertype)
-            If dlg.ShowDialog(parent) <> DialogResult.OK Then Return False
+            Using dlg As New dlgSMSProviderImport(providertype)
+                If dlg.ShowDialog(parent) <> DialogResult.OK Then Return False
 
-            Return ImportProvider(dlg.selectedNode, provider)
+                Return ImportProvider(dlg.selectedNode, provider)
+            End Using
         Catch ex As Exception
             ShowError(ex, parent)
             Return False
