@@ -103,12 +103,13 @@ Public Class ScriptEditor
     End Sub
 
     Private Sub btnAddAssembly_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddAssembly.Click
-        Dim addAssemblyDialog As New dlgAddAssemblyReference(Me.Connection)
-        If addAssemblyDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            For Each item As dlgAddAssemblyReference.AssemblyItem In addAssemblyDialog.SelectedAssemblies
-                AddAssembly(item.ReferenceName)
-            Next
-        End If
+        Using addAssemblyDialog As New dlgAddAssemblyReference(Me.Connection)
+            If addAssemblyDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                For Each item As dlgAddAssemblyReference.AssemblyItem In addAssemblyDialog.SelectedAssemblies
+                    AddAssembly(item.ReferenceName)
+                Next
+            End If
+        End Using
     End Sub
 
     Private Sub btnRemoveAssembly_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRemoveAssembly.Click
@@ -632,8 +633,9 @@ Public Class ScriptEditor
     End Sub
 
     Private Sub GoToLineToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GoToLineToolStripMenuItem.Click
-        Dim goToLineForm As New GoToLineForm(Me.SyntaxEditor1)
-        goToLineForm.ShowDialog(Me)
+        Using goToLineForm As New GoToLineForm(Me.SyntaxEditor1)
+            goToLineForm.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub ToolStripMenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem7.Click, btnRevertToTemplate.Click
