@@ -105,7 +105,7 @@ Public Class ServerConnection
                 End If
             Next
         Catch ex As Exception
-
+            Return Nothing
         End Try
         Return ret
     End Function
@@ -121,12 +121,14 @@ Public Class ServerConnection
     End Function
 
     Public Sub SaveSettings()
-        Dim regKey As RegistryKey
+        Dim regKey As RegistryKey = Nothing
         Try
             regKey = settings.GetSettings.UserSettings("Connections")
             SaveTo(regKey)
         Catch ex As Exception
 
+        Finally
+            If regKey IsNot Nothing Then regKey.Close()
         End Try
     End Sub
 
@@ -139,11 +141,15 @@ Public Class ServerConnection
             k = parentKey.CreateSubKey(m_ServerName)
             k.SetValue("", m_ServerName)
         End If
-        k.SetValue("connectOnStartup", connectOnStartup)
-        If userID <> "" Then
-            k.SetValue("userID", encryption.EncryptString(userID, ek, iv))
-            k.SetValue("password", encryption.EncryptString(password, ek, iv))
-        End If
+        Try
+            k.SetValue("connectOnStartup", connectOnStartup)
+            If userID <> "" Then
+                k.SetValue("userID", encryption.EncryptString(userID, ek, iv))
+                k.SetValue("password", encryption.EncryptString(password, ek, iv))
+            End If
+        Finally
+            k.Close()
+        End Try
     End Sub
 
     Public Function LoadFrom(k As RegistryKey) As Boolean
@@ -166,9 +172,10 @@ Public Class ServerConnection
         If Not Scheduler Is Nothing Then
             Try
                 Scheduler.StopAutoRefresh()
-                Scheduler = Nothing
             Catch ex As Exception
 
+            Finally
+                Scheduler = Nothing
             End Try
         End If
     End Sub
@@ -227,8 +234,9 @@ Public Class ServerConnection
     End Function
 
     Public Function WaitForConnection(ByVal timeout As Integer) As Boolean
-        If backgroundConnectionThread Is Nothing Then Return True
-        Return backgroundConnectionThread.Join(timeout)
+        Dim t As System.Threading.Thread = backgroundConnectionThread
+        If t Is Nothing Then Return True
+        Return t.Join(timeout)
     End Function
 
     Private app As ADTClient.Application
@@ -266,6 +274,7 @@ Public Class ServerConnection
         End If
 
         Scheduler.PrimeCache()
+        m_connectionFailed = False
 
         RaiseEvent ServerConnected()
         Return True
@@ -273,6 +282,8 @@ Public Class ServerConnection
 
     Public Function Duplicate() As ServerConnection
         Dim ret As New ServerConnection(m_Manager, Me.Host(), m_ServerName)
+        ret.userID = userID
+        ret.password = password
         ret.ConnectWithThrow(m_Application)
         Return ret
     End Function
