@@ -94,6 +94,7 @@ Public Module UI_Utilities
         item = list.SelectedItem
         list.Items.RemoveAt(index)
         list.Items.Insert(index, item)
+        list.SelectedItem = item
     End Sub
 
     Public Sub RefreshListText(ByVal list As ComboBox)
@@ -104,6 +105,7 @@ Public Module UI_Utilities
         item = list.SelectedItem
         list.Items.RemoveAt(index)
         list.Items.Insert(index, item)
+        list.SelectedItem = item
         list.EndUpdate()
     End Sub
 
