@@ -28,10 +28,11 @@ Public Module Validation
             ' result the user picks in the viewer.
             If errors.Count = 0 Then Return System.Windows.Forms.DialogResult.OK
 
-            Dim mv As New MessageViewer(errors, Nothing, ErrorHandling.GetMessageLookupInfo(Nothing))
-            ' Lets the user continue past warnings from the viewer.
-            mv.ShowIgnoreForWarnings = True
-            Return mv.ShowDialog
+            Using mv As New MessageViewer(errors, Nothing, ErrorHandling.GetMessageLookupInfo(Nothing))
+                ' Lets the user continue past warnings from the viewer.
+                mv.ShowIgnoreForWarnings = True
+                Return mv.ShowDialog
+            End Using
         Catch ex As Exception
             ErrorHandling.ShowError(ex, Nothing)
             Return Windows.Forms.DialogResult.Cancel
