@@ -52,6 +52,7 @@ Public Class WizardManager
         Dim vKey As RegistryKey = Registry.LocalMachine.OpenSubKey(registryKeyName, False)
         If Not vKey Is Nothing Then
             registryKeyName = CStr(vKey.GetValue("VersionSettings", registryKeyName))
+            vKey.Close()
         End If
         registryKeyName += "\Wizards"
     End Sub
@@ -76,9 +77,20 @@ Public Class WizardManager
         Try
             For Each s As String In root.GetSubKeyNames
                 Dim theKey As RegistryKey = root.OpenSubKey(s, False)
-                LoadWizard(theKey)
+                Try
+                    LoadWizard(theKey)
+                Catch ex As Exception
+                    log.Error("Failed to load wizard " + s, ex)
+                Finally
+                    If Not theKey Is Nothing Then
+                        theKey.Close()
+                    End If
+                End Try
             Next
         Catch ex As Exception
+            log.Error("Failed to read wizard keys", ex)
+        Finally
+            root.Close()
         End Try
     End Sub
 
