@@ -120,6 +120,7 @@ Public Class ScheduleType
     Private Sub SetStartupTrigger()
         startupTrigger.Delay = 2
 
+        RemoveStartupTrigger()
         Job.Triggers.Add(startupTrigger)
     End Sub
 
@@ -127,6 +128,7 @@ Public Class ScheduleType
         ' Clearing first means going Back and pressing Next again rebuilds the schedule instead of
         ' adding a second one.
         scheduleTrigger.Schedules.RemoveAll()
+        RemoveScheduleTrigger()
         Job.Triggers.Add(scheduleTrigger)
 
         Dim cSched As RenroTia.adTempus.Client.Schedule
@@ -179,6 +181,7 @@ Public Class ScheduleType
         Dim cDateSched As RenroTia.adTempus.Client.DateSchedule = Context.Scheduler.CreateObject(ClassIDEnum.adDateSchedule)
         cSched.DateSchedule = cDateSched
 
+        RemoveScheduleTrigger()
         Job.Triggers.Add(scheduleTrigger)
 
         ' associate a date with this scheduletrigger
@@ -222,6 +225,7 @@ Public Class ScheduleType
         Dim cDateSched As RenroTia.adTempus.Client.DateSchedule = Context.Scheduler.CreateObject(ClassIDEnum.adDateSchedule)
         cSched.DateSchedule = cDateSched
 
+        RemoveScheduleTrigger()
         Job.Triggers.Add(scheduleTrigger)
 
         ' associate a date with this scheduletrigger
@@ -318,6 +322,7 @@ Public Class ScheduleType
         ' Cleared so a repeated Next click replaces the one-time schedule instead of adding
         ' another.
         scheduleTrigger.Schedules.RemoveAll()
+        RemoveScheduleTrigger()
         Job.Triggers.Add(scheduleTrigger)
 
         Dim cSched As RenroTia.adTempus.Client.Schedule = Context.Scheduler.CreateObject(ClassIDEnum.adSchedule)
