@@ -76,7 +76,7 @@ Public Class dlgAddAssemblyReference
         If remote Then
 
 
-            Dim fd As New dlgRemoteFileBrowse(Me.connection)
+            Using fd As New dlgRemoteFileBrowse(Me.connection)
 
             fd.Filter = "Component Files (*.dll;*.tlb;*.olb;*.ocx;*.exe;*.manifest)|*.dll;*.tlb;*.olb;*.ocx;*.exe;*.manifest|All Files|*.*"
             fd.FilterIndex = 1
@@ -97,6 +97,7 @@ Public Class dlgAddAssemblyReference
                 anItem.Selected = True
             Catch exp As Exception
             End Try
+            End Using
 
         Else
 
@@ -115,12 +116,13 @@ Public Class dlgAddAssemblyReference
             Try
                 Dim asmbly As System.Reflection.Assembly
                 ' LoadFile loads the file into this process. Files that are not .NET assemblies,
-                ' such as .tlb or .ocx, throw here and are dropped without any message.
+                ' such as .tlb or .ocx, throw here and the error message is shown.
                 asmbly = System.Reflection.Assembly.LoadFile(opfd.FileName)
                 Dim anItem As New AssemblyItem(asmbly, opfd.FileName)
                 Me.assemblyList.Items.Add(anItem)
                 anItem.Selected = True
             Catch exp As Exception
+                MessageBox.Show(Me, exp.Message, "Select Component", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
         End If
@@ -190,8 +192,8 @@ Public Class dlgAddAssemblyReference
         'Procedure:  AddFromRegKey
         ' Purpose:  Adds entries in list from a registry location
         '------------------------------------------------------------------------
-        Dim key As RegistryKey
-        Dim subkey As RegistryKey
+        Dim key As RegistryKey = Nothing
+        Dim subkey As RegistryKey = Nothing
         Dim subkeyName As String
         Try
             ' The key is opened read-only, and a missing key adds nothing.
@@ -200,14 +202,23 @@ Public Class dlgAddAssemblyReference
                 Return
             End If
             For Each subkeyName In key.GetSubKeyNames()
-                subkey = key.OpenSubKey(subkeyName)
-                ' The folder path is the subkey's default value. Because the Try wraps the whole
-                ' loop, one failing subkey ends the loop and later subkeys are skipped.
-                AddAssembliesFromFolder( _
-                CType(subkey.GetValue(""), String), list, False)
+                Try
+                    subkey = Nothing
+                    subkey = key.OpenSubKey(subkeyName)
+                    ' The folder path is the subkey's default value. A failing subkey is
+                    ' skipped and the loop goes on with the later subkeys.
+                    AddAssembliesFromFolder( _
+                    CType(subkey.GetValue(""), String), list, False)
+                Catch subExp As Exception
+                    '// silently fail...
+                Finally
+                    If subkey IsNot Nothing Then subkey.Close()
+                End Try
             Next subkeyName
         Catch exp As Exception
             '// silently fail...
+        Finally
+            If key IsNot Nothing Then key.Close()
         End Try
     End Sub
 
