@@ -267,7 +267,7 @@ Public Class dlgCredentialProfile
                     Me.TabControl1.TabPages.Remove(Me.tabSecurity)
                     Me.Text = "Authorize User Credentials"
 
-                    Me.password.Select()
+                    Me.passwordConfirm.Select()
 
                 Case CredentialActionEnum.ChangePassword
                     'don't allow changing the username on a change password operation
