@@ -124,6 +124,8 @@ Public Class dlgEditScheduleTrigger
         Dim i As Integer
         For i = 0 To scheduleList.Items.Count - 1
             CType(scheduleList.Items(i), ADTObjectHolder).prefix = "Schedule " & i + 1 & ": "
+            ' Setting the item again makes the list redraw its text with the new prefix.
+            scheduleList.Items(i) = scheduleList.Items(i)
         Next
     End Sub
 
