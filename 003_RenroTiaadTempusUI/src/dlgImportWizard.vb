@@ -322,7 +322,7 @@ Public Class dlgImportWizard
             Me.Invoke(ParseComplete, True)
         Catch tex As ThreadAbortException
             parseThread = Nothing
-            GoToPage(Me.PageSelectSource)
+            Me.BeginInvoke(New MethodInvoker(AddressOf ReturnToSourcePage))
 
         Catch ex As Exception
             ErrorHandling.ShowError(ex, Me)
@@ -331,6 +331,10 @@ Public Class dlgImportWizard
     End Sub
 
     Private Sub CheckObjectStatus()
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(AddressOf CheckObjectStatus))
+            Exit Sub
+        End If
 
         ' Each object goes into exactly one list. Saved wins over ready, and ready wins over
         ' errors. An empty import shows the all-successful label with Finish enabled.
@@ -386,6 +390,7 @@ Public Class dlgImportWizard
                     If Not r.Validate() Then Return False
                     ao.Save()
                 Catch ex As Exception
+                    ErrorHandling.ShowError(ex, Me)
                     Return False
                 End Try
             End If
@@ -461,8 +466,7 @@ Public Class dlgImportWizard
             ' Sort the list of objects
             importedObjects.Sort()
 
-            Me.DataGridView2.AutoGenerateColumns = False
-            Me.DataGridView2.DataSource = importedObjects
+            Me.Invoke(New MethodInvoker(AddressOf BindResultsGrid))
             UI_Utilities.ShowHourglass(False)
             Me.Invoke(ImportComplete, True)
         Catch tex As ThreadAbortException
@@ -474,6 +478,18 @@ Public Class dlgImportWizard
         End Try
     End Sub
 
+
+    Private Sub BindResultsGrid()
+        Me.DataGridView2.AutoGenerateColumns = False
+        Me.DataGridView2.DataSource = importedObjects
+    End Sub
+
+    ' Runs on the UI thread and does nothing if the wizard has already left the scan page.
+    Private Sub ReturnToSourcePage()
+        If Wizard.SelectedPage Is PageScanFile Then
+            GoToPage(Me.PageSelectSource)
+        End If
+    End Sub
 
     Private Sub PopulateObjectSelector()
         Dim i As Integer
@@ -535,6 +551,7 @@ Public Class dlgImportWizard
         Dim r As ImportResult
         Dim column As String
         ' Under Option Compare Text these name comparisons ignore case.
+        If e.RowIndex < 0 Then Exit Sub
         column = DataGridView2.Columns(e.ColumnIndex).Name
         If column = "ObjectMessages" Then
             r = Me.DataGridView2.Rows(e.RowIndex).DataBoundItem
@@ -544,7 +561,7 @@ Public Class dlgImportWizard
             ' List(Of T) raises no change notifications, so the grid is refreshed by hand after an
             ' edit.
             If ObjectEditor.EditObject(context, r.Object, True, False) = Windows.Forms.DialogResult.OK Then
-                r.Messages.Clear()
+                r.Validate()
                 Me.DataGridView2.Refresh()
                 CheckObjectStatus()
             End If
