@@ -117,6 +117,7 @@ Public Class dlgMSNProvider
                 btnOK.Enabled = True
             Else
                 isReadOnly = True
+                btnOK.Enabled = False
             End If
             If provider.CanPerform(SecurityActionsEnum.ChangeSecurity) Then
                 SecurityTab1.AllowChanges = True
