@@ -66,7 +66,7 @@ Public Class dlgProcessTerminateTask
 
             Me.responses.SaveTo(jobStep.Responses)
             Me.conditions.Save()
-            task.ProcessName = Me.processName.Text
+            If task IsNot Nothing Then task.ProcessName = Me.processName.Text
 
             If task Is Nothing Then
             ElseIf ValidateObject(task) <> Windows.Forms.DialogResult.OK Then
