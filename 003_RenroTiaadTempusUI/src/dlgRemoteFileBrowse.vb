@@ -391,6 +391,7 @@ Public Class dlgRemoteFileBrowse
             OK_Button.Enabled = True
             ' In folder mode, FileName returns the folder's full path.
             m_selectedFile = DirectCast(TreeView1.SelectedNode, DirectoryNode).FullName()
+            If m_selectedFile.EndsWith(":") Then m_selectedFile &= "\"
         End If
     End Sub
 
