@@ -43,7 +43,7 @@ Partial Public Class dlgSNPPProvider
 
     ''' <summary>
     ''' This fills only the general tab. Firewall fields and the service password are loaded in
-    ''' dlg_Load, so an import does not refresh them.
+    ''' dlg_Load; the import handler refreshes the service password itself.
     ''' </summary>
     Private Sub SetValues()
 
@@ -200,11 +200,14 @@ Partial Public Class dlgSNPPProvider
             Else
 
                 isReadOnly = True
+                btnOK.Enabled = False
 
             End If
 
             If provider.CanPerform(Client.SecurityActionsEnum.ChangePermissions) Then
                 SecurityTab1.AllowChanges = True
+            Else
+                SecurityTab1.AllowChanges = False
             End If
 
         Catch ex As System.Exception
@@ -238,6 +241,8 @@ Partial Public Class dlgSNPPProvider
             If Not SMSProviderImport.ImportProvider(Me, provider, Client.MessagingServiceTypeEnum.SNPP) Then Exit Sub
 
             SetValues()
+
+            servicePassword.Text = provider.Password
 
         Catch ex As System.Exception
             ErrorHandling.ShowError(ex, Me)
