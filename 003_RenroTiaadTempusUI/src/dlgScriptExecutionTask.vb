@@ -209,13 +209,14 @@ Public Class dlgScriptExecutionTask
                 scriptFileName.Text = selectDialog.FileName
             End If
         Else
-            Dim fsel As New dlgRemoteFileBrowse(Connection)
-            fsel.Filter = "Script Files (*.vbs; *.js)|*.vbs; *.js|All Files|*.*"
-            fsel.FilterIndex = 1
-            fsel.Title = "Select Execution Target"
-            If fsel.ShowDialog(Me) = DialogResult.OK Then
-                scriptFileName.Text = fsel.FileName
-            End If
+            Using fsel As New dlgRemoteFileBrowse(Connection)
+                fsel.Filter = "Script Files (*.vbs; *.js)|*.vbs; *.js|All Files|*.*"
+                fsel.FilterIndex = 1
+                fsel.Title = "Select Execution Target"
+                If fsel.ShowDialog(Me) = DialogResult.OK Then
+                    scriptFileName.Text = fsel.FileName
+                End If
+            End Using
         End If
     End Sub
 
