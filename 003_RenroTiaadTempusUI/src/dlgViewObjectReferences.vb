@@ -221,7 +221,8 @@ Public Class dlgViewObjectReferences
     End Function
 
     ''' <summary>
-    ''' Saves each changed top-level object and returns False if any save throws. A failed save is
+    ''' Saves each changed top-level object and returns False if any save throws or any object
+    ''' cannot be saved. A failed save is
     ''' recorded and that object is reverted, but the remaining objects are still saved. Saves that
     ''' already succeeded are not undone.
     ''' </summary>
@@ -251,13 +252,13 @@ Public Class dlgViewObjectReferences
                         objectToSave.Revert()
                     Catch
                     End Try
+                    doSave = False
                 End If
             Next
 
             If doSave = True Then
                 Return True
             Else
-                ErrorHandling.ShowErrors(processingErrors, Me)
                 Return False
             End If
         Catch ex As Exception
