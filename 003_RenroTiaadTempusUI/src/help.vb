@@ -40,7 +40,7 @@ Public Module help
             Dim controlPath As String = ""
 
             If (Not parent Is Nothing) Then
-                Dim parentKeyword As String = provider.GetHelpKeyword(control)
+                Dim parentKeyword As String = provider.GetHelpKeyword(parent)
                 If (Not parentKeyword Is Nothing AndAlso parentKeyword.Length > 0) Then
                     controlPath = parentKeyword & "/"
                 End If
@@ -238,10 +238,14 @@ Public Module help
 
         reader = New StreamReader(data)
 
-        helpMap = New XmlDocument()
-        ' With no resolver, external references in the map are not fetched.
-        helpMap.XmlResolver = Nothing
-        helpMap.LoadXml(reader.ReadToEnd())
+        Try
+            helpMap = New XmlDocument()
+            ' With no resolver, external references in the map are not fetched.
+            helpMap.XmlResolver = Nothing
+            helpMap.LoadXml(reader.ReadToEnd())
+        Finally
+            reader.Close()
+        End Try
 
     End Sub
 
