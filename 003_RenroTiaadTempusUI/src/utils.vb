@@ -254,7 +254,7 @@ Public Module utils
     Public Function LimitText(ByVal txt As String, ByVal limit As Integer) As String
         ' A text longer than limit is cut and marked, so with limit 5, "abcdefg" becomes
         ' "abcde ...".
-        If txt.Length < limit Then Return txt
+        If txt.Length <= limit Then Return txt
         Return txt.Substring(0, limit) + " ..."
     End Function
 
