@@ -287,11 +287,11 @@ Public Class JobSubGraph
                    Else
                        If HasExplicitFailureHandler(thisStep) Then
                            If Not HasExplicitSuccessHandler(thisStep) Then
-                               link = New goActionLink(nodeThis.GetOutPort, successNode.Port, "If step succeeds", "Job succeeds", JobEventEnum.jeStepSucceeded, job, Nothing, Nothing, diagrammer.linkStyle)
+                               link = New goActionLink(nodeThis.GetOutPort, nodeNext.GetInPort, "If step succeeds", "Go to next step", JobEventEnum.jeStepSucceeded, job, Nothing, Nothing, diagrammer.linkStyle)
                                AddLink(link)
                            End If
                        ElseIf HasExplicitSuccessHandler(thisStep) Then
-                           link = New goActionLink(nodeThis.GetOutPort, failureNode.Port, "If step fails", "Job fails", JobEventEnum.jeStepFailed, job, Nothing, Nothing, diagrammer.linkStyle)
+                           link = New goActionLink(nodeThis.GetOutPort, nodeNext.GetInPort, "If step fails", "Go to next step", JobEventEnum.jeStepFailed, job, Nothing, Nothing, diagrammer.linkStyle)
                            AddLink(link)
                        Else
                            link = New goActionLink(nodeThis.GetOutPort, nodeNext.GetInPort, "Regardless of outcome", "Go to next step", JobEventEnum.jeDoNothing, job, Nothing, Nothing, diagrammer.linkStyle)
