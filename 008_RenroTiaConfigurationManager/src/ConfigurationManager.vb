@@ -64,8 +64,11 @@ Public Class ConfigurationManager
         Dim xte As XmlElement = Top()
         ' With Nothing as the encoding the writer uses UTF-8, and an existing file is overwritten.
         Dim xtw As New XmlTextWriter(filename, Nothing)
-        xte.WriteTo(xtw)
-        xtw.Close()
+        Try
+            xte.WriteTo(xtw)
+        Finally
+            xtw.Close()
+        End Try
     End Sub
 
 End Class
