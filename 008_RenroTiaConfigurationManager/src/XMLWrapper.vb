@@ -240,9 +240,11 @@ Public Class XMLWrapper
         ' not only under root.
         Dim x As XmlNodeList = root.SelectNodes("//include")
         Dim n As XmlNode
-        For Each n In x
+        Do While x.Count > 0
+            n = x(0)
             ProcessInclude(n)
-        Next
+            x = root.SelectNodes("//include")
+        Loop
     End Sub
 
     Private Sub ProcessInclude(ByVal directive As XmlElement)
