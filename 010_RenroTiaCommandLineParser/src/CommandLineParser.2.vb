@@ -22,10 +22,12 @@ Public Class CommandLineParser
    ''' <remarks></remarks>
    Public ReadOnly Property CreatedParameterFileName() As String
       Get
-         ' Holds the name given with "-!xmlparametertemplate" or "-!xmlparameterfile". For the
-         ' latter it is set when the option is read, before the file is written at the end of
-         ' Parse.
-         Return XMLParametersWrittenTo
+         ' Holds the name given with "-!xmlparametertemplate" or "-!xmlparameterfile", once the
+         ' file has actually been written.
+         If wasParameterFileWritten Then
+            Return XMLParametersWrittenTo
+         End If
+         Return ""
       End Get
    End Property
 
@@ -452,13 +454,13 @@ Public Class CommandLineParser
 
 
    Private Function CaseSensitiveContains(ByVal collection As List(Of String), ByVal Value As String, ByVal caseSensitive As Boolean) As Boolean
-      ' List.Contains and IndexOf match case exactly. String.Compare then applies caseSensitive to
-      ' the entry found.
-      If collection.Contains(Value) Then
-         Return (String.Compare(Value, collection(collection.IndexOf(Value)), Not caseSensitive) = 0)
-      Else
-         Return False
-      End If
+      ' Each entry is compared with String.Compare, which applies caseSensitive.
+      For Each entry As String In collection
+         If String.Compare(Value, entry, Not caseSensitive) = 0 Then
+            Return True
+         End If
+      Next
+      Return False
    End Function
 
 
@@ -662,9 +664,12 @@ Public Class CommandLineParser
 
                'Munch the flag and the file name
                tokens.Dequeue()
-               ' The file name must follow as the next token, and Dequeue on an empty queue throws
-               ' InvalidOperationException. Tokens after it are never matched, so syntax errors
-               ' there go unreported.
+               ' The file name must follow as the next token; without one an error is reported.
+               ' Tokens after it are never matched, so syntax errors there go unreported.
+               If tokens.Count = 0 Then
+                  Me.Messages.Add(New ParserMessage("No file name given for """ & nextToken.sVal & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
+                  Return False
+               End If
                nextToken = tokens.Dequeue()
 
                WriteHTMLUsageSummary(nextToken.sVal)
@@ -706,6 +711,10 @@ Public Class CommandLineParser
                'Set a flag so command line reading knows to ignore errors
                'and write the parameter template before exiting
                'Nothing else is done.
+               If tokens.Count = 0 Then
+                  Me.Messages.Add(New ParserMessage("No file name given for """ & nextToken.sVal & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
+                  Return False
+               End If
                nextToken = tokens.Dequeue()
                ' The template is written with showActualValues False, so every argument shown in
                ' usage appears whether or not it was supplied. Tokens before this flag were
@@ -730,13 +739,15 @@ Public Class CommandLineParser
                'Set a flag so command line reading knows to ignore errors
                'and write the parameter template before exiting
                'Nothing else is done.
+               If tokens.Count = 0 Then
+                  Me.Messages.Add(New ParserMessage("No file name given for """ & nextToken.sVal & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
+                  Return False
+               End If
                nextToken = tokens.Dequeue()
-               ' Only the name is recorded here and parsing continues; these flags are set now.
-               ' The file itself is written at the end of Parse, and only if the whole command
-               ' line parsed without error.
+               ' Only the name is recorded here and parsing continues. The file itself is written
+               ' at the end of Parse, and only if the whole command line parsed without error.
                XMLParametersWrittenTo = nextToken.sVal
                wasSpecialProcessingPerformed = True
-               wasParameterFileWritten = True
 
             ElseIf val = "!responsefilehelp" Then
                foundMatch = True
@@ -844,6 +855,7 @@ Public Class CommandLineParser
          ' The file is written with actual values, so it holds only arguments marked WasPresent.
          ' HelpRequested is set so that the caller stops instead of running its main task.
          WriteXMLParameterFile(Me.XMLParametersWrittenTo, True)
+         Me.wasParameterFileWritten = True
          Me.wasHelpRequested = True
       End If
 
@@ -1111,7 +1123,11 @@ Public Class CommandLineParser
          If sr Is Nothing Then
             Throw New Exception("Resource "" & resourcename & "" not found in assembly")
          Else
-            Return sr.ReadToEnd()
+            Try
+               Return sr.ReadToEnd()
+            Finally
+               sr.Dispose()
+            End Try
          End If
       Catch ex As Exception
          Throw New Exception("Failed to read resource """ & resourceName & """: " & ex.ToString)
