@@ -81,7 +81,7 @@ Public Class Pinger
             Dim sData As String = "aaaaaaaaaaaaaaaaaaaaaaaaaaaaaaaa"
             Dim arBuffer() As Byte = System.Text.Encoding.ASCII.GetBytes(sData)
 
-            Dim ping As New Ping
+            Using ping As New Ping
             Dim reply As PingReply = ping.Send(url, timeout, arBuffer, pingOptions)
             ' Set before the Select so that every reply, success or not, leaves its status code.
             iLastError = reply.Status
@@ -135,6 +135,7 @@ Public Class Pinger
                     sLastErrorMessage = "Unknown error"
             End Select
             Return False
+            End Using
         Catch ex As Exception
             ' Exceptions from Send or the CInt conversion are caught here and reported as -1 with
             ' their text.
