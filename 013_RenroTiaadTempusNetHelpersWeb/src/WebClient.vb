@@ -101,7 +101,7 @@ Public Class WebClient
             Me.sLastErrorMessage = ""
             Me.sStatus = ""
 
-            Dim oWebClient As New System.Net.WebClient
+            Using oWebClient As New System.Net.WebClient
             Dim sUser As String = "", sDomain As String = ""
             Try
                 'Extract user credentials from the URL if present
@@ -148,6 +148,7 @@ Public Class WebClient
             ' Decoded as ASCII whatever the page's charset, so bytes above 127 become "?".
             Me.sResponse = System.Text.Encoding.ASCII.GetString(bFile)
             Return True
+            End Using
         Catch ex As Exception
             Me.sLastErrorMessage = ex.Message
             Return False
