@@ -25,17 +25,20 @@ Public Class PromptReturnLicense
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         countdown -= 1
         If (countdown = 0) Then
+            Timer1.Stop()
             Me.Close()
         End If
         Label4.Text = String.Format("Continuing without returning license in {0} seconds", countdown.ToString())
     End Sub
 
     Private Sub btnYes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnYes.Click
+        Timer1.Stop()
         Me.DialogResult = System.Windows.Forms.DialogResult.Yes
         Me.Close()
     End Sub
 
     Private Sub btnNo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNo.Click
+        Timer1.Stop()
         Me.DialogResult = System.Windows.Forms.DialogResult.No
         Me.Close()
     End Sub
