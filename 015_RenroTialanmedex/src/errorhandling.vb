@@ -8,6 +8,7 @@ Module errorhandling
 
 
     Public Sub ShowError(ByVal msg As String, Optional ByVal ex As Exception = Nothing)
+        If ex IsNot Nothing Then log.Error(msg, ex)
         MsgBox(msg, MsgBoxStyle.Exclamation, "Error")
     End Sub
 
