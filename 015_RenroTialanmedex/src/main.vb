@@ -17,8 +17,8 @@ Module main
     <STAThread()>
     Public Function Main(ByVal args() As String) As Integer
         Try
-            ' Each argument is logged on its own line.
-            log.Info("Command line: " & GetCommandLine(args))
+            ' Only the number of arguments is logged.
+            log.Info("Command line: " & args.Length.ToString & " argument(s)")
 
             lr = New LicenseRepository
             LocRM = New Resources.ResourceManager("RenroTia.lanmedex.resource1", GetType(Form1).Assembly)
@@ -227,7 +227,7 @@ Module main
         ' Errors use a lower threshold than information messages, so they can be shown where
         ' information messages are not.
         If options.UILevel >= ProgramOptions.UILevelEnum.ErrorMessagesOnly Then
-            MsgBox(msg, MsgBoxStyle.Information, caption)
+            MsgBox(msg, MsgBoxStyle.Critical, caption)
         Else
             Console.WriteLine(msg)
         End If
