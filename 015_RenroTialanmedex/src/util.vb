@@ -149,13 +149,16 @@ Module util
             resourceName = "RenroTia.lanmedex." & resourceName
             ' An unknown name yields no stream; the StreamReader constructor then throws and the
             ' catch returns an empty string.
-            Dim stream As Stream = [assembly].GetManifestResourceStream(resourceName)
-            reader = New StreamReader(stream)
-            If reader Is Nothing Then
-                Return ""
-            End If
+            Using stream As Stream = [assembly].GetManifestResourceStream(resourceName)
+                reader = New StreamReader(stream)
+                If reader Is Nothing Then
+                    Return ""
+                End If
 
-            Return reader.ReadToEnd()
+                Using reader
+                    Return reader.ReadToEnd()
+                End Using
+            End Using
 
         Catch ex As Exception
             Return ""
