@@ -256,6 +256,8 @@ Module Module1
 						If Not formerInstances.ContainsKey(hXInst.OID) Then
 							formerInstances.Add(hXInst.OID, hXInst)
 							Console.WriteLine("Waiting for instance " & hXInst.instanceID)
+						ElseIf formerInstances(hXInst.OID) Is Nothing Then
+							Continue For
 						End If
 						If hXInst.IsRunning OrElse _
 						  hXInst.Status = JobStatusEnum.ADT_STATUS_PENDING OrElse _
@@ -277,7 +279,7 @@ Module Module1
 							End If
 						Else
 							'' Instance has exited
-							formerInstances.Remove(hXInst.OID)
+							formerInstances(hXInst.OID) = Nothing
 							Console.WriteLine("Instance " & hXInst.instanceID.ToString() & _
 							  " finished with status " & StatusDescription(hXInst.Status))
 							' exitCode starts as success, and any finished instance with one of
