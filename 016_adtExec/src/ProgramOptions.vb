@@ -51,13 +51,12 @@ Public Class ProgramOptions
         )> Public jobVariables As New List(Of String)
 
     ''' <summary>
-    ''' Starts True, as do forceNewInstance, ignoreHeld and ignoreHeldQueue, while
-    ''' ignoreStepConditions starts False, so these overrides stay on without the switch unless the
-    ''' parser assigns False.
+    ''' Starts False, as do ignoreStepConditions, forceNewInstance, ignoreHeld and ignoreHeldQueue,
+    ''' so these overrides stay off unless the switch is given.
     ''' </summary>
     <CommandLineBooleanArgument("ignorejobconditions", False, _
         "Ignores job-level conditions.")> _
-    Public ignoreJobConditions As Boolean = True
+    Public ignoreJobConditions As Boolean = False
 
     <CommandLineBooleanArgument("ignorestepconditions", False, _
         "Ignores step-level conditions.")> _
@@ -65,15 +64,15 @@ Public Class ProgramOptions
 
     <CommandLineBooleanArgument("force", False, _
         "Forces a new instance of the job even if an instance is already running and the job's settings specify otherwise.")> _
-    Public forceNewInstance As Boolean = True
+    Public forceNewInstance As Boolean = False
 
     <CommandLineBooleanArgument("ignoreheld", False, _
      "Forces the job to run even if it is held.")> _
-    Public ignoreHeld As Boolean = True
+    Public ignoreHeld As Boolean = False
 
     <CommandLineBooleanArgument("ignoreheldqueue", False, _
      "Forces the job to run even if the queue to which it belongs is held.")> _
-    Public ignoreHeldQueue As Boolean = True
+    Public ignoreHeldQueue As Boolean = False
 
 
     <CommandLineBooleanArgument("forcemaster", False, _

@@ -52,6 +52,16 @@ Public Class AdtExecTests
     End Sub
 
     <Fact>
+    Public Sub AHeldJobRunsOnlyWithIgnoreHeld()
+        SaveJob("Backup", "true")
+        Dim job As Job = CType(scheduler.GetObjectsForClass(ClassIDEnum.Job)(0), Job)
+        job.Held = True
+        job.Save()
+        Assert.Equal(255, AdtExec("Backup /wait"))
+        Assert.Equal(0, AdtExec("Backup /wait /ignoreheld"))
+    End Sub
+
+    <Fact>
     Public Sub ListsTheJobsThatMatchThePattern()
         SaveJob("Backup", "true")
         Dim output As String = Nothing
