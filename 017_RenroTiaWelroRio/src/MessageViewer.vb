@@ -251,8 +251,9 @@ Public Class MessageViewer
         Try
             Dim err As Message = GetSelectedMessage()
             If err IsNot Nothing Then
-                Dim detailView As New MessageDetail(Me, err)
-                detailView.ShowDialog(Me)
+                Using detailView As New MessageDetail(Me, err)
+                    detailView.ShowDialog(Me)
+                End Using
             End If
         Catch ex As Exception
         End Try
@@ -318,8 +319,9 @@ Public Class MessageViewer
         messageLookupInfo.CopyFrom(m)
         ' The source is filled in only when the caller left it empty.
         If String.IsNullOrEmpty(messageLookupInfo.Source) Then messageLookupInfo.Source = "MessageViewer"
-        Dim lookupInfo As New dlgMessageLookup(messageLookupInfo)
-        lookupInfo.ShowDialog(owner)
+        Using lookupInfo As New dlgMessageLookup(messageLookupInfo)
+            lookupInfo.ShowDialog(owner)
+        End Using
     End Sub
 
     ''' <summary>
@@ -334,7 +336,7 @@ Public Class MessageViewer
     End Sub
 
     Friend Sub ShowHelpForMessage(ByVal messageToShow As Message)
-        If HelpDelegate IsNot Nothing Then HelpDelegate(messageToShow, Me.ParentForm)
+        If HelpDelegate IsNot Nothing Then HelpDelegate(messageToShow, If(Me.ParentForm, Me))
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
