@@ -1,8 +1,8 @@
 Module Module1
     Private Function UseXPControls() As Boolean
 
-        ' Both parts must pass: version 5.1 gives True, 5.0 and 6.0 give False.
-        If Environment.OSVersion.Version.Major > 4 And Environment.OSVersion.Version.Minor > 0 Then
+        ' Version 5.1 and any later version give True; 5.0 and earlier give False.
+        If Environment.OSVersion.Version.Major > 5 OrElse (Environment.OSVersion.Version.Major = 5 AndAlso Environment.OSVersion.Version.Minor > 0) Then
             Return True
         Else
             Return False
