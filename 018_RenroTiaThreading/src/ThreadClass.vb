@@ -1,4 +1,5 @@
 Imports System.Threading
+Imports System.Diagnostics
 
 Public MustInherit Class ThreadClass
 	Private theThread As Thread
@@ -46,10 +47,17 @@ Public MustInherit Class ThreadClass
 	Private Sub ThreadProc()
 		Try
 			RunThread()
-			' Runs on the worker thread and is skipped if RunThread throws.
+			' Runs on the worker thread; if RunThread throws (other than an abort), the Catch raises it with True.
 			RaiseEvent ThreadFinished(_shouldTerminate)
+		Catch e As ThreadAbortException
+			' A forced abort (Terminate with forceAbort) raises no ThreadFinished.
 		Catch e As Exception
 			'Don't propagate the error to the parent Threads
+			Trace.WriteLine(e.ToString())
+			Try
+				RaiseEvent ThreadFinished(True)
+			Catch
+			End Try
 		End Try
 	End Sub
 	Protected Overridable Function ShouldTerminate() As Boolean

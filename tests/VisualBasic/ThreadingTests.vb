@@ -2,15 +2,16 @@ Imports RenroTia.Threading
 
 Public Class ThreadingTests
 
-    ''' <summary>Runs once, or until told to stop (through Sleep), or forever ignoring a stop.</summary>
+    ''' <summary>Runs once, or until told to stop (through Sleep), or forever ignoring a stop, or throws.</summary>
     Private Class Worker
         Inherits ThreadClass
-        Public Ran As Boolean, Finished As Boolean?, UntilStopped As Boolean, IgnoreStop As Boolean
+        Public Ran As Boolean, Finished As Boolean?, UntilStopped As Boolean, IgnoreStop As Boolean, Fails As Boolean
         Public Sub New()
             AddHandler ThreadFinished, Sub(wasAborted) Finished = wasAborted
         End Sub
         Protected Overrides Sub RunThread()
             Ran = True
+            If Fails Then Throw New InvalidOperationException()
             Do While IgnoreStop : Threading.Thread.Sleep(20) : Loop
             Do While UntilStopped AndAlso Not Sleep(10000) : Loop
         End Sub
@@ -24,6 +25,11 @@ Public Class ThreadingTests
         Assert.True(w.Ran)
         Assert.False(w.IsRunning())
         Assert.Equal(False, w.Finished)
+
+        Dim failing As New Worker With {.Fails = True}
+        failing.Start()
+        Assert.True(failing.Wait(5000))
+        Assert.Equal(True, failing.Finished)
     End Sub
 
     <Fact>
