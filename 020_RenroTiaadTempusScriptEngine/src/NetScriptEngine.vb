@@ -81,6 +81,7 @@ Friend Class NetScriptEngine
 
         Me.userScript = Nothing
         Me.theAssembly = Nothing
+        Me.Compiled = False
 
         Select Case Me.ScriptLanguage
             Case "VB.NET"
