@@ -120,8 +120,9 @@ Public MustInherit Class ScriptEngine
         If stream Is Nothing Then
             Return ""
         End If
-        Dim sr As New System.IO.StreamReader(stream)
-        Return sr.ReadToEnd()
+        Using sr As New System.IO.StreamReader(stream)
+            Return sr.ReadToEnd()
+        End Using
     End Function
 
  End Class
