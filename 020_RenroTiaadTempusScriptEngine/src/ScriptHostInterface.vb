@@ -174,14 +174,17 @@ Public MustInherit Class ScriptHostInterface
         ' CInt throws OverflowException for files larger than Integer.MaxValue bytes; an empty
         ' file gives ReDim buffer(-1), a zero-length array.
         file = New FileStream(fileName, FileMode.Open)
-        size = CInt(file.Length)
-        ReDim buffer(size - 1)
-        file.Read(buffer, 0, size)
-        file.Close()
-        ' The stored name is the bare file name; the full path goes as the original path and
-        ' the last write time in UTC as the file date.
+        Try
+            size = CInt(file.Length)
+            ReDim buffer(size - 1)
+            file.Read(buffer, 0, size)
+        Finally
+            file.Close()
+        End Try
+        ' The stored name is the new name if given, else the bare file name; the full path goes
+        ' as the original path and the last write time in UTC as the file date.
         host.CaptureFileData(buffer, _
-            IO.Path.GetFileName(fileName), IO.Path.GetFullPath(fileName), IO.File.GetLastWriteTimeUtc(fileName))
+            If(newFileName = "", IO.Path.GetFileName(fileName), newFileName), IO.Path.GetFullPath(fileName), IO.File.GetLastWriteTimeUtc(fileName))
     End Sub
 
     ''' <summary>
