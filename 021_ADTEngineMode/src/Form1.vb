@@ -43,6 +43,7 @@ Public Class Form1
         Dim rkTempusOptions As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\Lanlefen Development\adTempus\Options")
         engineMode = rkTempusOptions.GetValue("EngineMode", "0")
         masterAddress = rkTempusOptions.GetValue("masterAddress", "")
+        rkTempusOptions.Close()
         Me.currentMaster.Text = masterAddress
         Select Case engineMode
             Case "1"
