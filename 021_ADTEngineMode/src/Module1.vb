@@ -16,7 +16,7 @@ Module Module1
     End Function
 
     Friend Sub MakeSetting(ByVal mode As String, ByVal resetMaster As Boolean)
-        Dim rkTempusOptions As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\Lanlefen Development\adTempus\Options")
+        Using rkTempusOptions As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\Lanlefen Development\adTempus\Options")
         ' save mode
         rkTempusOptions.SetValue("EngineMode", mode)
         If resetMaster Then
@@ -29,6 +29,7 @@ Module Module1
             Catch ex As Exception
             End Try
         End If
+        End Using
     End Sub
 
 End Module
