@@ -201,6 +201,8 @@ Public Class Executor
 
                         MyBase.Host.LogMessage(MessageTypeEnum.Error_Level, 11002, _
                             "Could not write server response to file """ & targetFile & """: " & ex.Message)
+                    Finally
+                        fs.Close()
                     End Try
                 End If
             End If
