@@ -12,6 +12,8 @@ Public Class UserInterfacePage1
     Inherits CustomTaskTabPage
 
     Private owner As UserInterface
+    ' The stored profile's ID when it could not be read at load; saved again unless another is chosen.
+    Private unresolvedCredentialOID As String = ""
 
     Sub New(ByVal myOwner As UserInterface)
         MyBase.New()
@@ -40,10 +42,10 @@ Public Class UserInterfacePage1
         Me.owner.Instance.Configuration.URL = Me.targetURL.Text
 
         If Me.rbUseCredentials.Checked = True Then
-            ' With no profile chosen this saves "", which LoadData reads back as "Use the job's
-            ' credentials".
+            ' With no profile chosen this saves "" (or the ID of a stored profile that could not
+            ' be read), and LoadData reads "" back as "Use the job's credentials".
             If Me.CredentialProfileSelector1.SelectedItem Is Nothing Then
-                Me.owner.Instance.Configuration.CredentialOID = ""
+                Me.owner.Instance.Configuration.CredentialOID = unresolvedCredentialOID
             Else
                 Me.owner.Instance.Configuration.CredentialOID = CType(Me.CredentialProfileSelector1.SelectedItem, ICredentialProfile).OID
             End If
@@ -73,11 +75,12 @@ Public Class UserInterfacePage1
             ' Checking this raises CheckedChanged, which enables the profile selector; the
             ' designer leaves it disabled.
             Me.rbUseCredentials.Checked = True
-            ' If the lookup throws, profile stays Nothing and the selector opens with nothing
-            ' selected.
+            ' If the lookup throws, the selector opens with nothing selected and the stored ID is
+            ' kept, so saving without choosing a profile does not lose it.
             Try
                 profile = CType(Me.owner.Context.Scheduler.GetObject(Me.owner.Instance.Configuration.CredentialOID), CredentialProfile)
             Catch badLuck As Exception
+                unresolvedCredentialOID = Me.owner.Instance.Configuration.CredentialOID
             End Try
         End If
 
@@ -108,7 +111,7 @@ Public Class UserInterfacePage1
         Dim saveDialog As New SaveFileDialog()
 
         saveDialog.Title = "Select destination file"
-        saveDialog.Filter = "*.*"
+        saveDialog.Filter = "All Files (*.*)|*.*"
         saveDialog.CheckPathExists = True
         saveDialog.OverwritePrompt = True
         saveDialog.Filter = "HTML Files (*.html;*.htm)|*.html;*.htm|All Files (*.*)|*.*"
