@@ -84,9 +84,11 @@ Public Class Alerts
 
         Try
             inQuery = True
-            ' Unlike RefreshPanel, this does not update foundObjects, so the next refresh compares
-            ' against an older list.
-            ShowResults(ExecuteQuery)
+            ' Like RefreshPanel, this updates foundObjects after ShowResults, so the next refresh
+            ' compares against this list.
+            Dim objects As ADTObjects = ExecuteQuery()
+            ShowResults(objects)
+            foundObjects = objects
         Catch ex As Exception
             ErrorHandling.ShowError(ex, Nothing)
         Finally
