@@ -55,7 +55,7 @@ Public Class FailedJobPanel
             found = ExecuteQuery()
             Invoke(invokeShowResults, New Object() {found})
             ' Stored after ShowResults so that ShowResults compares against the previously shown
-            ' set. DoQuery never updates it.
+            ' set. DoQuery updates it the same way.
             foundObjects = found
         Catch ex As Exception
             Throw ex
@@ -80,7 +80,9 @@ Public Class FailedJobPanel
         Try
             inQuery = True
             UI_Utilities.ShowHourglass(Me, True)
-            ShowResults(ExecuteQuery())
+            Dim found As ADTObjects = ExecuteQuery()
+            ShowResults(found)
+            foundObjects = found
             UI_Utilities.ShowHourglass(Me, False)
         Catch ex As Exception
             ErrorHandling.ShowError(ex, Nothing)
