@@ -44,7 +44,7 @@ Public Class JobListSorter
             End If
         Else
             If y Is Nothing Then
-                Return -1
+                Return 1
             Else
                 Dim result As Integer
                 If TypeOf x Is UI.ListViewJobItem Then
