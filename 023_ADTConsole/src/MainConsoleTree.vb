@@ -289,7 +289,7 @@ Public Class MainConsoleTree
         Dim objs As ADTObjects = Nothing
         Dim dfxg As IJobGroup = Nothing
         Dim prms As ImportParameters = Nothing
-        Dim ipr As ImportResults
+        Dim ipr As ImportResults = Nothing
         Dim er As ADError
         Dim i As Integer
         Dim impob As ImportedObject
@@ -419,12 +419,16 @@ Public Class MainConsoleTree
                 End If
             Next
 
-            'don't forget to revert any unsaved objects
-            ipr.RevertUnsaved(Nothing)
+            If errs.Count > 0 Then
+                Dim mv As New RenroTia.WelroRio.MessageViewer(errs, Nothing, ErrorHandling.GetMessageLookupInfo(Nothing))
+                mv.ShowDialog(Constants.TheConsole)
+            End If
 
         Catch ex As Exception
             ErrorHandling.ShowError(ex, Constants.TheConsole)
         Finally
+            'don't forget to revert any unsaved objects
+            If Not ipr Is Nothing Then ipr.RevertUnsaved(Nothing)
         End Try
     End Sub
 
