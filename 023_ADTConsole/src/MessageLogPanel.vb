@@ -234,10 +234,10 @@ skip:               End If
                 lnkProduceReport.Visible = True
                 lnkProduceReport.Enabled = True
             End If
-            TheConsole.ShowHourglass(False)
         Catch ex As Exception
             ' Dont kill the GUI on an error due to no item
         Finally
+            TheConsole.ShowHourglass(False)
             UnlockUpdate()
         End Try
     End Sub
@@ -308,8 +308,9 @@ skip:               End If
         If Not SetData(rpt) Then Exit Sub
 
         'Show the Report
-        Dim rptView As New dlgReportViewer(rpt)
-        rptView.ShowDialog(Me)
+        Using rptView As New dlgReportViewer(rpt)
+            rptView.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Function SetData(ByVal report As ReportDocument) As Boolean
