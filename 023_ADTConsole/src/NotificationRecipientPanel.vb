@@ -183,9 +183,9 @@ Public Class NotificationRecipientPanel
         Dim allRecipients As ObjectCollection
 
         Try
-            allRecipients = GetObjects(forceRefresh)
-
             genericListView.BeginUpdate()
+
+            allRecipients = GetObjects(forceRefresh)
 
             ' Walks backwards so RemoveAt does not shift the indexes still to be visited. Every
             ' existing object is recorded in recipientList, even ones then removed. Those are
