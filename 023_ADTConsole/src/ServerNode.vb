@@ -43,8 +43,10 @@ Public Class ServerNode
             Me.Nodes.Clear()
 
             ' Create Job list node
-            joblist = New consoleJoblistPane(Server)
-            TheConsole.AddPanel(joblist)
+            If joblist Is Nothing Then
+                joblist = New consoleJoblistPane(Server)
+                TheConsole.AddPanel(joblist)
+            End If
             JobNode = New JobListNode(Me, joblist, Nothing)
             JobNode.HelpKeyword = ">Nodes/Jobs"
             JobNode.ContextMenu = TheConsole.cmJobsNode
@@ -159,6 +161,7 @@ Public Class ServerNode
             ' IsConnected keeps returning False.
             initialConnectionMade = True
         Catch ex As Exception
+            MsgBox("Could not load the contents of server """ + Server.DisplayName + """: " + ex.Message, MsgBoxStyle.Exclamation, "Connection Error")
         Finally
             ' The hourglass is cleared here whether the build finished or threw.
             UI_Utilities.ShowHourglass(False)
