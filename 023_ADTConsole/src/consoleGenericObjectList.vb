@@ -280,7 +280,9 @@ Public Class consoleGenericObjectList
 
         Try
             NewObj = ADTObj.Duplicate
-            ObjectEditor.EditObject(ServerConnection.Context, NewObj, True, False)
+            If ObjectEditor.EditObject(ServerConnection.Context, NewObj, True, False) = DialogResult.OK Then
+                genericListView.Items.Add(CreateListItem(NewObj))
+            End If
         Catch ex As Exception
             ErrorHandling.ShowError(ex, Nothing)
         End Try
