@@ -105,6 +105,7 @@ Partial Public Class dlgConsole
                     ' VersionSettings redirects to another version subkey. If that subkey does not
                     ' exist, registrySettings becomes Nothing and the reads below throw into the
                     ' Catch. Any value not yet read then keeps its earlier value.
+                    registrySettings.Close()
                     registrySettings = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\RenroTia\adTempus\" & registrySetting, False)
                 End If
             End If
@@ -261,12 +262,16 @@ Partial Public Class dlgConsole
 
         If controller Is Nothing Then Return ServiceStatusEnum.NotInstalled
 
-        If controller.Status = ServiceProcess.ServiceControllerStatus.Running Then
-            Return ServiceStatusEnum.Running
-        End If
+        Try
+            If controller.Status = ServiceProcess.ServiceControllerStatus.Running Then
+                Return ServiceStatusEnum.Running
+            End If
 
-        ' Installed means the service exists but is in any state other than Running.
-        Return ServiceStatusEnum.Installed
+            ' Installed means the service exists but is in any state other than Running.
+            Return ServiceStatusEnum.Installed
+        Finally
+            controller.Dispose()
+        End Try
     End Function
 
 #End Region ' Form Closing
@@ -445,7 +450,8 @@ Partial Public Class dlgConsole
                     ' This is decremented once per full pass, not once per second.
                     collapsedRefreshCountdown -= 1
 
-                    For Each scheduler As ServerNode In ServersNode.Nodes
+                    Dim serverNodes As ServerNode() = DirectCast(Invoke(New GetServerNodesDelegate(AddressOf GetServerNodes)), ServerNode())
+                    For Each scheduler As ServerNode In serverNodes
                         Try
                             If scheduler.Server.IsConnected() Then
                                 ' A connection the scheduler reports as failed is handed to
@@ -491,6 +497,14 @@ Partial Public Class dlgConsole
     End Sub
 
 #Region " Refreshing "
+
+    Private Delegate Function GetServerNodesDelegate() As ServerNode()
+
+    Private Function GetServerNodes() As ServerNode()
+        Dim nodes(ServersNode.Nodes.Count - 1) As ServerNode
+        ServersNode.Nodes.CopyTo(nodes, 0)
+        Return nodes
+    End Function
 
     Delegate Sub RefreshNodeDelegate(ByVal node As ConsoleTreeNode, ByVal forceRefresh As Boolean)
     ''' <summary>
