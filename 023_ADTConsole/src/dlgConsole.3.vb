@@ -306,6 +306,9 @@ Partial Public Class dlgConsole
 
         Catch ex As Exception
             log.Error("Migration of Registry entries failed", ex)
+        Finally
+            If newSettingsKey IsNot Nothing Then newSettingsKey.Close()
+            If oldSettingsKey IsNot Nothing Then oldSettingsKey.Close()
         End Try
 
     End Sub
@@ -342,6 +345,8 @@ Partial Public Class dlgConsole
         For Each s In valueNames
             CopyKey(sourceKey, s, targetKey)
         Next
+        targetKey.Close()
+        sourceKey.Close()
 
 
     End Sub
@@ -376,7 +381,9 @@ Partial Public Class dlgConsole
             If thisServer.LoadFrom(subkey) Then
                 AddServer(thisServer, thisServer.connectOnStartup, True)
             End If
+            subkey.Close()
         Next
+        connectionsKey.Close()
 
         ' With no saved connections, a default connection is added when the local service is
         ' installed or running. It connects in the background only if the service is running.
