@@ -52,7 +52,7 @@ Partial Public Class dlgConsole
         Try
             Dim grp As JobGroup = DirectCast(r.Server.Scheduler.CreateObject(ClassIDEnum.adJobGroupClass), JobGroup)
             If parentGroup Is Nothing Then parentGroup = r.Server.GetRootGroup()
-            parentGroup.Groups.Add(grp)
+            If parentGroup IsNot Nothing Then parentGroup.Groups.Add(grp)
             Dim dlg As New dlgJobGroup(r.Server.Context, grp)
             If dlg.ShowDialog(Me) = DialogResult.OK Then
                 r.Refresh(False)
