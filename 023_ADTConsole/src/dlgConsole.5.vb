@@ -229,10 +229,11 @@ Partial Public Class dlgConsole
 
             ' A "Location" value in the registry overrides the default folder under Program Files.
             ' Without the key, the agent is looked for in that default folder.
-            Dim updateCenterkey = Registry.LocalMachine.OpenSubKey("Software\RenroTia\Update Manager\1")
-            If Not updateCenterkey Is Nothing Then
-                defaultRoot = updateCenterkey.GetValue("Location", defaultRoot)
-            End If
+            Using updateCenterkey = Registry.LocalMachine.OpenSubKey("Software\RenroTia\Update Manager\1")
+                If Not updateCenterkey Is Nothing Then
+                    defaultRoot = updateCenterkey.GetValue("Location", defaultRoot)
+                End If
+            End Using
 
             agentName = Path.Combine(defaultRoot, "adupdateagent.exe")
         Catch ex As Exception
@@ -319,7 +320,7 @@ Partial Public Class dlgConsole
         If fServer Then
             If sc.CanMakeChanges() Then
                 mnuImportExport.Enabled = True
-                mnuSearchReplace.Enabled = True
+                mnuSearchReplace.Enabled = TypeOf GetSelectedNode() Is JobListPanelNode
             Else
                 mnuImportExport.Enabled = False
                 mnuSearchReplace.Enabled = False
