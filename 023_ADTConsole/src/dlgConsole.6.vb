@@ -162,6 +162,7 @@ Partial Public Class dlgConsole
         ElseIf TypeOf selnode Is JobListNode Then
 
             Dim g As JobGroup = CType(selnode, JobListNode).Group
+            If g Is Nothing Then Exit Sub
             ObjCol.Add(g)
             Title = "Group " & g.Name
             HideFolders = True
@@ -247,6 +248,13 @@ Partial Public Class dlgConsole
 
     End Sub
 
+    Private Sub DisconnectQuietly(ByVal sp As ServerConnection)
+        Try
+            sp.Disconnect()
+        Catch ex As Exception
+        End Try
+    End Sub
+
     Friend Sub NewJobFromTemplate(ByVal node As ServerNode, ByVal parentGroup As JobGroup, ByVal queue As JobQueue)
 
         ShowHourglass(True)
@@ -256,6 +264,7 @@ Partial Public Class dlgConsole
         TemplateManager.ScanFolder(templatePath)
         TemplateManager.ScanFolder(userTemplatePath)
         If TemplateManager.Templates.Count = 0 Then
+            ShowHourglass(False)
             ErrorHandling.ShowMessage("No templates available.", ADErrorSeverity.Warning, _
                 "", Me)
             Exit Sub
@@ -317,13 +326,18 @@ Partial Public Class dlgConsole
         ' Templates may exist while none of them is of type "job", so the empty check is
         ' repeated after filtering.
         If dlg.Items.Count = 0 Then
+            DisconnectQuietly(sp)
+            ShowHourglass(False)
             ErrorHandling.ShowMessage("No job templates available.", ADErrorSeverity.Warning, _
                 "", Me)
             Exit Sub
         End If
 
         ShowHourglass(False)
-        If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        If dlg.ShowDialog(Me) <> DialogResult.OK Then
+            DisconnectQuietly(sp)
+            Exit Sub
+        End If
 
         ShowHourglass(True)
 
@@ -331,7 +345,11 @@ Partial Public Class dlgConsole
         Dim theTemplate As JobTemplate = CType(dlg.SelectedValue, JobTemplateListItem).Template
 
         Dim dlg2 As New CreateObjectFromTemplate(theTemplate)
-        If dlg2.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        If dlg2.ShowDialog(Me) <> DialogResult.OK Then
+            DisconnectQuietly(sp)
+            ShowHourglass(False)
+            Exit Sub
+        End If
 
         Try
             ShowHourglass(True)
