@@ -18,6 +18,9 @@ Partial Public Class dlgCopyGroup
     Dim newName As String = ""
     Dim executionThread As System.Threading.Thread
     Dim lastGroupName As String = ""
+    Dim namePrefix As String = ""
+    Dim holdJobs As Boolean = False
+    Dim copySucceeded As Boolean = False
 
     Public Sub New(ByVal s As UIShared.ClientContext, ByVal _sourceGroup As Client.JobGroup)
         MyBase.New()
@@ -42,6 +45,11 @@ Partial Public Class dlgCopyGroup
                 ErrorHandling.ShowError("You must provide a name for the new group")
             Else
                 newName = newGroupName.Text
+                namePrefix = ""
+                If cbPrefixNames.Checked Then
+                    namePrefix = jobnamePrefix.Text.Trim
+                End If
+                holdJobs = holdNewJobs.Checked
                 btnCopy.Enabled = False
                 ' The copy runs on a worker thread so the output window keeps updating and Cancel
                 ' can abort it. btnCopy stays disabled, so only one copy ever adds to
@@ -75,6 +83,7 @@ Partial Public Class dlgCopyGroup
                 ShowProgressMessage("************************************")
                 ShowProgressMessage("Copy complete. Click OK to save changes or Cancel to discard.")
                 ShowProgressMessage("************************************")
+                copySucceeded = True
             Else
                 ShowProgressMessage("Copy failed")
             End If
@@ -119,14 +128,14 @@ Partial Public Class dlgCopyGroup
                 aJob = theGroup.Jobs.Item(x)
                 ShowProgressMessage("Copying job " + aJob.Name)
                 newJob = CType(aJob.Duplicate, Client.Job)
-                If cbPrefixNames.Checked AndAlso jobnamePrefix.Text.Length > 0 Then
+                If namePrefix.Length > 0 Then
                     ' The prefix is trimmed and joined with one space, e.g. prefix " Ops " and job
                     ' "Backup" give "Ops Backup".
-                    newJob.Name = jobnamePrefix.Text.Trim + " " + newJob.Name
+                    newJob.Name = namePrefix + " " + newJob.Name
                 End If
                 createdObjects.Add(newJob)
                 newGroup.Jobs.Add(newJob)
-                If holdNewJobs.Checked Then
+                If holdJobs Then
                     newJob.Held = True
                 End If
             Next
@@ -169,7 +178,7 @@ Partial Public Class dlgCopyGroup
         'shows when the thread is complete.
         executionThread = Nothing
         ' Clearing executionThread lets the Closing handler allow the form to close.
-        btnOK.Enabled = True
+        btnOK.Enabled = copySucceeded
 
     End Sub
 
