@@ -48,7 +48,7 @@ Public Class dlgNotificationOptions
             Me.primaryAuthenticationType.Items.Add(New ListData(0, "None"))
             Me.primaryAuthenticationType.Items.Add(New ListData(1, "AUTH LOGIN"))
             Me.primaryAuthenticationType.Items.Add(New ListData(2, "CRAM-MD5"))
-            If (options.AuthenticationType >= 0 And options.AuthenticationType <= Me.primaryAuthenticationType.Items.Count) Then
+            If (options.AuthenticationType >= 0 And options.AuthenticationType < Me.primaryAuthenticationType.Items.Count) Then
                 Me.primaryAuthenticationType.SelectedIndex = options.AuthenticationType
             Else
                 Me.primaryAuthenticationType.SelectedIndex = 0
@@ -74,7 +74,7 @@ Public Class dlgNotificationOptions
             Me.backupAuthenticationType.Items.Add(New ListData(0, "None"))
             Me.backupAuthenticationType.Items.Add(New ListData(1, "AUTH LOGIN"))
             Me.backupAuthenticationType.Items.Add(New ListData(2, "CRAM-MD5"))
-            If (options.BackupAuthenticationType >= 0 And options.BackupAuthenticationType <= Me.backupAuthenticationType.Items.Count) Then
+            If (options.BackupAuthenticationType >= 0 And options.BackupAuthenticationType < Me.backupAuthenticationType.Items.Count) Then
                 Me.backupAuthenticationType.SelectedIndex = options.BackupAuthenticationType
             Else
                 Me.backupAuthenticationType.SelectedIndex = 0
@@ -191,7 +191,7 @@ Public Class dlgNotificationOptions
             End If
 
         Catch ex As Exception
-            ErrorHandling.ShowError(ex, Me)
+            Throw
         End Try
     End Sub
 
