@@ -73,6 +73,11 @@ Public Class dlgReportViewer
             ' A freshly loaded document carries the connections saved in the report file, so it
             ' must be re-pointed.
             connectionSet = False
+            If rpt IsNot Nothing Then
+                reportViewer.ReportSource = Nothing
+                rpt.Close()
+                rpt.Dispose()
+            End If
             rpt = New ReportDocument
             rpt.Load(reportFilename, OpenReportMethod.OpenReportByDefault)
             lastReportFile = reportFilename
@@ -225,7 +230,7 @@ Public Class dlgReportViewer
             End If
             Return True
         Catch ex As Exception
-
+            ErrorHandling.ShowError(ex, Nothing)
             Return False
         End Try
 
@@ -245,7 +250,7 @@ Public Class dlgReportViewer
             UI_Utilities.ShowHourglass(True)
             reportViewer.ReportSource = rpt
         Catch ex As Exception
-
+            ErrorHandling.ShowError(ex, Nothing)
         End Try
     End Sub
 

@@ -188,6 +188,17 @@ Namespace CrystalReports.Engine
                 Return False
             End Get
         End Property
+
+        ''' <summary>Closes the report: it no longer holds its file or its data.</summary>
+        Public Sub Close()
+            myFileName = ""
+            myData = Nothing
+            myDatabase.Tables.Clear()
+        End Sub
+
+        Public Sub Dispose()
+            Close()
+        End Sub
     End Class
 
     Public Class ReportInfo
