@@ -111,14 +111,22 @@ Module main
             key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(SettingsKeyName)
             If key IsNot Nothing Then
                 ' Read only if the HKLM key exists. A missing value keeps the current style.
-                splashStyle = CType(key.GetValue("SplashScreen", splashStyle), SplashStyleEnum)
+                Try
+                    splashStyle = CType(key.GetValue("SplashScreen", splashStyle), SplashStyleEnum)
+                Catch ex As Exception
+                End Try
+                key.Close()
             End If
 
             ' Check if these exist in HKEY_CURRENT_USER
             key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(SettingsKeyName)
             ' CreateSubKey creates the HKCU key if it is absent, so key is not Nothing here. Any
             ' read or conversion failure keeps the value already set.
-            splashStyle = CType(key.GetValue("SplashScreen", splashStyle), SplashStyleEnum)
+            Try
+                splashStyle = CType(key.GetValue("SplashScreen", splashStyle), SplashStyleEnum)
+            Finally
+                key.Close()
+            End Try
 
         Catch ex As Exception
 
