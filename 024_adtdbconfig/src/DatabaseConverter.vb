@@ -245,9 +245,9 @@ Public Class DatabaseConverter
             cmd.Parameters.AddWithValue("name", dbname)
             Dim ct As Integer = cmd.ExecuteScalar()
             Return ct > 0
-        Catch
-            'ignore
-            Return False
+        Catch ex As Exception
+            log.Error("Cannot determine whether database """ & dbname & """ exists", ex)
+            Throw
         Finally
             Try
                 If Not conn Is Nothing Then conn.Close()
@@ -267,7 +267,7 @@ Public Class DatabaseConverter
 
         For i = 1 To length
             gen.GetBytes(buffer)
-            result.Append(validChars(CInt(BitConverter.ToUInt32(buffer, 0) Mod CUInt(validChars.Length - 1))))
+            result.Append(validChars(CInt(BitConverter.ToUInt32(buffer, 0) Mod CUInt(validChars.Length))))
         Next
 
         Return result.ToString
@@ -342,6 +342,7 @@ Public Class DatabaseConverter
             If (NoOverwrite) Then
                 log.Warn("Database key is already set; not overwriting")
                 LogMessage("adTempus has already been configured to use a different database and the existing setting will not be changed.", IOutputDevice.MessageTypeEnum.WarningMessage)
+                rk.Close()
                 Return
             End If
         End If
@@ -351,6 +352,8 @@ Public Class DatabaseConverter
             rk.SetValue("UserID", DbUserID)
             rk.SetValue("Password", DbPassword)
         End If
+        rk.Close()
+        rk = Nothing
 
         Dim depsvc As String = ""
 
@@ -397,6 +400,7 @@ Public Class DatabaseConverter
                 log.Warn("Service key does not exist; can't set dependency")
             Else
                 rk.SetValue("DependOnService", depsvca)
+                rk.Close()
                 log.Debug("Set dependency on service " & depsvc)
             End If
         Else
@@ -406,6 +410,8 @@ Public Class DatabaseConverter
                 If Not rk Is Nothing Then rk.DeleteValue("DependOnService")
             Catch
                 'ignore
+            Finally
+                If Not rk Is Nothing Then rk.Close()
             End Try
         End If
 
@@ -442,7 +448,7 @@ Public Class DatabaseConverter
             End If
 
             If adTempusDirectory.Length = 0 Then
-                Dim di As New DirectoryInfo(baseDirectory)
+                Dim di As New DirectoryInfo(Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath))
                 adTempusDirectory = di.Parent.FullName
             End If
 
@@ -1187,6 +1193,7 @@ Public Class DatabaseConverter
     Public Function GetBackupFileInfo(ByVal filename As String, Optional ByVal connection As OleDbConnection = Nothing) As DataSet
         Dim ds As New DataSet
         Dim da As OleDbDataAdapter
+        Dim ownsConnection As Boolean = connection Is Nothing
 
         If connection Is Nothing Then
             Try
@@ -1199,22 +1206,26 @@ Public Class DatabaseConverter
         End If
 
         Try
-            da = New OleDbDataAdapter("restore headeronly from disk='" & DataSourceFile.Replace("'", "''") & "'", connection)
-            da.Fill(ds, "Backups")
-        Catch ex As Exception
-            log.Error("Failed to read backup headers from file """ & DataSourceFile, ex)
-            Throw New System.Exception("Failed to read backup headers from file """ & DataSourceFile & """: " + ex.Message)
-        End Try
+            Try
+                da = New OleDbDataAdapter("restore headeronly from disk='" & filename.Replace("'", "''") & "'", connection)
+                da.Fill(ds, "Backups")
+            Catch ex As Exception
+                log.Error("Failed to read backup headers from file """ & filename, ex)
+                Throw New System.Exception("Failed to read backup headers from file """ & filename & """: " + ex.Message)
+            End Try
 
-        Try
-            da = New OleDbDataAdapter("restore filelistonly from disk='" & DataSourceFile.Replace("'", "''") & "'", connection)
-            da.Fill(ds, "Files")
-        Catch ex As Exception
-            log.Error("Failed to read file list from file """ & DataSourceFile, ex)
-            Throw New System.Exception("Failed to read file list from file """ & DataSourceFile & """: " + ex.Message)
-        End Try
+            Try
+                da = New OleDbDataAdapter("restore filelistonly from disk='" & filename.Replace("'", "''") & "'", connection)
+                da.Fill(ds, "Files")
+            Catch ex As Exception
+                log.Error("Failed to read file list from file """ & filename, ex)
+                Throw New System.Exception("Failed to read file list from file """ & filename & """: " + ex.Message)
+            End Try
 
-        Return ds
+            Return ds
+        Finally
+            If ownsConnection Then connection.Close()
+        End Try
     End Function
 
     Private Function ImportSQLData() As Boolean
@@ -1285,7 +1296,7 @@ Public Class DatabaseConverter
 
             ' "]" is doubled inside the bracketed name and "'" is doubled inside the quoted path,
             ' so both stay single identifiers and literals.
-            moves.Append("RESTORE DATABASE [" & Me.DatabaseName.Replace("]", "]]") & "] FROM DISK = '" & Me.DataSourceFile.Replace("'", "''") & "'  WITH FILE=" & Me.BackupSet & vbCrLf)
+            moves.Append("RESTORE DATABASE [" & Me.DatabaseName.Replace("]", "]]") & "] FROM DISK = '" & Me.DataSourceFile.Replace("'", "''") & "'  WITH REPLACE, FILE=" & Me.BackupSet & vbCrLf)
 
             tbl = ds.Tables("Files")
 
@@ -1410,6 +1421,12 @@ Public Class DatabaseConverter
                 For Each info In adapters
                     info.adapter.Update(ds, info.tableName)
                 Next
+
+                If ds.HasErrors Then
+                    log.Error("One or more rows could not be saved")
+                    LogMessage("Failed to save data changes", IOutputDevice.MessageTypeEnum.ErrorMessage)
+                    Return False
+                End If
 
                 ds.AcceptChanges()
 
