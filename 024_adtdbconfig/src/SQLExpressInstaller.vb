@@ -163,6 +163,7 @@ Public Class SQLExpressInstaller
 
             If adTempusKey IsNot Nothing Then
                 adTempusInstall = adTempusKey.GetValue("Location", "")
+                adTempusKey.Close()
             End If
         Catch ex As Exception
             'don't care, we'll try something else
@@ -219,6 +220,7 @@ Public Class SQLExpressInstaller
                 log.Info("adTempus instance already present")
                 adTempusInstanceInstalled = True
             End If
+            sqlInstanceList.Close()
         End If
 
         sqlRegistry.Close()
@@ -234,6 +236,7 @@ Public Class SQLExpressInstaller
             Else
                 log.Info("adTempus MSDE or SQL Server instance found")
                 msdeInstalled = True
+                sqlInstance.Close()
             End If
         End If
     End Sub
@@ -310,6 +313,7 @@ Public Class SQLExpressInstaller
         log.Debug("Launching installer")
         LogMessage("Installing SQL Server (may take several minutes)", IOutputDevice.MessageTypeEnum.ProgressMessage)
         setupProcess = New Process()
+        Try
         setupProcess.StartInfo.FileName = InstallerName
         setupProcess.StartInfo.Arguments = setupCommand.ToString
         ' With shell execute off, the process starts directly and WorkingDirectory below sets
@@ -360,6 +364,9 @@ Public Class SQLExpressInstaller
             processingResult = InstallResultEnum.SetupFailed
             Return InstallResultEnum.SetupFailed
         End If
+        Finally
+            setupProcess.Dispose()
+        End Try
 
     End Function
 
