@@ -39,6 +39,7 @@ Public Class SimpleUI
       If wantCR Then
          outputWindow.Text += vbCrLf
       End If
+      outputWindow.SelectionStart = outputWindow.Text.Length
       outputWindow.SelectionLength = 0
       outputWindow.ScrollToCaret()
    End Sub
