@@ -434,6 +434,7 @@ Public Class dbinstall
                 End If
             End If
         Catch ex As Exception
+            allSucceeded = False
             log.Error("Exception", ex)
             LogMessage("An error has occurred", IOutputDevice.MessageTypeEnum.ErrorMessage, ex)
         Finally
