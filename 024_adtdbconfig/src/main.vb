@@ -293,7 +293,7 @@ Module main
    ''' Restart the service
    ''' </summary>
    Friend Sub RestartService(ByVal output As IOutputDevice)
-      Dim svc As ServiceController
+      Dim svc As ServiceController = Nothing
       Dim iCount As Integer
 
       Try
@@ -337,7 +337,9 @@ Module main
          ' Reached both after a stop timeout and when the service was neither Running nor Stopped
          ' at the start.
          If Not svc.Status = ServiceControllerStatus.Stopped Then
-            ShowError("Could not stop the adTempus service. Please restart the adTempus service manually.")
+            log.Error("Service did not stop")
+            output.LogMessage("Could not stop the adTempus service. Please restart the adTempus service manually.", _
+               IOutputDevice.MessageTypeEnum.ErrorMessage)
             Exit Sub
          End If
 
@@ -372,9 +374,11 @@ Module main
          End If
 
       Catch ex As Exception
-
+         log.Error("Failed to restart service", ex)
+         output.LogMessage("Could not restart the adTempus service. Please restart the adTempus service manually.", _
+            IOutputDevice.MessageTypeEnum.ErrorMessage, ex)
       Finally
-
+         If svc IsNot Nothing Then svc.Dispose()
       End Try
 
    End Sub

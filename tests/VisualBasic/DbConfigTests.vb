@@ -44,7 +44,7 @@ Public Class DbConfigTests
     End Sub
 
     ' The simple window: s waits to be closed, showing the steps (the setup program is not here); a closes by
-    ' itself, e when the steps succeed, and a restart alone reports its own outcome.
+    ' itself, e when the steps succeed, and a restart alone reports its own outcome (it fails here, with no service).
     <Fact>
     Public Sub TheSimpleUIRunsTheChosenSteps()
         Dim texts As New List(Of String)
@@ -54,6 +54,8 @@ Public Class DbConfigTests
         Assert.Equal(8, RunMain(texts, Nothing, "/ui:a", "/installexpress"))
         Assert.Equal(0, RunMain(texts, Nothing, "/ui:e", "/restartservice"))
         Assert.Single(texts)
+        Assert.Equal(0, RunMain(texts, Nothing, "/ui:s", "/restartservice"))
+        Assert.Contains("Could not restart the adTempus service", texts(1))
     End Sub
 
     ' The wizard (/ui:w, the default) walked to its last page with only "Configure adTempus to use the database":
