@@ -313,15 +313,19 @@ Public Class Product
             If (pKey Is Nothing) Then
                 log.Debug("User Registry key does not exist")
             Else
-                dateString = CStr(pKey.GetValue("LastUpdateCheck", ""))
-                If (dateString.Length > 0) Then
-                    Try
-                        mUserLastUpdateCheck = DateTime.Parse(dateString)
-                    Catch ex As Exception
-                    End Try
-                End If
+                Try
+                    dateString = CStr(pKey.GetValue("LastUpdateCheck", ""))
+                    If (dateString.Length > 0) Then
+                        Try
+                            mUserLastUpdateCheck = DateTime.Parse(dateString)
+                        Catch ex As Exception
+                        End Try
+                    End If
 
-                mUserUpdateInterval = CType(pKey.GetValue("UpdateInterval", mUserUpdateInterval), Integer)
+                    mUserUpdateInterval = CType(pKey.GetValue("UpdateInterval", mUserUpdateInterval), Integer)
+                Finally
+                    pKey.Close()
+                End Try
             End If
 
             pKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\RenroTia\Update Manager\1\Products\" & ProductCode)
@@ -330,15 +334,19 @@ Public Class Product
                 Return
             End If
 
-            dateString = CStr(pKey.GetValue("LastUpdateCheck", ""))
-            If (dateString.Length > 0) Then
-                Try
-                    mSystemLastUpdateCheck = DateTime.Parse(dateString)
-                Catch ex As Exception
-                End Try
-            End If
+            Try
+                dateString = CStr(pKey.GetValue("LastUpdateCheck", ""))
+                If (dateString.Length > 0) Then
+                    Try
+                        mSystemLastUpdateCheck = DateTime.Parse(dateString)
+                    Catch ex As Exception
+                    End Try
+                End If
 
-            mSystemUpdateInterval = CType(pKey.GetValue("UpdateInterval", mUserUpdateInterval), Integer)
+                mSystemUpdateInterval = CType(pKey.GetValue("UpdateInterval", mSystemUpdateInterval), Integer)
+            Finally
+                pKey.Close()
+            End Try
         Catch ex As Exception
             log.Error("Registry load failed", ex)
         End Try
@@ -356,10 +364,14 @@ Public Class Product
             Dim pKey As Microsoft.Win32.RegistryKey
 
             pKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\RenroTia\Update Manager\1\Products\" & ProductCode)
-            If (mSystemLastUpdateCheck.HasValue) Then
-                pKey.SetValue("LastUpdateCheck", mSystemLastUpdateCheck.Value.ToString("yyyy-MM-dd HH:mm:ss"))
-            End If
-            pKey.SetValue("UpdateInterval", mSystemUpdateInterval)
+            Try
+                If (mSystemLastUpdateCheck.HasValue) Then
+                    pKey.SetValue("LastUpdateCheck", mSystemLastUpdateCheck.Value.ToString("yyyy-MM-dd HH:mm:ss"))
+                End If
+                pKey.SetValue("UpdateInterval", mSystemUpdateInterval)
+            Finally
+                pKey.Close()
+            End Try
         Catch ex As Exception
             log.Error("Registry save failed")
         End Try
@@ -373,10 +385,14 @@ Public Class Product
 
 
             pKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\RenroTia\Update Manager\1\Products\" & ProductCode)
-            If (mUserLastUpdateCheck.HasValue) Then
-                pKey.SetValue("LastUpdateCheck", mUserLastUpdateCheck.Value.ToString("yyyy-MM-dd HH:mm:ss"))
-            End If
-            pKey.SetValue("UpdateInterval", mUserUpdateInterval)
+            Try
+                If (mUserLastUpdateCheck.HasValue) Then
+                    pKey.SetValue("LastUpdateCheck", mUserLastUpdateCheck.Value.ToString("yyyy-MM-dd HH:mm:ss"))
+                End If
+                pKey.SetValue("UpdateInterval", mUserUpdateInterval)
+            Finally
+                pKey.Close()
+            End Try
         Catch ex As Exception
             log.Error("Registry save failed")
         End Try
