@@ -141,6 +141,7 @@ Public Class UpdateProgress
         If Not m.Success Then
             log.Error("Cannot determine file name")
             update.UpdateStatusMessage = "Invalid download information for update"
+            failedDownloadCount += 1
             DoNextUpdate()
             Return
         End If
@@ -194,7 +195,7 @@ Public Class UpdateProgress
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         If downloadInProgress Then
             Try
-                If Microsoft.VisualBasic.MsgBox("Do you want to cancel the update process?", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "Cancel Requested") = MsgBoxResult.Yes Then
+                If Microsoft.VisualBasic.MsgBox("Do you want to cancel the update process?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Cancel Requested") = MsgBoxResult.Yes Then
                     webClient.CancelAsync()
                     cancelRequested = True
                 End If
@@ -203,7 +204,7 @@ Public Class UpdateProgress
             
 
         ElseIf installInProgress Then
-            If Microsoft.VisualBasic.MsgBox("Do you want to cancel the update process?" & Environment.NewLine & "The current update step cannot be interrupted, but no additional updates will be installed", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "Cancel Requested") = MsgBoxResult.Yes Then
+            If Microsoft.VisualBasic.MsgBox("Do you want to cancel the update process?" & Environment.NewLine & "The current update step cannot be interrupted, but no additional updates will be installed", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Cancel Requested") = MsgBoxResult.Yes Then
                 cancelRequested = True
             End If
         End If
@@ -241,7 +242,7 @@ Public Class UpdateProgress
         ClearProgressBar()
         statusLabel.Text = "Finished"
 
-        If failedInstallCount > 0 OrElse failedDownloadCount > 0 Then
+        If failedInstallCount > 0 OrElse failedDownloadCount > 0 OrElse (cancelRequested AndAlso currentUpdateIndex < updates.Count) Then
             LogMessage(Environment.NewLine & "Some updates could not be installed. Please review the messages above for more information.")
         Else
             LogMessage(Environment.NewLine & "All updates installed successfully.")
@@ -307,6 +308,7 @@ Public Class UpdateProgress
             End If
 
             Try
+                If installerProcess IsNot Nothing Then installerProcess.Dispose()
                 installerProcess = Process.Start(startInfo)
                 installerProcess.EnableRaisingEvents = True
                 installerProcess.SynchronizingObject = Me
