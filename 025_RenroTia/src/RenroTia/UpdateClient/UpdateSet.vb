@@ -221,8 +221,11 @@ Public Class UpdateSet
     Public Sub SaveData(ByVal filename As String)
         Dim writer As IO.TextWriter
         writer = System.IO.File.CreateText(filename)
-        writer.Write(dataSource.Xml)
-        writer.close()
+        Try
+            writer.Write(dataSource.Xml)
+        Finally
+            writer.close()
+        End Try
     End Sub
 End Class
 End Namespace
