@@ -242,7 +242,7 @@ Public Class UpdateViewer
 
         Dim canInstall As Boolean = True
         If selectedProduct Is Nothing Then
-            For Each prod In products
+            For Each prod In If(Me.ProductsToDisplay, products)
                 Dim updates As UpdateSet
                 If UpdateSets.ContainsKey(prod.ProductCode) Then
                     updates = UpdateSets(prod.ProductCode)
@@ -295,7 +295,7 @@ Public Class UpdateViewer
 
         Dim item As MessageListItem
         For Each message In toDisplay
-            item = New MessageListItem(message, productSelector.SelectedIndex = 0)
+            item = New MessageListItem(message, selectedProduct Is Nothing)
 
             If canInstall Then
                 If message.InstallSeparately AndAlso message.InstallOrder <> 999999999L Then
@@ -411,8 +411,9 @@ Public Class UpdateViewer
 
         If stream Is Nothing Then Return ""
 
-        Dim sr As New StreamReader(stream)
-        Return sr.ReadToEnd
+        Using sr As New StreamReader(stream)
+            Return sr.ReadToEnd
+        End Using
     End Function
 
 #End Region
@@ -482,6 +483,8 @@ Public Class UpdateViewer
                 DownloadUpdates = True
             End If
         Catch ex As Exception
+            log.Error("Failed to download or install updates", ex)
+            MsgBox("The selected updates could not be downloaded or installed: " & ex.Message, MsgBoxStyle.Exclamation, "Update Error")
             DownloadUpdates = False
         End Try
     End Function
