@@ -262,8 +262,8 @@ Public Module Settings
     Public Function AgentEnabled() As Boolean
         Try
             log.Debug("Checking if agent enabled")
-            Dim regUser As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\RenroTia\Update Manager\1")
             Dim enabled As Integer
+            Using regUser As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\RenroTia\Update Manager\1")
             If (Not regUser Is Nothing) Then
                 ' &HFF marks the value as not set because it is neither 0 nor 1. A string value
                 ' that CInt cannot convert throws and ends in the Catch, which returns False.
@@ -276,8 +276,9 @@ Public Module Settings
                     Return True
                 End If
             End If
+            End Using
             log.Debug("No setting for user")
-            Dim regMachine As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\RenroTia\Update Manager\1")
+            Using regMachine As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\RenroTia\Update Manager\1")
             If (Not regMachine Is Nothing) Then
                 enabled = CInt(regMachine.GetValue("BackgroundAgentEnabled", &HFF))
                 If (enabled = 0) Then
@@ -288,6 +289,7 @@ Public Module Settings
                     Return True
                 End If
             End If
+            End Using
             log.Debug("No setting for machine; defaulting to enabled")
             Return True
         Catch ex As Exception
