@@ -62,13 +62,15 @@ Public Class MSIUtil
                 productCode = New StringBuilder(39)
                 msi_error = MSIInterop.MsiEnumProducts(index, productCode)
                 If msi_error = MsiError.NoError Then
-                    ' Products that are already cached are left out, so a second call returns only
-                    ' products not seen before.
-                    If Not productCache.ContainsKey(productCode.ToString) Then
+                    ' Products that are already cached are taken from the cache and still
+                    ' included in the list.
+                    If productCache.ContainsKey(productCode.ToString) Then
+                        p = productCache(productCode.ToString)
+                    Else
                         p = New ProductInformation(productCode.ToString())
-                        pl.Add(p.ProductCode, p)
                         productCache.Add(p.ProductCode, p)
                     End If
+                    pl.Add(p.ProductCode, p)
                 End If
                 ' The index advances after every call, and the loop stops only on NoMoreItems.
                 index += 1
