@@ -66,7 +66,7 @@ Public Class Form1
         bufferLevel = Nothing
 
         ' The key is opened read-only. With no key at all, the application's own choice is shown.
-        Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Lanlefen Development\ADLogger\Applications\" & appID, False)
+        Using key As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Lanlefen Development\ADLogger\Applications\" & appID, False)
         If key Is Nothing Then
             rbUnspecified.Checked = True
             Return
@@ -104,6 +104,7 @@ Public Class Form1
         If ((loggingLevel.HasValue = False) AndAlso (bufferLevel.HasValue = False)) Then
             rbUnspecified.Checked = True
         End If
+        End Using
     End Sub
 
     ''' <summary>
@@ -113,7 +114,7 @@ Public Class Form1
     ''' </summary>
     Private Sub SaveSettings(ByVal appID As String, ByVal rbUnspecified As RadioButton, ByVal rbDefault As RadioButton, ByVal rbFull As RadioButton, ByVal rbPerformance As RadioButton)
         ' CreateSubKey opens the key for writing and creates it on the first save.
-        Dim key As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Lanlefen Development\ADLogger\Applications\" & appID)
+        Using key As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Lanlefen Development\ADLogger\Applications\" & appID)
 
         If (rbUnspecified.Checked = True) Then
             ' Passing False keeps a value that is already missing from raising an exception.
@@ -129,5 +130,6 @@ Public Class Form1
             key.SetValue("loggingLevel", PerfomanceLoggingLevel, RegistryValueKind.DWord)
             key.SetValue("bufferLevel", PerformanceBufferLevel, RegistryValueKind.DWord)
         End If
+        End Using
     End Sub
 End Class
