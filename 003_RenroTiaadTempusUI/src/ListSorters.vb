@@ -125,7 +125,7 @@ Public Class HistoryListSorter
             End If
         Else
             If y Is Nothing Then
-                Return -1
+                Return 1
             End If
         End If
         ' CType throws InvalidCastException if an item is not a ListViewJobHistoryItem.
@@ -261,7 +261,7 @@ Public Class EventListSorter
             End If
         Else
             If y Is Nothing Then
-                Return -1
+                Return 1
             End If
         End If
         ' Only the wrapped LogEvent is compared. CType throws InvalidCastException if a row is not
