@@ -99,10 +99,10 @@ Public Class consoleGenericObjectList
         Dim uiObjects As New ObjectSet()
 
         Try
+            genericListView.BeginUpdate()
             Dim objects As IADTObjects = Provider.GetObjects(forceRefresh)
             Dim uiObj As ListViewObject
 
-            genericListView.BeginUpdate()
             Dim i As Integer
             ' Walks backwards so that RemoveAt does not shift the items still to be visited.
             For i = genericListView.Items.Count - 1 To 0 Step -1

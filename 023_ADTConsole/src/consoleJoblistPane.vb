@@ -1392,8 +1392,8 @@ Public Class consoleJoblistPane
             ' longer has the agent or View permission is lost, and the sorter is detached until
             ' the Finally. Errors are swallowed, but the Finally still restores the sorter and
             ' ends the update.
-            agent = j.RemoteAgents
             Me.agentListView.BeginUpdate()
+            agent = j.RemoteAgents
             Me.agentListView.ListViewItemSorter = Nothing
             For x = Me.agentListView.Items.Count - 1 To 0 Step -1
                 item = Me.agentListView.Items(x)
