@@ -40,6 +40,7 @@ Public Class ServerNode
             UI_Utilities.ShowHourglass(True)
             ' This drops the placeholder and any children from an earlier connect, so a later
             ' connect rebuilds the list instead of adding a second copy.
+            RemoveChildPanels(Me.Nodes)
             Me.Nodes.Clear()
 
             ' Create Job list node
@@ -266,6 +267,16 @@ Public Class ServerNode
     Public Overrides Function GetServerNode() As ServerNode
         Return Me
     End Function
+
+    ' Removes from the console the panels of the nodes of an earlier connect, but the job list,
+    ' which is kept.
+    Private Sub RemoveChildPanels(ByVal children As TreeNodeCollection)
+        For Each child As TreeNode In children
+            RemoveChildPanels(child.Nodes)
+            Dim pn As PanelNode = TryCast(child, PanelNode)
+            If pn IsNot Nothing AndAlso pn.AssociatedPanel IsNot joblist Then TheConsole.RemovePanel(pn.AssociatedPanel)
+        Next
+    End Sub
 
     Private Sub Server_ServerConnected() Handles Server.ServerConnected
         ' The event is raised by the connection object, so OnConnect goes through
