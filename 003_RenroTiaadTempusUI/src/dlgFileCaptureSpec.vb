@@ -42,6 +42,7 @@ Public Class dlgFileCaptureSpec
         If Not Connection.IsLocalComputer Then
             Dim remote As New dlgRemoteFileBrowse(Connection)
             If remote.ShowDialog(Me) = DialogResult.OK Then fileSpec.Text = remote.FileName
+            remote.Dispose()
             Exit Sub
         End If
         Using dlg As New OpenFileDialog

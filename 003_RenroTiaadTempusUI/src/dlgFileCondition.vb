@@ -128,6 +128,7 @@ Public Class dlgFileCondition
             If dlgBrowser.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                 filespec.Text = dlgBrowser.FileName
             End If
+            dlgBrowser.Dispose()
         End If
     End Sub
 End Class

@@ -298,6 +298,7 @@ Public Class dlgProgramExecutionTask
             If openFD.ShowDialog(Me) = DialogResult.OK Then
                 Me.target.Text = openFD.FileName
             End If
+            openFD.Dispose()
         End If
     End Sub
 
@@ -314,6 +315,7 @@ Public Class dlgProgramExecutionTask
             If browse.ShowDialog(Me) = DialogResult.OK Then
                 startupDirectory.Text = browse.FileName
             End If
+            browse.Dispose()
         End If
     End Sub
 

@@ -36,6 +36,7 @@ Public Class TargetProgram
             If dlg.ShowDialog(Me) = DialogResult.OK Then
                 target.Text = dlg.FileName
             End If
+            dlg.Dispose()
         End If
     End Sub
 
