@@ -464,6 +464,8 @@ Partial Public Class dlgConsole
         For Each sc As RenroTia.adTempus.UI.ServerConnection In connectionManager.Connections
             sc.SaveTo(cx)
         Next
+        cx.Close()
+        settings.Close()
 
     End Sub
 
