@@ -121,6 +121,8 @@ Public Class dlgMSNProvider
             End If
             If provider.CanPerform(SecurityActionsEnum.ChangeSecurity) Then
                 SecurityTab1.AllowChanges = True
+            Else
+                SecurityTab1.AllowChanges = False
             End If
         Catch ex As Exception
             ShowError(ex, Me)
