@@ -71,7 +71,6 @@ Module main
    ''' </summary>
    <STAThread()> _
    Public Function Main(ByVal args() As String) As Integer
-      Dim cmdLineString As New System.Text.StringBuilder
 
       Try
          ' Both objects must exist before parsing, because the parser registers the options
@@ -84,8 +83,7 @@ Module main
             Return 8
          End If
 
-         cmdLineString.Append(GetCommandLine(args))
-         log.Info("Command-Line Parameters" + Environment.NewLine + cmdLineString.ToString())
+         log.Info("Command-Line Parameters: " & args.Length.ToString() & " argument(s)")
 
          ' Only shows the arguments and returns 0. None of the tasks runs.
          If (options.DebugCommandLine = True) Then
