@@ -537,10 +537,9 @@ Public Class Product
                 Return
             End If
 
-            Dim tw As IO.TextWriter
-            tw = IO.File.CreateText(Me.lastResultsFileName)
-            tw.Write(updates.RawReply.Xml)
-            tw.Close()
+            Using tw As IO.TextWriter = IO.File.CreateText(Me.lastResultsFileName)
+                tw.Write(updates.RawReply.Xml)
+            End Using
 
             log.Debug("Updates saved")
         Catch ex As Exception
