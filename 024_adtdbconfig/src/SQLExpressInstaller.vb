@@ -432,6 +432,7 @@ Public Class SQLExpressInstaller
         LogMessage("Removing MSDE (may take several minutes)", IOutputDevice.MessageTypeEnum.ProgressMessage)
 
         setupProcess = New Process()
+        Try
         ' No path is given, so the executable is found through the normal process search
         ' order.
         setupProcess.StartInfo.FileName = "msiexec"
@@ -473,6 +474,9 @@ Public Class SQLExpressInstaller
             processingResult = InstallResultEnum.SetupFailed
             Return False
         End If
+        Finally
+            setupProcess.Dispose()
+        End Try
     End Function
 
 End Class
