@@ -301,6 +301,8 @@ namespace nsoftware.IPWorksIM {
 		/// </summary>
 		public class BuddyGroupIndexer {
 			private ipi51z obj;
+			public BuddyGroupIndexer() {}
+			internal BuddyGroupIndexer(ipi51z obj) { this.obj = obj; }
 	
 			public string this[int index] {
 				get {
@@ -317,12 +319,14 @@ namespace nsoftware.IPWorksIM {
 		/// </summary>
 		private BuddyGroupIndexer _BuddyGroup;		
 		public BuddyGroupIndexer BuddyGroup {
-			get { return _BuddyGroup; }
+			get { if (_BuddyGroup == null) _BuddyGroup = new BuddyGroupIndexer(obj); return _BuddyGroup; }
 			set { _BuddyGroup = value; }
 		}
 
 		public class BuddyIdIndexer {
 			private ipi51z obj;
+			public BuddyIdIndexer() {}
+			internal BuddyIdIndexer(ipi51z obj) { this.obj = obj; }
 	
 			public string this[int index] {
 				get {
@@ -336,12 +340,14 @@ namespace nsoftware.IPWorksIM {
 		}
 		private BuddyIdIndexer _BuddyId;		
 		public BuddyIdIndexer BuddyId {
-			get { return _BuddyId; }
+			get { if (_BuddyId == null) _BuddyId = new BuddyIdIndexer(obj); return _BuddyId; }
 			set { _BuddyId = value; }
 		}
 
 		public class BuddyListTypeIndexer {
 			private ipi51z obj;
+			public BuddyListTypeIndexer() {}
+			internal BuddyListTypeIndexer(ipi51z obj) { this.obj = obj; }
 	
 			public AimBuddyListTypes this[int index] {
 				get {
@@ -357,12 +363,14 @@ namespace nsoftware.IPWorksIM {
 		}
 		private BuddyListTypeIndexer _BuddyListType;		
 		public BuddyListTypeIndexer BuddyListType {
-			get { return _BuddyListType; }
+			get { if (_BuddyListType == null) _BuddyListType = new BuddyListTypeIndexer(obj); return _BuddyListType; }
 			set { _BuddyListType = value; }
 		}
 
 		public class BuddyScreenNameIndexer {
 			private ipi51z obj;
+			public BuddyScreenNameIndexer() {}
+			internal BuddyScreenNameIndexer(ipi51z obj) { this.obj = obj; }
 	
 			public string this[int index] {
 				get {
@@ -376,7 +384,7 @@ namespace nsoftware.IPWorksIM {
 		}
 		private BuddyScreenNameIndexer _BuddyScreenName;		
 		public BuddyScreenNameIndexer BuddyScreenName {
-			get { return _BuddyScreenName; }
+			get { if (_BuddyScreenName == null) _BuddyScreenName = new BuddyScreenNameIndexer(obj); return _BuddyScreenName; }
 			set { _BuddyScreenName = value; }
 		}
 

@@ -487,11 +487,9 @@ namespace nsoftware.IPWorksIM {
 
     /// <summary>Gives the group for the given contact in the buddy list.</summary>
     public class BuddyGroupIndexer {
-      /// <summary>
-      /// This field is only ever null in the code shown, so the indexer depends on obj being
-      /// assigned somewhere else.
-      /// </summary>
       private ipi51ab obj = null;
+      public BuddyGroupIndexer() {}
+      internal BuddyGroupIndexer(ipi51ab obj) { this.obj = obj; }
 
       /// <summary>Gives the group for the given contact in the buddy list.</summary>
       public string this[int index] {
@@ -510,13 +508,15 @@ namespace nsoftware.IPWorksIM {
     BuddyGroupIndexer _BuddyGroup;
     /// <summary>Gives the group for the given contact in the buddy list.</summary>
     public BuddyGroupIndexer BuddyGroup {
-      get { return _BuddyGroup; }
+      get { if (_BuddyGroup == null) _BuddyGroup = new BuddyGroupIndexer(obj); return _BuddyGroup; }
       set { _BuddyGroup = value; }
     }
 
     /// <summary>Retrieves the user e-mail address for the given contact in the buddy list.</summary>
     public class BuddyIdIndexer {
       private ipi51ab obj = null;
+      public BuddyIdIndexer() {}
+      internal BuddyIdIndexer(ipi51ab obj) { this.obj = obj; }
 
       /// <summary>Retrieves the user e-mail address for the given contact in the buddy list.</summary>
       public string this[int index] {
@@ -530,13 +530,15 @@ namespace nsoftware.IPWorksIM {
     BuddyIdIndexer _BuddyId;
     /// <summary>Retrieves the user e-mail address for the given contact in the buddy list.</summary>
     public BuddyIdIndexer BuddyId {
-      get { return _BuddyId; }
+      get { if (_BuddyId == null) _BuddyId = new BuddyIdIndexer(obj); return _BuddyId; }
       set { _BuddyId = value; }
     }
 
     /// <summary>The list type for the given user in the buddy list.</summary>
     public class BuddyListTypeIndexer {
       private ipi51ab obj = null;
+      public BuddyListTypeIndexer() {}
+      internal BuddyListTypeIndexer(ipi51ab obj) { this.obj = obj; }
 
       /// <summary>The list type for the given user in the buddy list.</summary>
       public MsnBuddyListTypes this[int index] {
@@ -552,7 +554,7 @@ namespace nsoftware.IPWorksIM {
     BuddyListTypeIndexer _BuddyListType;
     /// <summary>The list type for the given user in the buddy list.</summary>
     public BuddyListTypeIndexer BuddyListType {
-      get { return _BuddyListType; }
+      get { if (_BuddyListType == null) _BuddyListType = new BuddyListTypeIndexer(obj); return _BuddyListType; }
       set { _BuddyListType = value; }
     }
 
@@ -572,6 +574,8 @@ namespace nsoftware.IPWorksIM {
     /// <summary>Retrieves the non-unique screen name for the given contact in the buddy list.</summary>
     public class BuddyScreenNameIndexer {
       private ipi51ab obj = null;
+      public BuddyScreenNameIndexer() {}
+      internal BuddyScreenNameIndexer(ipi51ab obj) { this.obj = obj; }
 
       /// <summary>Retrieves the non-unique screen name for the given contact in the buddy list.</summary>
       public string this[int index] {
@@ -585,7 +589,7 @@ namespace nsoftware.IPWorksIM {
     BuddyScreenNameIndexer _BuddyScreenName;
     /// <summary>Retrieves the non-unique screen name for the given contact in the buddy list.</summary>
     public BuddyScreenNameIndexer BuddyScreenName {
-      get { return _BuddyScreenName; }
+      get { if (_BuddyScreenName == null) _BuddyScreenName = new BuddyScreenNameIndexer(obj); return _BuddyScreenName; }
       set { _BuddyScreenName = value; }
     }
 
