@@ -46,9 +46,10 @@ Public Class JobAccountingReportProvider
         End Sub
 
         Public Function GatherParameters() As Boolean Implements IReportProviderInstance.GatherParameters
-            Dim f As New JobHistoryReportParameters(Context, Choices)
-            f.Text = "Job Accounting Report"
-            Return f.ShowDialog = DialogResult.OK
+            Using f As New JobHistoryReportParameters(Context, Choices)
+                f.Text = "Job Accounting Report"
+                Return f.ShowDialog = DialogResult.OK
+            End Using
         End Function
 
         Public ReadOnly Property ReportFilename() As String Implements IReportProviderInstance.ReportFilename

@@ -44,9 +44,10 @@ Public Class JobHistoryReportProvider
         Public Grouping As ReportGroupingEnum = ReportGroupingEnum.StatusThenJob
 
         Public Function GatherParameters() As Boolean Implements IReportProviderInstance.GatherParameters
-            Dim f As New JobHistoryReportParameters(Context, Me)
-            ' True only when OK passed validation, which needs at least one selected job.
-            Return f.ShowDialog = DialogResult.OK
+            Using f As New JobHistoryReportParameters(Context, Me)
+                ' True only when OK passed validation, which needs at least one selected job.
+                Return f.ShowDialog = DialogResult.OK
+            End Using
         End Function
 
         Public ReadOnly Property ReportFilename() As String Implements _
