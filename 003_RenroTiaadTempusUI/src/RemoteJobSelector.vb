@@ -35,21 +35,22 @@ Public Class RemoteJobSelector
     End Property
 
     Protected Overrides Sub OnSelectButtonClick()
-        Dim dlg As New dlgSelectRemoteJob(Context, permissions)
-        dlg.SelectedJobOID = SelectedJobOID
-        dlg.SelectedServerName = Me.m_ComputerName
-        dlg.ExcludedJobs = ExcludedJobs
+        Using dlg As New dlgSelectRemoteJob(Context, permissions)
+            dlg.SelectedJobOID = SelectedJobOID
+            dlg.SelectedServerName = Me.m_ComputerName
+            dlg.ExcludedJobs = ExcludedJobs
 
 
-        If dlg.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+            If dlg.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
 
-        ' This assigns SelectedServerName, so m_SelectedServer is looked up
-        ' again here.
-        SelectedServerName = dlg.SelectedServerName
-        Me.jobName.Text = dlg.SelectedJob.GetDescription
-        m_SelectedJobOID = dlg.SelectedJob.OID
-        m_SelectedJob = dlg.SelectedJob
-        RaiseSelectionChanged()
+            ' This assigns SelectedServerName, so m_SelectedServer is looked up
+            ' again here.
+            SelectedServerName = dlg.SelectedServerName
+            Me.jobName.Text = dlg.SelectedJob.GetDescription
+            m_SelectedJobOID = dlg.SelectedJob.OID
+            m_SelectedJob = dlg.SelectedJob
+            RaiseSelectionChanged()
+        End Using
     End Sub
 
     Public Overrides Property SelectedJobOID As String
