@@ -6,7 +6,7 @@ Imports Microsoft.Win32
 Imports ADTConsole
 Imports System.Diagnostics
 
-' The console's jobs on jobs, groups and queues (issue 10), driven through the console's own dialogs (on a connection
+' The console's jobs on jobs, groups and queues, driven through the console's own dialogs (on a connection
 ' whose host is the console's window) over a store of the test's own: a timer answers each dialog as it comes to the
 ' top, the way a user would, and reads and closes the messages.
 Public Class ConsoleJobTests

@@ -7,7 +7,7 @@ Imports RenroTia.adTempus.Client
 Imports RenroTia.adTempus.UI
 Imports RenroTia.WelroRio
 
-' Shared objects, security and server settings (issue 11) through the console's dialogs and editors, over a
+' Shared objects, security and server settings through the console's dialogs and editors, over a
 ' store of the test's own and the console's own connection. A timer on the test's thread answers the modal
 ' dialogs that they open and reads and closes the messages they show.
 Public Class ConsoleSharedObjectTests
