@@ -1,966 +1,1316 @@
-Imports System
-Imports System.Collections.Generic
-Imports System.Reflection
-Imports System.ComponentModel
+Option Compare Text
 
-''' -----------------------------------------------------------------------------
-''' Project	 : CommandLineParser
-''' Class	 : Token
-''' 
-''' -----------------------------------------------------------------------------
-''' <summary>
-''' Objects of this class are created during the processing of arguments thru the
-   ''' Argument class.
-''' </summary>
-''' <remarks>
-''' </remarks>
-''' -----------------------------------------------------------------------------
-Public Class Token
-	''' <summary>
-	''' This enumeration specifies which kind of token we are. A Token can either
-       ''' be meant to specify a command line argument (a flag of some sort) or for a
-       ''' value to a flag (a ParameterValue).
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Public Enum TokenTypeEnum
-		''' <summary>
-		''' This specifies that this token represents a command line argument flag.
-		''' </summary>
-		''' <remarks>
-		''' </remarks>
-		ParameterFlag
-		''' <summary>
-		''' This specifies that this token represents a value to a previously given
-           ''' flag.
-		''' </summary>
-		''' <remarks>
-		''' </remarks>
-		ParameterValue
-	End Enum
+Imports System.Text.RegularExpressions
 
-	''' <summary>
-	''' Identifies the type of this Token (Flag vs. Value).
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Public TokenType As TokenTypeEnum
+Public Class CommandLineParser
 
-	''' <summary>
-	''' Holds the actual token (name of flag or value)
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Public str As String
+#Region "Principal outputs"
 
-	''' <summary>The token under the names that the parser and the arguments read it by.</summary>
-	Public ReadOnly Property sVal() As String
-		Get
-			Return str
-		End Get
-	End Property
 
-	Public ReadOnly Property a() As String
-		Get
-			Return str
-		End Get
-	End Property
+   '/////////////////////////////////////
+   '     Read-only Member Variables
+   '/////////////////////////////////////
 
-	''' <summary>
-	''' Creates a Token object with the specified information
-	''' </summary>
-       ''' <param name="_tokenType">The type of the new Token.</param>
-       ''' <param name="_token">The string representing the newly created Token.</param>
-	''' <remarks>
-	''' </remarks>
-	Public Sub New(ByVal _tokenType As TokenTypeEnum, ByVal _token As String)
-		' TokenType decides how this token is used later: FlagMatches only accepts
-		' ParameterFlag tokens, and BooleanArgument takes the next token as its value only
-		' when it is a ParameterValue.
-		TokenType = _tokenType
-		str = _token
-	End Sub
-End Class
-
-''' -----------------------------------------------------------------------------
-''' Project	 : CommandLineParser
-''' Class	 : CommandLineArgumentDictionary
-''' 
-''' -----------------------------------------------------------------------------
-''' <summary>
-''' This class is meant solely to be used as a generic typed dictionary that will 
-''' hold the parsed command arguments. Within this dictionary, the key is a string
-   ''' holding a flag name and the item is a typed CommandLineArgument derived object
-   ''' which contains the information made specific for the flag.
-''' </summary>
-''' <remarks>
-''' </remarks>
-''' -----------------------------------------------------------------------------
-Public Class CommandLineArgumentDictionary
-	Inherits Dictionary(Of String, CommandLineArgument)
-End Class
-
-''' -----------------------------------------------------------------------------
-''' Project	 : CommandLineParser
-''' Class	 : CommandLineArgument
-''' 
-''' -----------------------------------------------------------------------------
-''' <summary>
-''' This class represents a possible argument from the command line of the 
-''' program.
-''' </summary>
-''' <remarks>
-''' 
-''' </remarks>
-''' -----------------------------------------------------------------------------
-Public MustInherit Class CommandLineArgument
-	''' <summary>
-	''' Holds the default value of this argument as specified when created or set as a property.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Public DefaultValue As Object
-
-       ''' <summary>
-       ''' Holds the current Requiredness of the option.
-       ''' </summary>
-       ''' <remarks>
-       ''' </remarks>
-       Public IsRequired As Boolean = False
-
-
-	''' <summary>
-	''' This property is meant to hold the name of the member variable that
-       ''' this argument is associated with.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Protected myName As String
-
-	''' <summary>
-	''' This property holds the flag name to ID this argument on the command line.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Protected myFlag As String
-
-       ''' <summary>
-       ''' If true, then this element will be included in the usage summary.
-       ''' </summary>
-       ''' <remarks>
-       ''' If false, then this usage element will not be included regardless.
-       ''' </remarks>
-       Public IncludeInUsageSummary As Boolean = True
-
-	''' <summary>
-	''' Holds the usage help string for this argument.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Protected myHelpString As String = ""
-
-	''' <summary>
-	''' Holds the description of the value associated with this flag.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Protected myValueDescription As String = ""
-
-	''' <summary>
-	''' Holds a list of additional flags that may be associated with this command line argument.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Private myAdditionalFlags As New List(Of String)
-
-	''' <summary>
-	''' Indicates whether or not this argument was matched in the command line arguments.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Protected matched As Boolean = False
-
-	''' <summary>
-	''' Indicates whether or not this argument was matched and whether the value is valid for that type.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Protected valid As Boolean = False
-
-	''' <summary>
-	''' Holds the value for when this argument is found on the command line, but is not required to have a value.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Private myMatchedValue As Object
-
-	''' <summary>
-	''' Holds the link back to the member info for access thru reflection later.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Protected myMemberInfo As MemberInfo
-
-	''' <summary>
-       ''' Points to the property owner so we can use the member info to access it later.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Protected myPropertyOwner As Object
-
-	''' <summary>
-	''' Returns the name of the group this is associated with. 
-	''' Mostly to be used by the parser object.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Friend myGroupName As String = ""
-
-	''' <summary>
-       ''' This member will handle the matching of the tokens to the option
-	''' </summary>
-	''' <param name="parser">The reference of the CommandLineParser object 
-	''' </param>
-       ''' <param name="tokens">A referenc to the current token buffer
-       ''' </param>
-	''' <returns>True if the option completely matched. False otherwise.
-       ''' </returns>
-	''' <remarks>At most, this routine will pop two entries off of the Queue of
-       ''' Token objects. If an error occurs then the Messages collection is
-	''' updated as well with the information pertaining to the error.
-	''' </remarks>
-	Public MustOverride Function MatchTokens(ByVal parser As CommandLineParser, ByVal tokens As Queue(Of Token)) As Boolean
-
-	''' <summary>
-       ''' This function will take the information from the given XmlElement and put it into this argument.
-	''' </summary>
-       ''' <param name="parser">The reference of the CommandLineParser object </param>
-       ''' <param name="element">The XmlElement containing the value to be placed</param>
-       ''' <returns>TRUE on success, false on failure.</returns>
-       ''' <remarks>
-       ''' This function does not read the docuemnt into an XmlDocument, and searches for the given
-       ''' flag element in order to place itself. It takes an XmlElement as the source for the value.
-       ''' </remarks>
-       Public MustOverride Function ReadFromXML(ByVal parser As CommandLineParser, ByVal element As System.Xml.XmlElement) As Boolean
-
-	''' <summary>
-	''' Returns the name of the group this is associated with. 
-	''' </summary>
-	''' <value></value>
-	''' <remarks></remarks>
-	Public ReadOnly Property GroupName() As String
-		Get
-			Return myGroupName
-		End Get
-	End Property
-
-
-
-	''' <summary>
-	''' Base constructor for this argument --- mostly called by the derived classes.
-	''' </summary>
-	''' <param name="ParameterName">The name of the member variable associated with this command line argument --- used for reflection.</param>
-	''' <param name="ParameterFlag">This is the flag -X that appears on the command line.</param>
-	''' <remarks>
-	''' </remarks>
-	Public Sub New(ByVal ParameterName As String, ByVal ParameterFlag As String)
-		' This constructor leaves myMemberInfo and myPropertyOwner as Nothing, so setting
-		' Value only stores it in this object and never writes it into a host field or
-		' property. The derived class has to set DefaultValue and IsRequired.
-		myName = ParameterName
-		myFlag = ParameterFlag
-	End Sub
-
-	''' <summary>
-       ''' A base constructor for this argument from a MemberInfo, CommandLineArgumentAttribute, and target host object.
-	''' </summary>
-       ''' <param name="member">The MemberInfo object in the target class that corresponds to the flag.</param>
-       ''' <param name="attribute">The CommandLineArgumentAttribute object that corresponds to the flag.</param>
-       ''' <param name="target">The object to which the member info and attribute object belong.</param>
-	''' <remarks>
-	''' Derived classes can call this base constructor.
-	''' </remarks>
-	Public Sub New(ByVal member As MemberInfo, ByVal attribute As CommandLineArgumentAttribute, ByVal target As Object)
-		' The flag, help text and value description are copied from the attribute once; later
-		' changes go through the HelpString and ValueDescription properties. IsRequired is not
-		' read from the attribute here, so CreateArgument sets it after construction.
-		myName = member.Name
-		myFlag = attribute.ArgumentFlag
-		myMemberInfo = member
-		myPropertyOwner = target
-
-		myHelpString = attribute.HelpString
-		myValueDescription = attribute.ValueDescription
-
-		' The member's current value on the target becomes the default, so whatever the host
-		' assigns before the arguments are built is reported as the default in usage text.
-		' Members that are neither fields nor properties leave DefaultValue as Nothing. An
-		' indexed property raises an exception here, because no index arguments are passed.
-		If TypeOf member Is FieldInfo Then
-			Me.DefaultValue = CType(member, FieldInfo).GetValue(target)
-           ElseIf TypeOf member Is PropertyInfo Then
-			Me.DefaultValue = CType(member, PropertyInfo).GetValue(target, Nothing)
-		End If
-
-	End Sub
-
-	''' <summary>
-	''' Indicates whether or not this option should be shown in a usage summary
-	''' </summary>
-	''' <value></value>
-	''' <remarks>A ReadOnly property that indicates if this argument should be shown in a usage summary</remarks>
-	Public Overridable ReadOnly Property ShowInUsage() As Boolean
-		Get
-			' Both conditions must hold, so an argument with no help text stays out of the
-			' usage summary even when IncludeInUsageSummary is True. HelpString must not be
-			' Nothing, because its Length is read here.
-			Return IncludeInUsageSummary And myHelpString.Length > 0
-		End Get
-	End Property
-
-	''' <summary>
-	''' Provides access to the collection of additional flags.
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-       ''' This property allows access to the collection of additional flags that may be associated with
-	''' this command line argument.
-	''' </remarks>
-	Public ReadOnly Property AdditionalFlags() As List(Of String)
-		Get
-			Return myAdditionalFlags
-		End Get
-	End Property
-
-	''' <summary>
-	''' Determines whether the given Token matches this argument
-	''' </summary>
-	''' <param name="parser">The parser reference</param>
-       ''' <param name="t">The Token object to be checked</param>
-	''' <returns>True if the token matches.</returns>
-	''' <remarks>This function will check the token against the flag passed
-	''' and any additional flags that may be associated with this option.
-       ''' Case-sensitivity is determined by the parser.
-	''' </remarks>
-	Protected Function FlagMatches(ByVal parser As CommandLineParser, ByVal t As Token) As Boolean
-		' A ParameterValue token never matches, even when its text equals a flag, so a value
-		' cannot be taken for an option.
-		If t.TokenType = Token.TokenTypeEnum.ParameterFlag Then
-			'If the flag matches, then so be it. If not, check additional flags
-			If String.Compare(myFlag, t.str, Not parser.CaseSensitiveFlags) = 0 Then
-				Return True
-			End If
-
-
-			' Additional flags are aliases, tried only after the primary flag fails. Any one
-			' match is enough, and an empty list adds nothing.
-			For Each sFlag As String In Me.AdditionalFlags
-				If String.Compare(sFlag, t.str, Not parser.CaseSensitiveFlags) = 0 Then
-					Return True
-				End If
-			Next
-
-			Return False
-		Else
-			Return False
-		End If
-	End Function
-
-	''' <summary>
-	''' This overload checks only the primary flag and not AdditionalFlags. It takes a bare
-	''' string, so token type plays no part.
-	''' </summary>
-	Public Function FlagMatches(ByVal str As String, ByVal isCaseSensitive As Boolean) As Boolean
-		'If the flag matches, then so be it. If not, check additional flags
-		If String.Compare(myFlag, str, Not isCaseSensitive) = 0 Then
-			Return True
-		End If
-
-		Return False
-	End Function
-
-	''' <summary>
-	''' A property that holds the help string associated with this option.
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-	''' </remarks>
-	Public Property HelpString() As String
-		Get
-			Return myHelpString
-		End Get
-		Set(ByVal value As String)
-			myHelpString = value
-		End Set
-	End Property
-
-	''' <summary>
-	''' A property that specifies the value description text
-	''' </summary>
-	''' <value></value>
-	''' <remarks></remarks>
-	Public Property ValueDescription() As String
-		Get
-			Return myValueDescription
-		End Get
-		Set(ByVal value As String)
-			myValueDescription = value
-		End Set
-	End Property
-
-	''' <summary>
-	''' This member function returns the usage string specific to this option
-	''' </summary>
-	''' <param name="useHTML">True if we want the string to be HTML-ified.</param>
-	''' <returns>A textual description of this option.</returns>
-	''' <remarks>
-	''' </remarks>
-	Public Overridable Function GetUsage(ByVal useHTML As Boolean) As String
-		' Normally a command "-X:YYY XX".
-		Dim str As String = "-" + myFlag + ":" + Me.ValueDescription + vbTab + Me.HelpString
-
-		' A required option shows no default, since the user always has to supply it. Example:
-		' flag "out", value description "file", help "Output path" and default "a.txt" give
-		' "-out:file<TAB>Output path Default value: a.txt."
-		If Me.IsRequired Then
-			str += " Required."
-		Else
-			If DefaultValue IsNot Nothing Then
-				' CStr must be able to convert the default (a string, number, Boolean, date
-				' and the like). Any other object type raises an exception when the usage text
-				' is built.
-				str += " Default value: " + CStr(DefaultValue) + "."
-			End If
-		End If
-
-		Return str
-	End Function
-
-	''' <summary>
-	''' A property that returns the error description for this option.
-	''' </summary>
-	''' <value></value>
-	''' <remarks>This property specifies how we speak about this option when we need to specify this
-       ''' argument in isolation (i.e. for error messages)
-	''' </remarks>
-	Public Overridable ReadOnly Property ErrorDescription() As String
-		Get
-			Return Me.Flag
-		End Get
-	End Property
-
-	''' <summary>
-	''' A property that returns the flag used for this option.
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-	''' </remarks>
-	Public ReadOnly Property Flag() As String
-		Get
-			Return myFlag
-		End Get
-	End Property
-
-	''' <summary>
-	''' A property that returns the name of the member associated with this option.
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-	''' </remarks>
-	Public ReadOnly Property Name() As String
-		Get
-			Return myName
-		End Get
-	End Property
-
-	''' <summary>
-       ''' Holds the matched value from the command line.
-	''' </summary>
-	''' <remarks>
-       ''' Note that for booleans this will return a boolean.
-	''' </remarks>
-	Public ReadOnly Property MatchedValue() As Object
-		Get
-			Return myMatchedValue
-		End Get
-	End Property
-
-	''' <summary>
-	''' Returns the value of this argument
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-	''' </remarks>
-	Public Overridable Property Value() As Object
-		Get
-			' Until a match, the default is returned. Once matched, the stored matched value
-			' is returned even when IsValid is False; if no value was ever assigned, that is
-			' Nothing and not the default.
-			If matched Then
-				Return myMatchedValue
-			Else
-				Return DefaultValue
-			End If
-		End Get
-		Set(ByVal value As Object)
-			' Setting Value does not set matched, so the getter keeps returning DefaultValue
-			' until a derived class marks the argument as matched.
-			myMatchedValue = value
-
-			' Check to see if this value is set thru reflection.
-			If Not myMemberInfo Is Nothing Then
-				' The value must be assignable to the member's type, or reflection raises an
-				' exception. By then myMatchedValue has already been updated.
-				If TypeOf myMemberInfo Is FieldInfo Then
-					CType(myMemberInfo, FieldInfo).SetValue(myPropertyOwner, value)
-				ElseIf TypeOf myMemberInfo Is PropertyInfo Then
-					CType(myMemberInfo, PropertyInfo).SetValue(myPropertyOwner, value, Nothing)
-				End If
-			End If
-		End Set
-	End Property
-
-	''' <summary>
-	''' A read only property telling us if the command line argument matched and
-       ''' moreover, if it was successfully converted into an appropriate native type
-       ''' that is relevent for this type.
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-	''' </remarks>
-	Public ReadOnly Property IsValid() As Boolean
-		Get
-			' An option given with a value that cannot be parsed counts as present but not
-			' valid: WasPresent reports it and IsValid does not.
-			Return matched AndAlso valid
-		End Get
-	End Property
-
-	''' <summary>
-       ''' Returns whether or not this option was present during the command line parsing
-       ''' whether it had a valid value or not which can indicate a potential error.
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-	''' </remarks>
-	Public ReadOnly Property WasPresent() As Boolean
-		Get
-			Return matched
-		End Get
-	End Property
-
-	''' <summary>
-       ''' This method will basically dump the ValueDescription into the
-       ''' template.
-	''' </summary>
-	''' <param name="parent">The parent XmlElement that appends this option
-	''' </param>
-       ''' <param name="showActualValue">
-       ''' True to show the value of the option, otherwise, false
-       ''' </param>
-       ''' <remarks>The value description can be set by the ValueDescription
-       ''' property or thru the attribute. It should contain a description
-       ''' of the kind of value intended for this option.
-       ''' </remarks>
-	Public Overridable Sub AddXMLTemplate(ByVal parent As System.Xml.XmlElement, ByVal showActualValue As Boolean)
-		'Add the help in a comment
-		Dim comment As Xml.XmlComment = parent.OwnerDocument.CreateComment(HelpString)
-		' XML comments cannot hold "--" or end with "-", so help text of that form fails when
-		' the document is saved.
-		parent.AppendChild(comment)
-		' The newline keeps each help comment on its own line above its element in the saved
-		' template.
-		parent.AppendChild(parent.OwnerDocument.CreateWhitespace(System.Environment.NewLine))
-
-		' The flag is used as the element name, so it must be a valid XML name, or
-		' CreateElement raises an exception.
-		Dim ele As Xml.XmlElement = parent.OwnerDocument.CreateElement(Me.Flag)
-
-           If showActualValue Then
-               ' Writing the current value produces a settings file that can be reused. Otherwise
-               ' the value description is written as a placeholder.
-               ele.InnerText = CStr(Me.Value)
-           Else
-               ele.InnerText = Me.ValueDescription
-           End If
-
-		parent.AppendChild(ele)
-       End Sub
-
-End Class
-
-''' <summary>
-''' This class holds a base collection of CommandLineArgument objects. 
-''' </summary>
-Public Class OptionGroup
-	''' <summary>
-	''' The name of the group --- will appear as a header in the usage instructions.
-	''' </summary>
-	''' <remarks></remarks>
-	Public GroupName As String = ""
-
-	''' <summary>
-	''' A description of the group. Will appear in the usage instruction.
-	''' </summary>
-	''' <remarks></remarks>
-	Public GroupDescription As String = ""
-
-	''' <summary>
-	''' A collection of CommandLineArgument objects that belongs to this group
-	''' </summary>
-	''' <remarks></remarks>
-	Friend Members As New List(Of CommandLineArgument)
-
-	''' <summary>
-	''' Adds a member to this OptionGroup
-	''' </summary>
-       ''' <param name="arg">CommandLineArgument object to add to this OptionGroup
-       ''' </param>
-	''' <remarks></remarks>
-	Public Sub AddMember(ByVal arg As CommandLineArgument)
-		' The group name is copied into the argument at this moment, so renaming the group
-		' later does not update members already added. Nothing stops the same argument from
-		' being added twice.
-		Members.Add(arg)
-
-		arg.myGroupName = Me.GroupName
-	End Sub
-
-	''' <summary>
-	''' Returns the member at the index i.
-	''' </summary>
-	''' <param name="index">The index of the member</param>
-	''' <value>CommandLineArgument object at the index i.</value>
-	''' <remarks></remarks>
-       Default Public ReadOnly Property Member(ByVal index As Integer) As CommandLineArgument
-           Get
-               ' An index outside 0 to Members.Count - 1 raises ArgumentOutOfRangeException.
-               Return Members.Item(index)
-           End Get
-       End Property
-
-	''' <summary>
-	''' Function that returns true if any of the arguments in this group should be shown in the usage page.
-	''' </summary>
-       ''' <returns>True if any of the CommandLineArguments have their IncludeInUsageSummary property</returns>
-	''' <remarks></remarks>
-	Public Function IncludeInUsageSummary() As Boolean
-           ' This checks only the IncludeInUsageSummary field, not ShowInUsage, so a group whose
-           ' members all lack help text still reports True. An empty group reports False.
-           For Each cla As CommandLineArgument In Members
-               If cla.IncludeInUsageSummary Then Return True
-           Next
-
-           Return False
-	End Function
-End Class
-
-''' -----------------------------------------------------------------------------
-''' Project	 : CommandLineParser
-''' Class	 : CommandLineArgumentAttribute
-''' 
-''' -----------------------------------------------------------------------------
-''' <summary>
-''' This attribute is to be used to generically register new classes based on
-   ''' CommandLineArgument to be loaded on demand via reflection. This is used so
-   ''' that the attribute can specify which property or field that the argument
-   ''' should be placed into .
-''' </summary>
-''' <remarks>
-''' This attributes is basically meant to be used at the member/property level
-   ''' and it should be placed in the form <c>&lt;CommandLineArgumentAttribute("CommandLineArgImple",
-   ''' "-D:", "Lists a possible directory")&gt;</c> above the member/property declaration.
-''' </remarks>
-''' -----------------------------------------------------------------------------
-<AttributeUsage(AttributeTargets.Field Or AttributeTargets.Property)> _
-Public Class CommandLineArgumentAttribute
-	Inherits Attribute
-
-	''' <summary>
-	''' Holds the flag used on the command line.
-	''' </summary>
-	''' <remarks></remarks>
-	Protected myArgumentFlag As String = ""
-
-	''' <summary>
-	''' The usage help string for this option.
-	''' </summary>
-	''' <remarks></remarks>
-	Protected myHelpString As String = ""
-
-	''' <summary>
-	''' Indicates if this argument must be provided during the CommandLineParsing activity.
-	''' </summary>
-	''' <remarks></remarks>
-	Protected IsArgumentRequired As Boolean = False
-
-	''' <summary>
-	''' The usage value summary string for the value of this option.
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-	Protected myValueDescription As String = ""
-
-	''' <summary>
-	''' The class used to interpret this argument.
-	''' </summary>
-	''' <remarks></remarks>
-	Protected myArgumentClass As String = ""
-
-	''' <summary>
-	''' Creates the attribute for an option.
-	''' </summary>
-       ''' <param name="ArgumentClassToUse">Specifies a string containing the name
-       ''' of the CommandLineArgument implementation that will actually be used
-       ''' for this attribute to interpret this field/property.
-	''' </param>
-       ''' <param name="flag">Specifies the required flag on the command line.</param>
-       ''' <param name="required">Specifies whether or not this option must be
-       ''' present on the command line.</param>
-       ''' <param name="usageValueDescription">Provides the text description of the
-       ''' value asscociated with this option.</param>
-       ''' <param name="usageHelpString">Specifies the help text associated with 
-       ''' this option.</param>
-	''' <remarks>
-       ''' The aforementioned parameters are positional so it may be wise to supply them without
-       ''' names to create a nice minimal declaration of the attribute.
-       ''' </remarks>
-	Public Sub New(ByVal ArgumentClassToUse As String, ByVal flag As String, _
-					ByVal required As Boolean, _
-					Optional ByVal usageValueDescription As String = "", _
-					Optional ByVal usageHelpString As String = "")
-		' Attribute declarations rely on this positional order: class name, flag, required,
-		' then the two optional texts, which default to empty strings rather than Nothing.
-		myValueDescription = usageValueDescription
-		myArgumentClass = ArgumentClassToUse
-		myArgumentFlag = flag
-		IsArgumentRequired = required
-		myHelpString = usageHelpString
-	End Sub
-
-	''' <summary>
-       ''' Returns the Argument class.
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-	''' </remarks>
-	Public ReadOnly Property ArgumentClass() As String
-		Get
-			Return myArgumentClass
-		End Get
-	End Property
-
-	''' <summary>
-	''' Returns the Argument flag
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-	''' </remarks>
-	Public ReadOnly Property ArgumentFlag() As String
-		Get
-			Return myArgumentFlag
-		End Get
-	End Property
-
-	''' <summary>
-	''' Returns the Argument value description.
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-	''' </remarks>
-	Public ReadOnly Property ValueDescription() As String
-		Get
-			Return myValueDescription
-		End Get
-	End Property
-
-	''' <summary>
-	''' Returns the Argument help description
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-	''' </remarks>
-	Public ReadOnly Property HelpString() As String
-		Get
-			Return myHelpString
-		End Get
-	End Property
-
-	''' <summary>
-	''' Indicates whether this argument is required.
-	''' </summary>
-	''' <value></value>
-	''' <remarks>
-	''' </remarks>
-	Public ReadOnly Property IsRequired() As Boolean
-		Get
-			Return IsArgumentRequired
-		End Get
-	End Property
-
-	''' <summary>
-       ''' Constructs a CommandLineArgument
-	''' </summary>
-	''' <param name="host">The object that owns this argument control.</param>
-       ''' <param name="member">The member info object that describes the relevent
-       ''' property or field that contains this argument data.</param>
-	''' <remarks>
-	''' </remarks>
-	Public Overridable Function CreateArgument(ByVal host As Object, ByVal member As System.Reflection.MemberInfo) As CommandLineArgument
-		' Here, we have to find the dynamic type named by the ArgumentClass string
-		Dim [paramArray]() As Type = {GetType(MemberInfo), GetType(CommandLineArgumentAttribute), GetType(Object)}
-		' Every argument class must have a public constructor taking exactly (MemberInfo,
-		' CommandLineArgumentAttribute, Object) in that order, and paramvals is filled in the
-		' same order.
-		Dim paramvals(2) As Object
-		' The lookup ignores case and returns Nothing instead of throwing. A name without
-		' assembly qualification is searched only in the calling assembly and mscorlib, so a
-		' class defined elsewhere needs an assembly-qualified name.
-		Dim argType As Type = Type.GetType(Me.ArgumentClass, False, True)
-
-		If argType Is Nothing Then
-			Throw New Exception("Cannot find command line argument class """ & _
-								Me.ArgumentClass & """ for member """ & member.Name & """")
-		End If
-
-		Dim Ctor As ConstructorInfo
-		Try
-			' GetConstructor returns Nothing when no public constructor fits. The check below
-			' turns that into the same error as an exception thrown here.
-			Ctor = argType.GetConstructor([paramArray])
-		Catch ex As Exception
-			Throw New Exception("Cannot find an appropriate constructor for argument class """ & _
-								Me.ArgumentClass & """ for member """ & member.Name & """")
-		End Try
-
-		If Ctor Is Nothing Then
-			Throw New Exception("Cannot find an appropriate constructor for argument class """ & _
-								Me.ArgumentClass & """ for member """ & member.Name & """")
-		End If
-
-		paramvals(0) = member
-           paramvals(1) = Me
-		paramvals(2) = host
-
-           ' The result is cast to CommandLineArgument, so a class not derived from it raises
-           ' InvalidCastException. An exception thrown inside the constructor arrives wrapped in
-           ' TargetInvocationException.
-           Dim r As CommandLineArgument = Ctor.Invoke(paramvals)
-           ' Whether the option is required comes only from the attribute, and the base
-           ' constructor does not copy it, so it is applied here.
-           r.IsRequired = Me.IsRequired
-           Return r
-	End Function
-End Class
-
-   ''' -----------------------------------------------------------------------------
-   ''' Project	 : CommandLineParser
-   ''' Class	 : CommandLineBooleanArgument
-   ''' 
-   ''' -----------------------------------------------------------------------------
    ''' <summary>
-   ''' This attribute is to be used to specify a Boolean flag. It is used to
-   ''' tell the main Boolean argument implementation to use to resolve the actual member
-   ''' of the class this corresponds to. It is most cleanly used to mark fields
-   ''' that are flagged as commandline options.
+   ''' Name of XML file created during parsing, if any
    ''' </summary>
-   ''' <remarks>
-   ''' For clarity, it is wise to use this aliased attribute in order to self-document
-   ''' how it is to be used.
+   ''' <value></value>
+   ''' <returns>
+   ''' String consisting of the name of the XML parameter file written.
+   ''' Empty string if no parameter file was written
+   ''' </returns>
+   ''' <remarks></remarks>
+   Public ReadOnly Property CreatedParameterFileName() As String
+      Get
+         ' Holds the name given with "-!xmlparametertemplate" or "-!xmlparameterfile", once the
+         ' file has actually been written.
+         If wasParameterFileWritten Then
+            Return XMLParametersWrittenTo
+         End If
+         Return ""
+      End Get
+   End Property
+
+   ''' <summary>
+   ''' This width applies to text usage, group rules and response-file help. Descriptions still get
+   ''' at least 20 columns, even if that exceeds it.
+   ''' </summary>
+   Private Const lineLength As Integer = 70
+
+
+#End Region 'Principal outputs
+
+#Region "Customizable functionality"
+
+   '/////////////////////////////////////////////////
+   ' Type of commandline arguments supported
+   '/////////////////////////////////////////////////
+   ''' <summary>
+   ''' If True, requires that all flags be preceded by the appropriate starter character
+   ''' (e.g., "/" or "-")
+   ''' </summary>
+   ''' <remarks></remarks>
+   Public RequireStarterCharacter As Boolean = True
+   Public AllowMultiCharacterFlags As Boolean = False
+   Public CaseSensitiveFlags As Boolean = False
+
+   ''' <summary>
+   ''' Controls the behavior of the class while parsing the command line with
+   ''' respect to unrecognized arguments. If true, unrecognized arguments are ignored
+   ''' when parsing the command line. If false, errors are generated by the parser
+   ''' whenever it encounters and unrecognized argument.
+   ''' </summary>
+   Public IgnoreUnrecognizedOptions As Boolean = False
+
+   Public ShowResponseFileHelpOption As Boolean = True
+
+   Public SortOptions As Boolean = True
+
+   Protected myHelpTokenPattern As String = "\?|[-/]\?"
+
+   ''' <summary>
+   ''' Regular expression pattern that identifies a request for help on the command line
+   ''' </summary>
+   Public Property HelpTokenPattern() As String
+      Get
+         Return myHelpTokenPattern
+      End Get
+      Set(ByVal value As String)
+         Try
+            ' The pattern is compiled only to validate it. On failure the original error is
+            ' replaced by a generic message, and the previous pattern is kept.
+            Dim testRegex As New System.Text.RegularExpressions.Regex(value)
+         Catch ex As Exception
+            Throw New Exception("Invalid regular expression pattern")
+         End Try
+         myHelpTokenPattern = value
+      End Set
+   End Property
+
+#End Region
+
+#Region "Outputs"
+
+   Protected myArguments As New CommandLineArgumentDictionary
+
+#Region "Private Member Variables"
+
+   Protected wasHelpRequested As Boolean = False
+   Protected wasResponseFileHelpRequested As Boolean = False
+   Protected wasSpecialProcessingPerformed As Boolean = False
+   Protected wasParameterFileWritten As Boolean = False
+   Protected XMLParametersWrittenTo As String = ""
+
+#End Region 'Private Member Variables
+
+#Region "Output properties"
+   ''' <summary>
+   ''' Indicates whether or not the parser executed a function that processed a command
+   ''' line argument specially
+   ''' </summary>
+   ''' <value></value>
+   ''' <returns>
+   ''' True if one of the command line arguments was processed by a function that
+   ''' performed an operation with the arguments to the exclusion of other processing,
+   ''' such as writing usage to the console
+   ''' </returns>
+   ''' <remarks>Executes of the special parameters include HTMLUsageSummary, 
+   '''  XMLParameterTemplate and XMLParameters. Additionally, if the "-?" parameter 
+   '''  is passed, the only output will be the general usage help and no actual processing
+   '''  will be done. Applications that use this class are encouraged to check the 
+   '''  value of this property immediately after parsing the command line
+   '''  and exit if a special operation has been performed.
    ''' </remarks>
-   ''' -----------------------------------------------------------------------------
-   <AttributeUsage(AttributeTargets.Field Or AttributeTargets.Property)> _
-   Public Class CommandLineBooleanArgument
-       Inherits CommandLineArgumentAttribute
+   Public ReadOnly Property SpecialProcessingPerformed() As Boolean
+      Get
+         Return wasSpecialProcessingPerformed
+      End Get
+   End Property
 
-       ''' <summary>
-       ''' Specifies a flag to be matched against the fields with this attribute in the class
-       ''' </summary>
-       ''' <param name="flag">Specifies the base required flag</param>
-       ''' <param name="required">Specifies whether this flag is required on the command line</param>
-       ''' <param name="usageHelpString">Specifies the help string to be shown as usage text</param>
-       ''' <remarks>
-       ''' The Boolean flag can accept the following usages:
-       ''' <para>-flag+ will force this Boolean to the true state.</para>
-       ''' <para>-flag- will force this Boolean to the false state.</para>
-       ''' <para>-flag will force this Boolean to the true state.</para>
-       ''' <para>Normally, the value of "flag" is specified in the specific field.</para>
-       ''' </remarks>
-       Public Sub New(ByVal flag As String, ByVal required As Boolean, Optional ByVal usageHelpString As String = "")
-           ' This string names BooleanArgument for anything that reads ArgumentClass, but the
-           ' override below builds BooleanArgument directly and never looks the name up. The
-           ' value description is empty because a Boolean takes no value text.
-           MyBase.New("RenroTia.CommandLineParser.BooleanArgument", flag, required, "", usageHelpString)
-       End Sub
+   ''' <summary>
+   ''' Indicates whether an XML parameter file was written.
+   ''' using the "-!xmlparameters file=filename" or 
+   ''' "-!xmlparametertemplate file=filename" command line options
+   ''' </summary>
+   ''' <value></value>
+   ''' <returns>
+   ''' True if the specified parameter file was written, False otherwise.
+   ''' </returns>
+   ''' <remarks></remarks>
+   Public ReadOnly Property ParameterFileCreated() As Boolean
+      Get
+         Return wasParameterFileWritten
+      End Get
+   End Property
 
-       ''' <summary>
-       ''' Creates the Boolean argument object that specializes in handling Boolean flags.
-       ''' </summary>
-       ''' <param name="host">The object that contains the field corresponding to this attribute.</param>
-       ''' <param name="member">The member info of the field to which this attribute is attached.</param>
-       ''' <returns>Returns a BooleanArgument object that interprets the Boolean flag from the command line.
-       ''' </returns>
-       ''' <remarks>The BooleanArgument object is created, initialized and marked as required when this attribute says so.</remarks>
-       Public Overrides Function CreateArgument(ByVal host As Object, ByVal member As System.Reflection.MemberInfo) As CommandLineArgument
-           ' Building the object directly skips the reflection lookup and its
-           ' constructor-signature requirement.
-           Dim arg As New BooleanArgument(member, Me, host)
-           arg.IsRequired = IsRequired
-           Return arg
-       End Function
-   End Class
+   ''' <summary>
+   ''' Indicates whether help was requested on the command line
+   ''' </summary>
+   Public ReadOnly Property HelpRequested() As Boolean
+      Get
+         Return wasHelpRequested
+      End Get
+   End Property
 
-''' -----------------------------------------------------------------------------
-   ''' Project	 : CommandLineParser
-''' Class	 : CommandLineUsageSummary
-''' 
-''' -----------------------------------------------------------------------------
-''' <summary>
-''' This attribute is to be used to specify whether a specific command line field should be included in the usage summary.
-''' </summary>
-''' <remarks>
-   ''' Note that the IncludeInUsageSummary property is basically just a syntactic sugar alias for the command line argument
-''' item. If you want to specify this information on the dictionary object, you'd using the IncludeInUsageSummary instead
-   ''' of this attribute.
-''' </remarks>
-''' -----------------------------------------------------------------------------
-<AttributeUsage(AttributeTargets.Field Or AttributeTargets.Property)> _
-Public Class CommandLineUsageSummary
-	Inherits Attribute
+#End Region 'Properties
 
-	''' <summary>
-	''' Specifies the setting for this option
-	''' </summary>
-	''' <remarks>
-	''' </remarks>
-       Public ShowInUsageSummary As Boolean = True
+#End Region 'Outputs
 
-	''' <summary>
-	''' Specifies the setting for this option
-	''' </summary>
-	''' <param name="_ShowInUsageSummary">True to show the option in the usage summary, false to hide it.</param>
-	''' <remarks>
-	''' </remarks>
-	Public Sub New(ByVal _ShowInUsageSummary As Boolean)
-		ShowInUsageSummary = _ShowInUsageSummary
-	End Sub
+#Region "Diagnostic information returned to the caller"
+   Private parseMessages As New List(Of ParserMessage)
 
-End Class
+   '''<summary>A list of errors that have occurred during calls to the Parse method</summary>
+   Public ReadOnly Property Messages() As List(Of ParserMessage)
+      Get
+         Return parseMessages
+      End Get
+   End Property
 
-''' <summary>
-   ''' This attribute is to be used to classify an option with a group.
-''' </summary>
-''' <remarks>
-   ''' The CommandLineParser allows the flexibility of grouping options by categories
-   ''' in order to present them in a nicer manner when trying to show the Usage when finished parsing the arguments.
-''' </remarks>
-<AttributeUsage(AttributeTargets.Field Or AttributeTargets.Property)> _
-Public Class CommandLineArgumentGroupAttribute
-	Inherits Attribute
+#End Region
 
-	Public GroupName As String
+#Region "Private data structures used by this class"
+   Private rawCommandline() As String
+   Private tokens As Queue(Of Token)
 
-	Public Sub New(ByVal _groupName As String)
-		GroupName = _groupName
-	End Sub
+   Private unflaggedArgs As New List(Of String)
+   Private unflaggedArgsAllowed As Boolean = False
+
+   ''' <summary>
+   ''' If setting this property to True, the parser will collect arguments
+   ''' to which no option refers (i.e., values that do not follow a flag)
+   ''' into the UnflaggedArguments collection. Setting this property to false
+   ''' restores the default behavior of the parser, which is to consider
+   ''' occurrences of arguments not associated with a flag to be errors.
+   ''' </summary>
+   Public Property AllowUnflaggedArguments() As Boolean
+      Get
+         Return unflaggedArgsAllowed
+      End Get
+      Set(ByVal value As Boolean)
+         unflaggedArgsAllowed = value
+      End Set
+   End Property
+
+   ''' <summary>
+   ''' A collection of arguments to which no option refers when
+   ''' AllowUnflaggedArguments is set to True.
+   ''' 
+   ''' Arguments that are specified on the command line without 
+   ''' a preceding flag are stored here.
+   ''' </summary>
+   ''' <value></value>
+   ''' <returns></returns>
+   ''' <remarks></remarks>
+   Public ReadOnly Property UnflaggedArguments() As List(Of String)
+      Get
+         Return unflaggedArgs
+      End Get
+   End Property
+
+#End Region
+
+#Region "Member Functions"
+
+   '''<summary>Constructor</summary>
+   Public Sub New(ByVal commandline() As String)
+      ' Nothing is parsed until Parse is called.
+      rawCommandline = commandline
+   End Sub
+
+   '''<summary>
+   '''Takes a list of strings representing command line arguments
+   '''and parses them into a queue of Token objects. Returns
+   '''True on success, or False if help was requested or an error occurred.
+   '''</summary>
+   Protected Function Tokenize() As Boolean
+      ' Starters '-' and '/' open a flag, ':', '=', '+' and '-' split a flag from its value, and
+      ' double quotes group text. Returns False when help is found or a response file fails.
+      Dim i As Integer
+      Dim c As Integer
+      Dim testStringCharacterArray() As Char
+      Dim bIsString As Boolean = False
+      Dim currentToken As String = ""
+      Dim bOptionFound As Boolean = False
+      Dim newToken As Token
+
+      '---Initialize the tokens as a new Queue of tokens
+      tokens = New Queue(Of Token)
+
+      For i = 0 To rawCommandline.Length - 1
+         bOptionFound = False
+
+         '-----If the help string is encountered and we are not in the
+         '-----middle of processing a string, return False from this function
+         If (Not bIsString) And (IsHelpRequest(rawCommandline(i))) Then
+            ' Help is tested on the raw argument before tokenizing. Returning here discards every
+            ' later argument, and Parse returns False with HelpRequested True.
+            wasHelpRequested = True
+            Return False
+         End If
+
+         ' "@file" is recognized only at the start of an argument and outside a quoted string, and
+         ' the rest of the argument is the file name. A bare "@" therefore reports an invalid
+         ' response file. Response files are read during tokenizing, so their values are applied
+         ' before any command-line token is matched.
+         If (Not bIsString) And (rawCommandline(i).StartsWith("@")) Then
+
+            ' A failed response file makes this Boolean function return Nothing, which becomes
+            ' False. Parse then stops at once, with the reason already in Messages, and no
+            ' argument after the response file is read.
+            If Not (ProcessResponseFile(rawCommandline(i).Substring(1))) = True Then
+               '-----If processing a response file fails, abort the program
+               Return Nothing
+            Else
+               '---Response file successfully processed
+            End If
+
+         ElseIf (rawCommandline(i).Length = 0) Then
+            '-----String token value is an empty command line argument
+            If Not (bIsString) Then
+               ' An empty argument outside a string becomes an empty value token, so "" can supply
+               ' an empty value.
+               newToken = New Token(Token.TokenTypeEnum.ParameterValue, "")
+               tokens.Enqueue(newToken)
+               currentToken = ""
+            End If
+         Else
+
+            '-----Did we find the start of a string?
+            'In this loop, we will check each character of each commandline
+            'token.
+            testStringCharacterArray = rawCommandline(i).ToCharArray
+
+            'First look for an argument starter character, if one
+            'is required
+            Dim intialScanLimit As Integer
+            ' Element 0 exists because empty arguments were handled above. A leading '-' or '/'
+            ' always opens a flag, so "-5" becomes flag "5". A leading backslash is dropped
+            ' without opening a flag, so "\-5" gives the value "-5" and "\/x" gives "/x".
+            If (IsArgStarter(testStringCharacterArray(0))) Then
+               bOptionFound = True
+               intialScanLimit = 1
+            ElseIf testStringCharacterArray(0) = "\"c Then
+               'escape initial quote/slash; thus avoiding confusion with string marker
+               intialScanLimit = 1
+            Else
+               intialScanLimit = 0
+            End If
+
+
+            For c = intialScanLimit To testStringCharacterArray.Length - 1
+
+               ' bIsString is not reset between arguments. A quote opened in one argument runs on
+               ' through the following ones until a closing quote, and their characters are joined
+               ' with no separator. Until the quote closes, the help, "@" and empty-argument
+               ' checks are skipped.
+               If (bIsString) Then
+                  '-----If the current character is a double-quote, then we are
+                  'at the end of this string, so clear the string flag
+                  If testStringCharacterArray(c) = CChar(DOUBLE_QUOTE) Then
+                     bIsString = False
+
+                  Else
+                     '-----If we are in a string and the current character 
+                     'is not a double quote, then just append the current 
+                     'character to the current token (we do not end tokens 
+                     'in the middle of strings unless a double-quote 
+                     'terminates the string)
+                     currentToken = currentToken & testStringCharacterArray(c)
+
+                  End If
+
+               Else
+                  '-NOT Processing a string token, so handle
+                  ' +, -, /, ":" or "="
+                  Select Case testStringCharacterArray(c)
+                     Case CChar(DOUBLE_QUOTE)
+                        bIsString = True
+
+                     ' If a flag is still open, e.g. "-v+" with single-character flags, the flag
+                     ' "v" is closed and the sign starts a new value "+". Without an open flag the
+                     ' sign is ordinary text, so "5-3" stays one value.
+                     Case CChar(PLUS_SIGN), CChar(MINUS_SIGN)
+                        ' Unquoted "+" and "-" symbols are treated as
+                        ' delimiters. If the current string token
+                        ' is non-empty, add a new option argument
+                        ' to the queue, reset the current token,
+                        ' and add the PLUS_SIGN or MINUS_SIGN to
+                        ' the current token
+                        If bOptionFound Then
+                           tokens.Enqueue(New Token(Token.TokenTypeEnum.ParameterFlag, currentToken))
+                           currentToken = CStr(testStringCharacterArray(c))
+                           bOptionFound = False
+                        Else
+                           currentToken = currentToken & testStringCharacterArray(c)
+                        End If
+
+                     Case CChar(COLON), CChar(EQUAL_SIGN)
+                        ' Unquoted ":" or "=" symbols are treated as
+                        ' option delimiters. If the current string
+                        ' token is non-empty (or bOptionFound = True), 
+                        ' turn it into an option token and clear the
+                        ' current token
+                        If bOptionFound Then
+                           ' "-o:out.txt" gives flag "o" and then value "out.txt", and "=" behaves
+                           ' the same way.
+                           tokens.Enqueue(New Token(Token.TokenTypeEnum.ParameterFlag, currentToken))
+                           bOptionFound = False
+                           currentToken = ""
+                        Else
+                           ' When starters are optional, "name=value" is split only if the text
+                           ' before the delimiter matches a defined flag. Otherwise the delimiter
+                           ' stays in the value.
+                           If (Not RequireStarterCharacter) Then
+                              'Look ahead, find out if current token is a flag if it weren't for the colon.
+                              If IsFlag(currentToken) Then
+                                 'new token is a flag
+                                 tokens.Enqueue(New Token(Token.TokenTypeEnum.ParameterFlag, currentToken))
+                                 currentToken = ""
+                              Else
+                                 currentToken = currentToken & testStringCharacterArray(c)
+                              End If
+                           Else
+                              currentToken = currentToken & testStringCharacterArray(c)
+                           End If
+                        End If
+
+                     Case Else
+                        ' With single-character flags, reaching the third character of a
+                        ' starter-led argument closes the flag after one character. So "-xvalue"
+                        ' yields flag "x" and then value "value". A flag that begins with "!" is
+                        ' exempt, so special options such as "-!htmlusagesummary" keep their whole
+                        ' name.
+                        If (c = 2) And bOptionFound And Not AllowMultiCharacterFlags And Not currentToken = "!" Then
+                           tokens.Enqueue(New Token(Token.TokenTypeEnum.ParameterFlag, currentToken))
+                           currentToken = ""
+                           bOptionFound = False
+                        End If
+                        currentToken = currentToken & testStringCharacterArray(c)
+                  End Select 'End select (testStringCharacterArray(c))
+               End If 'End if (bIsString)
+            Next c   'End for loop
+
+            'If there is an unsaved option token or simple token, add the
+            'token to the queue and reset the current token
+            If ((currentToken.Length > 0) And (Not bIsString)) Then
+
+               'Figure out the type of the new token: If bOptionFound is true,
+               ' it's (type = Option), otherwise it's a (type = Simple).
+               If (bOptionFound) Then
+                  ' At the end of an argument, text becomes a flag if it began with a starter or,
+                  ' when starters are optional, if it matches a defined flag. Anything else
+                  ' becomes a value.
+                  newToken = New Token(Token.TokenTypeEnum.ParameterFlag, currentToken)
+               ElseIf (Not RequireStarterCharacter) And (IsFlag(currentToken)) Then
+                  newToken = New Token(Token.TokenTypeEnum.ParameterFlag, currentToken)
+               Else
+                  newToken = New Token(Token.TokenTypeEnum.ParameterValue, currentToken)
+               End If
+
+               '---Add the new token to the queue
+               tokens.Enqueue(newToken)
+               currentToken = ""
+            End If
+         End If
+      Next i
+
+      '---If there is an unsaved token, save it
+      If ((currentToken.Length > 0)) Then
+         ' Text is left over here only when a quote was never closed, because each argument is
+         ' flushed when it ends outside a string. The collected text is still saved as a single
+         ' token.
+         If (bOptionFound) Then
+            newToken = New Token(Token.TokenTypeEnum.ParameterFlag, currentToken)
+         ElseIf (Not RequireStarterCharacter) And (IsFlag(currentToken)) Then
+            newToken = New Token(Token.TokenTypeEnum.ParameterFlag, currentToken)
+         Else
+            newToken = New Token(Token.TokenTypeEnum.ParameterValue, currentToken)
+         End If
+
+         '---Add the new token to the queue
+         tokens.Enqueue(newToken)
+      End If
+
+      Return True
+
+   End Function   'Tokenize
+
+   ''' <summary>
+   ''' Returns true if the given string matches a flag defined in 
+   ''' any of the arguments held by the CommandLineArguments member of this object.
+   ''' </summary>
+   ''' <param name="str"></param>
+   ''' <returns></returns>
+   ''' <remarks></remarks>
+   Private Function IsFlag(ByVal str As String) As Boolean
+      ' Tokenize calls this when starters are optional, to decide whether bare text is a flag.
+      For Each arg As CommandLineArgument In myArguments.Values
+         If arg.FlagMatches(str, Me.CaseSensitiveFlags) Then
+            Return True
+         End If
+      Next
+      Return False
+   End Function
+
+
+   Private Function CaseSensitiveContains(ByVal collection As List(Of String), ByVal Value As String, ByVal caseSensitive As Boolean) As Boolean
+      ' Each entry is compared with String.Compare, which applies caseSensitive.
+      For Each entry As String In collection
+         If String.Compare(Value, entry, Not caseSensitive) = 0 Then
+            Return True
+         End If
+      Next
+      Return False
+   End Function
+
+
+   Private OptionGroups As New List(Of OptionGroup)
+   ''' <summary>
+   ''' Returns the OptionGroup object corresponding to the named option group.
+   ''' If an OptionGroup with the given name exists, then that OptionGroup is
+   ''' returned. Otherwise a new OptionGroup with that name is created and added.
+   ''' </summary>
+   ''' <param name="name"></param>
+   ''' <returns></returns>
+   ''' <remarks></remarks>
+   ''' 
+   Protected Function GetGroup(ByVal name As String) As OptionGroup
+      ' Names compare case-insensitively, so "Input" and "input" share one group. New groups are
+      ' appended, and that order becomes the order of group sections in usage output.
+      For Each optgroup As OptionGroup In OptionGroups
+         If String.Compare(optgroup.GroupName, name, True) = 0 Then
+            Return optgroup
+         End If
+      Next
+      Dim grp As New OptionGroup
+      grp.GroupName = name
+      OptionGroups.Add(grp)
+      Return grp
+   End Function
+
+   ''' <summary>
+   ''' Pre-allocate a group name. Creating a group pre-allocates the group
+   ''' and specifies its description.
+   ''' </summary>
+   ''' <param name="name"></param>
+   ''' <param name="description"></param>
+   ''' <remarks></remarks>
+   ''' 
+   Public Sub AddGroup(ByVal name As String, Optional ByVal description As String = "")
+      ' Calling this before arguments are added fixes the group's place in usage output. A second
+      ' call replaces the description.
+      Dim grp As OptionGroup = GetGroup(name)
+      grp.GroupDescription = description
+   End Sub
+
+   ''' <summary>
+   ''' Returns the collection of arguments defined for this parser
+   ''' </summary>
+   ''' <value></value>
+   ''' <returns></returns>
+   ''' <remarks></remarks>
+   Public ReadOnly Property Arguments() As CommandLineArgumentDictionary
+      Get
+         Return Me.myArguments
+      End Get
+   End Property
+
+   ''' <summary>
+   ''' Adds a CommandLineArgument object to the list of arguments accepts by this class
+   ''' </summary>
+   ''' <param name="item"></param>
+   ''' <remarks></remarks>
+   Public Sub AddArgument(ByVal item As CommandLineArgument, Optional ByVal groupName As String = "")
+      '---Check name uniqueness
+      Dim arg As CommandLineArgument
+      ' Every new flag, primary or additional, is compared with every existing flag in both
+      ' directions, using CaseSensitiveFlags. A clash throws before anything is added, so the
+      ' dictionary and the groups stay unchanged.
+      For Each arg In myArguments.Values
+         '---Check flag uniqueness
+         If String.Compare(arg.Flag, item.Flag, Not Me.CaseSensitiveFlags) = 0 Then
+            Throw New Exception("Duplicate flag: """ & item.Flag & """ while adding parameter """ & item.Name & """.")
+         End If
+         If CaseSensitiveContains(arg.AdditionalFlags, item.Flag, Me.CaseSensitiveFlags) Then
+            Throw New Exception("Duplicate flag: """ & item.Flag & """ while adding parameter """ & item.Name & """.")
+         End If
+         If CaseSensitiveContains(item.AdditionalFlags, arg.Flag, Me.CaseSensitiveFlags) Then
+            Throw New Exception("Duplicate flag: """ & item.Flag & """ while adding parameter """ & item.Name & """.")
+         End If
+         Dim str As String
+         For Each str In item.AdditionalFlags
+            If String.Compare(str, arg.Flag, Not Me.CaseSensitiveFlags) = 0 Then
+               Throw New Exception("Duplicate flag: """ & item.Flag & """ while adding parameter """ & item.Name & """.")
+            End If
+            If CaseSensitiveContains(arg.AdditionalFlags, str, Me.CaseSensitiveFlags) Then
+               Throw New Exception("Duplicate flag: """ & item.Flag & """ while adding parameter """ & item.Name & """.")
+            End If
+         Next
+      Next
+
+      ' The key is the argument's Name, not its flag.
+      myArguments.Add(item.Name, item)
+
+      ' Without a group name the argument is added to no OptionGroup.
+      If groupName.Length > 0 Then
+         Dim grp As OptionGroup = GetGroup(groupName)
+         grp.AddMember(item)
+      End If
+   End Sub
+
+
+   ''' <summary>
+   ''' Generates an array of CommandLineArgument instances from the attributes
+   ''' of the specified class instance. 
+   ''' </summary>
+   ''' <param name="hostClass"></param>
+   ''' <remarks></remarks>
+   Public Sub ExtractArgumentsFromClass(ByVal hostClass As Object)
+      ' A host of Nothing adds no arguments.
+      If Not hostClass Is Nothing Then
+
+         Dim propertyArgument As CommandLineArgument
+         Dim attrib As Attribute
+         Dim arg As CommandLineArgumentAttribute
+         Dim groupattrib As CommandLineArgumentGroupAttribute
+         Dim groupName As String = ""
+         Dim m As Reflection.MemberInfo
+         Dim showInSummary As Boolean = True
+
+         Dim c As Type = hostClass.GetType
+         ' groupName is kept from one member to the next. A group attribute therefore applies to
+         ' its own member and to every later member that has no group attribute of its own.
+         ' showInSummary and propertyArgument are reset for each member.
+         For Each m In c.GetMembers()
+            propertyArgument = Nothing
+            showInSummary = True
+            'Return all attributes for the given member whose
+            'type is CommandLineArgumentAttribute OR ANY OF ITS DERIVED TYPES
+            For Each attrib In m.GetCustomAttributes(False)
+
+               If TypeOf attrib Is CommandLineArgumentAttribute Then
+                  arg = CType(attrib, CommandLineArgumentAttribute)
+                  'Create a CommandLineArgument instance
+                  'that binds member m to the the description in the
+                  'CommandLineArgumentAttribute (i.e., arg)
+                  propertyArgument = arg.CreateArgument(hostClass, m)
+               ElseIf TypeOf attrib Is CommandLineArgumentGroupAttribute Then
+                  groupattrib = CType(attrib, CommandLineArgumentGroupAttribute)
+                  groupName = groupattrib.GroupName
+               ElseIf TypeOf attrib Is CommandLineUsageSummary Then
+                  Dim clus As CommandLineUsageSummary = CType(attrib, CommandLineUsageSummary)
+                  showInSummary = clus.ShowInUsageSummary
+               End If
+            Next
+
+            If Not propertyArgument Is Nothing Then
+               'Add CommandLineArgument instance derived from CommandLineArgumentAttribute
+               ' and m to the parameter list
+               propertyArgument.IncludeInUsageSummary = showInSummary
+               Me.AddArgument(propertyArgument, groupName)
+            End If
+         Next
+      End If
+   End Sub
+
+   ''' <summary>
+   '''Processes the command line, reading values into their respective
+   '''arguments.
+   ''' </summary>
+   ''' <returns>
+   ''' Returns true if information was not specified on the command line, or
+   ''' if it was specified and was successfully parsed into the argument
+   ''' object. It returns false otherwise.
+   ''' </returns>
+   ''' <remarks></remarks>
+   Public Function Parse() As Boolean
+      ' Returns False after help, after any special option except "-!xmlparameterfile", on any
+      ' error, or when a required argument is missing. Callers should check
+      ' SpecialProcessingPerformed and HelpRequested before using any values.
+      Dim success As Boolean = True
+      ' A new list replaces the old one, so a list taken from Messages earlier keeps its old
+      ' entries. unflaggedArgs and the was* flags are not reset here and carry over into a second
+      ' call.
+      parseMessages = New List(Of ParserMessage)
+
+      If Not Tokenize() Then
+         Return False
+      End If
+
+      Dim nextToken As Token
+
+      '---Process the tokens until they run out
+      While tokens.Count > 0
+
+         Dim foundMatch As Boolean = False
+
+         nextToken = tokens.Peek
+
+         ''//////////////////////////////////////
+         '//--Special Command Line Arguments
+         ''//////////////////////////////////////
+
+         If (nextToken.TokenType = Token.TokenTypeEnum.ParameterFlag) Then
+            Dim val As String = nextToken.sVal.ToLower
+
+            ' Special options are recognized only as flag tokens. They therefore need a starter
+            ' character and, with single-character flags, depend on the "!" exemption in Tokenize.
+            If val = "!htmlusagesummary" Then
+               foundMatch = True
+               'The "-!htmlusagesummary <filename>" option causes an HTML file containing
+               'command line help to be written. When this option is specified:
+               ' 1. Syntax errors on the command line are ignored.
+               ' 2. The record containing fields is not opened
+
+               'Munch the flag and the file name
+               tokens.Dequeue()
+               ' The file name must follow as the next token; without one an error is reported.
+               ' Tokens after it are never matched, so syntax errors there go unreported.
+               If tokens.Count = 0 Then
+                  Me.Messages.Add(New ParserMessage("No file name given for """ & nextToken.sVal & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
+                  Return False
+               End If
+               nextToken = tokens.Dequeue()
+
+               WriteHTMLUsageSummary(nextToken.sVal)
+
+               'Indicate to the main program that no additional processing 
+               'is to be done. Abort the program immediately, because, 
+               'regardless of what else is specified on the command line,
+               '"-!htmlusagesummary" has priority
+               wasSpecialProcessingPerformed = True
+               ' Returning False with SpecialProcessingPerformed set lets the caller tell this
+               ' case apart from a parse failure.
+               Return False
+
+            ElseIf val = "!xmlparametertemplate" Then
+               foundMatch = True
+               'The "-!xmlparametertemplate <templatefilename>" option 
+               ' 1. Syntax errors on the command line are ignored.
+               ' 2. Data files are not opened
+               ' 3. The specified template XML file is written, and the program exits.
+               'This allows a user to specify any valid command line arguments in addition
+               'to writing the template file. This facilitates the process of 
+               'creating response files by allowing the user to specify some values
+               'for parameters on the command line and others in a response file.
+               'Similarly, if the "-!xmlparameterfile" option is specified
+               ' 1. Syntax errors on the command line are ignored.
+               ' 2. Data files are not opened
+               ' At the very end of command line processing, just before starting
+               ' the main processing task, the specified XML file is written.
+               'This allows a user to generate a response file from a command
+               'line by suppressing data processing with "-!xmlparameterfile"
+               'and including "-!xmlparameterfile <filename>". This starts
+               'the normal command line processing, and if no syntax errors
+               'are found, the parameter file is written at the end.
+
+               'Munch the flag
+               tokens.Dequeue()
+
+               'Munch the relevant flag and the parameter template filename
+               'Set a flag so command line reading knows to ignore errors
+               'and write the parameter template before exiting
+               'Nothing else is done.
+               If tokens.Count = 0 Then
+                  Me.Messages.Add(New ParserMessage("No file name given for """ & nextToken.sVal & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
+                  Return False
+               End If
+               nextToken = tokens.Dequeue()
+               ' The template is written with showActualValues False, so every argument shown in
+               ' usage appears whether or not it was supplied. Tokens before this flag were
+               ' already matched, and later ones are not.
+               WriteXMLParameterFile(nextToken.sVal, False)
+               XMLParametersWrittenTo = nextToken.sVal
+               wasSpecialProcessingPerformed = True
+               wasParameterFileWritten = True
+               Return False
+
+            ElseIf val = "!xmlparameterfile" Then
+               foundMatch = True
+               'The "-!xmlparameters <templatefilename>" option 
+               ' 1. Syntax errors on the command line are ignored.
+               ' 2. Data files are not opened
+               ' 3. The specified template XML file is written, and the program exits
+
+               'Munch the flag
+               tokens.Dequeue()
+
+               'Munch the relevant flag and the parameter template filename
+               'Set a flag so command line reading knows to ignore errors
+               'and write the parameter template before exiting
+               'Nothing else is done.
+               If tokens.Count = 0 Then
+                  Me.Messages.Add(New ParserMessage("No file name given for """ & nextToken.sVal & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
+                  Return False
+               End If
+               nextToken = tokens.Dequeue()
+               ' Only the name is recorded here and parsing continues. The file itself is written
+               ' at the end of Parse, and only if the whole command line parsed without error.
+               XMLParametersWrittenTo = nextToken.sVal
+               wasSpecialProcessingPerformed = True
+
+            ElseIf val = "!responsefilehelp" Then
+               foundMatch = True
+               'The "-!responsefilehelp" option causes a response file syntax 
+               'help statement to be written
+
+               'Munch the flag
+               tokens.Dequeue()
+
+               ' Both flags are set, so a caller that shows help on HelpRequested gets
+               ' GetUsageSummary, which returns the response-file help in place of the option
+               ' list.
+               wasResponseFileHelpRequested = True
+               wasHelpRequested = True
+               Return False
+            End If
+         End If
+
+         '//////////////////////////////////////
+         '//--User-specified arguments
+         '//////////////////////////////////////
+         'If none of the above conditions have been satisfied,
+         'test for a match against one of the user-specified arguments
+         If Not foundMatch Then
+            Dim arg As CommandLineArgument
+            For Each arg In Me.Arguments.Values
+               ' The first argument whose MatchTokens returns True takes the token, and arguments
+               ' are tried in dictionary order.
+               If (arg.MatchTokens(Me, tokens)) Then
+                  foundMatch = True
+                  Exit For
+               End If
+            Next
+         End If
+
+         '//////////////////////////////////////
+         ' Unflagged argument
+         '//////////////////////////////////////
+         If (Not foundMatch) AndAlso
+               (nextToken.TokenType = Token.TokenTypeEnum.ParameterValue) AndAlso
+               (AllowUnflaggedArguments = True) Then
+
+            'Add this token to the unflagged arguments collection
+            'Success does not change in this case
+            nextToken = tokens.Dequeue()
+            ' Only value tokens become unflagged arguments. An unknown flag still falls through to
+            ' the error below.
+            unflaggedArgs.Add(nextToken.sVal)
+            foundMatch = True
+         End If
+
+
+         '//////////////////////////////////////
+         '//--Unrecognized Armuemnts
+         '//////////////////////////////////////
+         'If we get to here, we have an unrecognized argument
+         If Not foundMatch Then
+
+            'GeneRate an error in this condition, and munch all
+            'tokens until the start of a new option is reached or
+            'the end of the token list is encountered.
+            'If we encounter the start of a new option, do not
+            'munch the option token.
+            nextToken = tokens.Dequeue()
+            ' The unknown token is removed even when errors are ignored, and so are the value
+            ' tokens after it up to the next flag. With "-z" undefined, "-z 1 2 -a 3" drops "-z",
+            ' "1" and "2" and resumes at "-a".
+            If Not Me.IgnoreUnrecognizedOptions Then
+               Dim msg As New ParserMessage("Unrecognized parameter: " & """" & nextToken.sVal & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing)
+               Me.Messages.Add(msg)
+               success = False
+            End If
+
+            While tokens.Count > 0
+               If tokens.Peek.TokenType <> Token.TokenTypeEnum.ParameterFlag Then
+                  tokens.Dequeue()
+               Else
+                  'Marching through the list has encountered the start
+                  'of a new option, so stop munching
+                  Exit While
+               End If
+            End While
+         End If
+      End While
+
+      '//////////////////////////////////////
+      '//--Unspecified required arguments
+      '//////////////////////////////////////
+      For Each arg As CommandLineArgument In Me.Arguments.Values
+         'If any required arguments were not encountered on the command line, generate an error
+         If (arg.IsRequired And Not arg.WasPresent) Then
+            ' A required argument that never appeared gets a message naming it. An argument that
+            ' was present but invalid fails the parse without a message being added here.
+            Me.Messages.Add(New ParserMessage("No value provided", ParserMessage.MessageSeverityEnum.ErrorType, arg))
+            success = False
+         ElseIf arg.WasPresent And Not arg.IsValid Then
+            success = False
+         End If
+      Next
+
+      '//////////////////////////////////////
+      '//--Post-commandline data read processing
+      '//////////////////////////////////////
+      If (success And Not String.IsNullOrEmpty(XMLParametersWrittenTo)) Then
+         ' The file is written with actual values, so it holds only arguments marked WasPresent.
+         ' HelpRequested is set so that the caller stops instead of running its main task.
+         WriteXMLParameterFile(Me.XMLParametersWrittenTo, True)
+         Me.wasParameterFileWritten = True
+         Me.wasHelpRequested = True
+      End If
+
+      Return success
+   End Function   'Parse
+
+   Protected Function IsArgStarter(ByVal c As Char) As Boolean
+      ' Only '-' and '/' start flags, and only as the first character of an argument.
+      Return ("-/").IndexOf(c) >= 0
+   End Function
+
+   ''' <summary>
+   ''' Accepts a string and returns true if the string matches the
+   ''' pattern provided in the class property "HelpTokenPattern" property.
+   ''' </summary>
+   ''' <param name="token"></param>
+   ''' <returns></returns>
+   ''' <remarks></remarks>
+   Protected Function IsHelpRequest(ByVal token As String) As Boolean
+      ' An empty pattern turns help detection off instead of matching every argument.
+      If myHelpTokenPattern.Length = 0 Then
+         Return False
+      End If
+
+      Dim tokenMatch As System.Text.RegularExpressions.Match
+      tokenMatch = System.Text.RegularExpressions.Regex.Match(token, HelpTokenPattern)
+      ' The match must be as long as the whole argument. With the default pattern, "?", "-?" and
+      ' "/?" are help but "-?x" is not, and equal length also forces the match to start at index
+      ' 0.
+      If tokenMatch.Success And (tokenMatch.Length = token.Length) Then
+         Return True
+      End If
+      Return False
+
+   End Function
+
+   ''' <summary>
+   ''' Writes an XML parameter file that can be edited and read using the parser
+   ''' </summary>
+   ''' <param name="filename">Name of the file to be written</param>
+   ''' <param name="showActualValues">If True, shows actual values for
+   ''' parameters. If False, shows values only for parameters that
+   ''' are flagged as required</param>
+   ''' <remarks></remarks>
+   Private Sub WriteXMLParameterFile(ByVal filename As String, ByVal showActualValues As Boolean)
+      Dim doc As New Xml.XmlDocument
+      Dim xRoot As Xml.XmlElement
+      Dim arg As CommandLineArgument
+
+      '---Add a comment to the document indicating its purpose
+      Dim comment As Xml.XmlComment
+      comment = doc.CreateComment("This sample file shows how to format a response file. If you do not want to specify a value for a particular parameter, delete that parameter's element from the file (all the text between and including the start and end tags: <parameter> ... </parameter>).")
+      doc.AppendChild(comment)
+
+      doc.AppendChild(doc.CreateWhitespace(System.Environment.NewLine & System.Environment.NewLine))
+
+      xRoot = doc.CreateElement("parameters")
+      doc.AppendChild(xRoot)
+
+      For Each arg In myArguments.Values
+         ' A template lists every argument shown in usage, while a parameter file lists only those
+         ' with WasPresent. Arguments hidden from usage are never written.
+         If (arg.WasPresent Or (showActualValues = False)) _
+           And (arg.ShowInUsage) Then
+
+            arg.AddXMLTemplate(xRoot, showActualValues)
+            xRoot.AppendChild(doc.CreateWhitespace(System.Environment.NewLine & System.Environment.NewLine))
+         End If
+
+      Next
+
+      Try
+         doc.Save(filename)
+      Catch ex As Exception
+         ' The original exception is reduced to its message text.
+         Throw New Exception("Cannot write XML parameter template: " & ex.Message)
+      End Try
+   End Sub
+
+
+#Region "HTML Usage Summary"
+
+   Private Sub WriteHTMLUsageSummary(ByVal filename As String)
+      ' CreateText overwrites any existing file and writes UTF-8.
+      Dim fileout As System.IO.TextWriter = System.IO.File.CreateText(filename)
+      fileout.Write(Me.GetHTMLUsageSummary)
+      fileout.Close()
+   End Sub   'WriteHTMLUsageSummary
+
+   ''' <summary>
+   ''' Generates a usage summary for this classes arguments in HTML format
+   ''' </summary>
+   ''' <returns>A string containing the usage summary in HTML format</returns>
+   ''' <remarks></remarks>
+   Public Function GetHTMLUsageSummary() As String
+      Dim sb As New System.Text.StringBuilder
+      Dim defaultGroup As New List(Of CommandLineArgument)
+
+      ' The result is a table fragment, not a full page. The class names on cells are there for a
+      ' stylesheet to use.
+      sb.Append("<table border=1 style=""border-collapse:collapse"">")
+
+      ' Ungrouped arguments come first, followed by each group in the order GetGroup created it.
+      ' Groups whose IncludeInUsageSummary is False are left out entirely.
+      If OptionGroups.Count > 0 Then
+         'Generate output for the default command line group first
+
+         ' General parameters are those invoked with a strig that is not 
+         ' part of a group
+         For Each arg As CommandLineArgument In Arguments.Values
+            If arg.GroupName.Length = 0 Then
+               defaultGroup.Add(arg)
+            End If
+         Next
+         sb.Append(HTMLUsageForArgs(defaultGroup))
+
+         For Each opt As OptionGroup In OptionGroups
+            If opt.IncludeInUsageSummary() Then
+               sb.Append(String.Format("<TR><TD colspan=2 class=groupname>{0}</TD></tr>", opt.GroupName) & System.Environment.NewLine)
+               If opt.GroupDescription.Length > 0 Then
+                  sb.Append(String.Format("<TR><TD colspan=2 class=groupdescription>{0}</TD></tr>", opt.GroupDescription) & System.Environment.NewLine)
+               End If
+               sb.Append(HTMLUsageForArgs(opt.Members))
+            End If
+         Next
+      Else
+         'Generate one usage table
+         Dim allParams As New List(Of CommandLineArgument)
+         For Each arg As CommandLineArgument In Arguments.Values
+            allParams.Add(arg)
+         Next
+         sb.Append(HTMLUsageForArgs(allParams))
+      End If
+      sb.Append("</table>")
+      Return sb.ToString
+   End Function
+
+
+   Const DOUBLE_QUOTE As Char = ChrW(34)
+   Const PLUS_SIGN As Char = ChrW(&H2B)
+   Const MINUS_SIGN As Char = ChrW(&H2D)
+   Const COLON As Char = ChrW(&H3A)
+   Const EQUAL_SIGN As Char = ChrW(&H3D)
+
+#End Region
+
+#Region "Command line usage text"
+
+   ''' <summary>
+   ''' Creates and returns a string consisting of the comman line usage summary.
+   ''' Lines are wrapped at the specified length.
+   ''' </summary>
+   ''' <returns></returns>
+   ''' <remarks></remarks>
+   Public Function UsageForArgs(ByVal args As List(Of CommandLineArgument)) As String
+      Dim optionUsage As New List(Of String)
+      Dim optionDescriptions As New List(Of String)
+      Dim maxUsageLength As Integer = 0
+      Dim columnWidth As Integer = 0
+      Dim i As Integer
+      Dim descriptionLength As Integer = 0
+      Dim splitLines As List(Of String)
+      Dim currentUsage As String
+      Dim additionalLines As Integer
+      Dim usageSplitStr As String()
+      Dim usage As New System.Text.StringBuilder
+      Dim argUsage As String
+
+      If Me.SortOptions Then util.SortArgumentCollection(args)
+
+      For Each arg As CommandLineArgument In args
+         If arg.ShowInUsage Then
+            argUsage = arg.GetUsage(False)
+            If argUsage.Length > 0 Then
+               ' GetUsage returns the usage and the description separated by a tab. Any text after
+               ' a second tab is dropped, and an argument with empty usage gets no line.
+               usageSplitStr = argUsage.Split(CChar(vbTab))
+               optionUsage.Add(usageSplitStr(0))
+               If usageSplitStr.Length > 1 Then
+                  optionDescriptions.Add(usageSplitStr(1))
+               Else
+                  optionDescriptions.Add("")
+               End If
+               maxUsageLength = Math.Max(maxUsageLength, usageSplitStr(0).Length)
+            End If
+         End If
+      Next
+
+      '---Add two additional column separator spaces
+      columnWidth = maxUsageLength + 2
+      ' Example: a longest usage of 30 characters gives a column width of 32 and descriptions
+      ' wrapped at 38, so lines fit in 70. A usage of 55 gives a column of 57, the description
+      ' width is raised to 20, and lines reach 77.
+      descriptionLength = lineLength - columnWidth
+      If descriptionLength < 20 Then descriptionLength = 20
+
+      For i = 0 To optionUsage.Count - 1
+         splitLines = util.WordWrap(optionDescriptions(i), descriptionLength)
+         currentUsage = optionUsage(i).PadRight(columnWidth)
+         If splitLines.Count > 0 Then
+            currentUsage = currentUsage & splitLines(0)
+         End If
+         usage.Append(currentUsage & System.Environment.NewLine)
+         For additionalLines = 1 To splitLines.Count - 1
+            currentUsage = New String(" "c, columnWidth) & splitLines(additionalLines)
+            ' Wrapped lines that already end in a newline are not given a second one.
+            If currentUsage.EndsWith(System.Environment.NewLine) Then
+               usage.Append(currentUsage)
+            Else
+               usage.Append(currentUsage & System.Environment.NewLine)
+            End If
+         Next
+      Next i
+      Return usage.ToString
+   End Function   'UsageForArgs
+
+   ''' <summary>
+   ''' Returns a string containing the usage summary for this argument and
+   ''' all its aliases
+   ''' </summary>
+   ''' <param name="args"></param>
+   ''' <returns></returns>
+   ''' <remarks></remarks>
+   Private Function HTMLUsageForArgs(ByVal args As List(Of CommandLineArgument)) As String
+      Dim usage As New Text.StringBuilder
+      If Me.SortOptions Then util.SortArgumentCollection(args)
+
+      For Each arg As CommandLineArgument In args
+         If arg.ShowInUsage Then
+            usage.Append(HTMLUsageForArg(arg) & System.Environment.NewLine)
+         End If
+      Next
+      Return usage.ToString
+   End Function
+
+   Private Function HTMLUsageForArg(ByVal arg As CommandLineArgument) As String
+      Dim usageSplitStr As String()
+      Dim argUsage As String = arg.GetUsage(True)
+      If argUsage.Length > 0 Then
+         usageSplitStr = argUsage.Split(CChar(vbTab))
+         ' An argument whose usage has no tab produces no row.
+         If usageSplitStr.Length > 1 Then
+            Dim sb As String = String.Format("<TR><TD class=optionname>{0}</TD><TD class=optionvalue>{1}</TD></TR>", usageSplitStr(0), usageSplitStr(1))
+            Return sb & System.Environment.NewLine
+         End If
+      End If
+      Return ""
+   End Function
+
+   Private Function GetFileResource(ByVal resourceName As String) As String
+      Try
+         Dim resx As Reflection.Assembly
+         Dim asm As String
+         Dim strm As IO.Stream
+         Dim sr As IO.StreamReader
+
+         resx = GetType(CommandLineParser).Assembly
+         asm = resx.GetName.Name
+         ' The name is passed unchanged, so it must be the full manifest resource name. A missing
+         ' resource gives a null stream, the StreamReader constructor then throws, and the catch
+         ' below reports it.
+         strm = resx.GetManifestResourceStream(resourceName)
+         sr = New IO.StreamReader(strm)
+
+         If sr Is Nothing Then
+            Throw New Exception("Resource "" & resourcename & "" not found in assembly")
+         Else
+            Try
+               Return sr.ReadToEnd()
+            Finally
+               sr.Dispose()
+            End Try
+         End If
+      Catch ex As Exception
+         Throw New Exception("Failed to read resource """ & resourceName & """: " & ex.ToString)
+      End Try
+   End Function
+
+   Public Function GetResponseFileHelp() As String
+      Dim str As String
+      str = GetFileResource("ResponseFileHelp.txt")
+      ' The resource is used as a format string with {0} for the program name. Any literal brace
+      ' in it must be doubled, or String.Format throws FormatException.
+      Return util.WordWrapToString(String.Format(str, GetProgramName), lineLength)
+   End Function
+
+   ''' <summary>
+   ''' Generates a usage summary for this argument's parseable aliases
+   ''' </summary>
+   ''' <returns></returns>
+   ''' <remarks></remarks>
+   Public Function GetUsageSummary() As String
+
+      ' After "-!responsefilehelp", this text replaces the whole option list.
+      If wasResponseFileHelpRequested Then
+         Return GetResponseFileHelp()
+      End If
+
+      Dim sb As New System.Text.StringBuilder
+      Dim defaultGroup As New List(Of CommandLineArgument)
+
+      If OptionGroups.Count > 0 Then
+         'Generate output for the default command line group first
+
+         ' General parameters are those invoked with a strig that is not 
+         ' part of a group
+         For Each arg As CommandLineArgument In Arguments.Values
+            If arg.GroupName.Length = 0 Then
+               defaultGroup.Add(arg)
+            End If
+         Next
+         sb.Append(UsageForArgs(defaultGroup))
+
+         For Each opt As OptionGroup In OptionGroups
+            If opt.IncludeInUsageSummary() Then
+               ' Each group is framed by rules of lineLength dashes above and below its name and
+               ' description.
+               sb.Append(New String("-"c, lineLength) & System.Environment.NewLine)
+               sb.Append(opt.GroupName & System.Environment.NewLine)
+
+               If opt.GroupDescription.Length > 0 Then
+                  sb.Append(util.WordWrapToString(opt.GroupDescription, lineLength))
+               End If
+               sb.Append(New String("-"c, lineLength) & System.Environment.NewLine)
+
+               sb.Append(UsageForArgs(opt.Members))
+            End If
+         Next
+      Else
+         'Generate one usage table
+         Dim allParams As New List(Of CommandLineArgument)
+         For Each arg As CommandLineArgument In Arguments.Values
+            allParams.Add(arg)
+         Next
+         sb.Append(UsageForArgs(allParams))
+      End If
+
+      ' When this is off the hint is omitted, but Parse still recognizes "-!responsefilehelp".
+      If ShowResponseFileHelpOption Then
+         sb.Append(System.Environment.NewLine)
+         sb.Append(util.WordWrapToString(String.Format("A response file can be used to supply all or some command line parameters. Run ""{0} -!responsefilehelp"" for more information.", Me.GetProgramName), lineLength))
+         sb.Append(System.Environment.NewLine)
+      End If
+
+      Return sb.ToString()
+   End Function
+
+   Protected Function GetProgramName() As String
+      ' This is the executable's file name without its extension, e.g. "conv.exe" gives "conv". It
+      ' is taken from Windows Forms even in console programs.
+      Return System.IO.Path.GetFileNameWithoutExtension(System.Windows.Forms.Application.ExecutablePath)
+   End Function
+
+
+#End Region '// #command line usage text
+
+#Region "Response file processing"
+
+   ''' <summary>
+   ''' Given a file name, attempts to process it as a response file.
+   ''' Returns True if the response file was processed successfully,
+   ''' False if an error was encountered during response file processing.
+   ''' </summary>
+   ''' <param name="filename"></param>
+   ''' <returns></returns>
+   ''' <remarks></remarks>
+   Private Function ProcessResponseFile(ByVal filename As String) As Boolean
+      'The default behavior of the class is to consider response
+      'files to be XML documents.
+      If Not (System.IO.File.Exists(filename)) Then
+         ' The name is used exactly as given, so a relative name resolves against the current
+         ' directory.
+         Me.Messages.Add(New ParserMessage("Invalid response file: " & filename, ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
+         Return False
+      Else
+         Return ProcessXMLResponseFile(filename)
+      End If
+   End Function
+
+   Private Function ProcessXMLResponseFile(ByVal filename As String) As Boolean
+      Dim sawError As Boolean = False
+      Dim recognizedParameter, success As Boolean
+      Dim availableArgument As CommandLineArgument
+      Try
+         Dim xdoc As New Xml.XmlDocument
+         ' Clearing the resolver stops Load from fetching DTDs or external entities.
+         xdoc.XmlResolver = Nothing
+         xdoc.Load(filename)
+         ' Option Compare Text makes this comparison case-insensitive, so "<Parameters>" is also
+         ' accepted as the root.
+         If Not xdoc.DocumentElement.Name = "parameters" Then
+            Me.Messages.Add(New ParserMessage("Error in response file """ & filename & """: Root element must be ""<parameters>""", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
+            success = False
+         Else
+            For Each node As Xml.XmlNode In xdoc.DocumentElement.ChildNodes
+               ' Only elements count. Comments, whitespace and text under the root are ignored, so
+               ' the comment written into templates can stay in a response file.
+               If TypeOf node Is Xml.XmlElement Then
+                  recognizedParameter = False
+                  For Each availableArgument In Me.Arguments.Values
+                     If (availableArgument.FlagMatches(node.Name, Me.CaseSensitiveFlags)) Then
+                        recognizedParameter = True
+                        ' A failed read stops the search for this element but not the file, and
+                        ' later elements are still read. No "unrecognized" message is added,
+                        ' because recognizedParameter is already True.
+                        If Not (availableArgument.ReadFromXML(Me, CType(node, Xml.XmlElement))) Then
+                           sawError = True
+                           GoTo BreakFromNestedLoop
+                        End If
+                        Exit For
+                     End If
+                  Next
+BreakFromNestedLoop:
+                  If Not recognizedParameter And Not Me.IgnoreUnrecognizedOptions Then
+                     Me.Messages.Add(New ParserMessage("Unrecognized parameter in response file """ & filename & """: """ & node.Name & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
+                     sawError = True
+                  End If
+               End If
+
+            Next
+            success = Not sawError
+         End If
+
+      Catch ex As Exception
+         ' Load errors, an empty file and exceptions from ReadFromXML all end here as one message,
+         ' and the whole file counts as failed.
+         Me.Messages.Add(New ParserMessage("Error in response file """ & filename & """: " & ex.Message, ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
+         success = False
+      End Try
+
+      Return success
+   End Function
+
+
+#End Region
+
+#Region "Console convenience functions"
+
+   ''' <summary>
+   ''' Returns all error messages
+   ''' </summary>
+   ''' <param name="lineLength"></param>
+   ''' <returns></returns>
+   ''' <remarks></remarks>
+   Public Function GetAllMessages(Optional ByVal lineLength As Integer = 78) As String
+      Dim msg As New System.Text.StringBuilder
+      ' Messages are listed one per line, in the order they were added.
+      For Each errorMessage As ParserMessage In Messages
+         msg.Append(errorMessage.ToString & System.Environment.NewLine)
+      Next
+      Return msg.ToString
+   End Function
+
+#End Region 'Convenience functions
+
+#End Region 'Member Functions
+
 End Class
