@@ -33,7 +33,7 @@ Partial Class NotificationRecipientPanel
         Me.cmDuplicate = New System.Windows.Forms.MenuItem
         Me.mnuFIndReferences = New System.Windows.Forms.MenuItem
         Me.cmNotificationRecipients = New System.Windows.Forms.ContextMenu
-        Me.MenuItem45 = New System.Windows.Forms.MenuItem
+        Me.cmNewNotificationObject = New System.Windows.Forms.MenuItem
         Me.mnuNewNotificationRecipient = New System.Windows.Forms.MenuItem
         Me.mnuNewNotificationGroup = New System.Windows.Forms.MenuItem
         Me.MenuItem1 = New System.Windows.Forms.MenuItem
@@ -107,13 +107,13 @@ Partial Class NotificationRecipientPanel
         '
         'cmNotificationRecipients
         '
-        Me.cmNotificationRecipients.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem45, Me.MenuItem1, Me.cmNotificationSecurity})
+        Me.cmNotificationRecipients.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cmNewNotificationObject, Me.MenuItem1, Me.cmNotificationSecurity})
         '
-        'MenuItem45
+        'cmNewNotificationObject
         '
-        Me.MenuItem45.Index = 0
-        Me.MenuItem45.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuNewNotificationRecipient, Me.mnuNewNotificationGroup})
-        Me.MenuItem45.Text = "New"
+        Me.cmNewNotificationObject.Index = 0
+        Me.cmNewNotificationObject.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuNewNotificationRecipient, Me.mnuNewNotificationGroup})
+        Me.cmNewNotificationObject.Text = "New"
         '
         'mnuNewNotificationRecipient
         '
@@ -158,7 +158,7 @@ Partial Class NotificationRecipientPanel
     Friend WithEvents cmDuplicate As System.Windows.Forms.MenuItem
     Friend WithEvents cmNotificationRecipients As System.Windows.Forms.ContextMenu
     Friend WithEvents cmNotificationSecurity As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem45 As System.Windows.Forms.MenuItem
+    Friend WithEvents cmNewNotificationObject As System.Windows.Forms.MenuItem
     Friend WithEvents mnuNewNotificationRecipient As System.Windows.Forms.MenuItem
     Friend WithEvents mnuNewNotificationGroup As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem

@@ -401,11 +401,11 @@ Public Class NotificationRecipientPanel
         End Try
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNewIndividual.Click
+    Private Sub mnuNewIndividual_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNewIndividual.Click
         AddItem(ClassIDEnum.NotificationIndividual_CID)
     End Sub
 
-    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNewGroup.Click
+    Private Sub mnuNewGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNewGroup.Click
         AddItem(ClassIDEnum.NotificationGroup_CID)
     End Sub
 

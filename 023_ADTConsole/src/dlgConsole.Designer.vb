@@ -1,7 +1,7 @@
 Partial Public Class dlgConsole
     Inherits System.Windows.Forms.Form
     Friend WithEvents mnuDataExport As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuView As System.Windows.Forms.MenuItem
     Friend WithEvents mnuRefresh As System.Windows.Forms.MenuItem
     Friend WithEvents mnuHelpContents As System.Windows.Forms.MenuItem
     Friend WithEvents mnuHelpCurrentView As System.Windows.Forms.MenuItem
@@ -11,7 +11,7 @@ Partial Public Class dlgConsole
     Friend WithEvents jobStatusIcons As System.Windows.Forms.ImageList
     Friend WithEvents TreeImages As System.Windows.Forms.ImageList
     Friend WithEvents mnuTesting As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuBrowserDialog As System.Windows.Forms.MenuItem
     Friend WithEvents cmServerRoot As System.Windows.Forms.ContextMenu
     Friend WithEvents cmAddServer As System.Windows.Forms.MenuItem
     Friend WithEvents cmServerNode As System.Windows.Forms.ContextMenu
@@ -29,7 +29,7 @@ Partial Public Class dlgConsole
     Friend WithEvents cmReleaseQueue As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem11 As System.Windows.Forms.MenuItem
     Friend WithEvents cmNewJobInQueue As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuConsoleRefresh As System.Windows.Forms.MenuItem
     Friend WithEvents cmJobsNode As System.Windows.Forms.ContextMenu
     Friend WithEvents cmNewJob As System.Windows.Forms.MenuItem
     Friend WithEvents cmNewJobWizard As System.Windows.Forms.MenuItem
@@ -49,7 +49,7 @@ Partial Public Class dlgConsole
     Friend WithEvents MenuItem16 As System.Windows.Forms.MenuItem
     Friend WithEvents cmQueueSecurity As System.Windows.Forms.MenuItem
     Friend WithEvents cmScriptsNode As System.Windows.Forms.ContextMenu
-    Friend WithEvents MenuItem25 As System.Windows.Forms.MenuItem
+    Friend WithEvents cmScriptsSecurity As System.Windows.Forms.MenuItem
     Friend WithEvents cmHolidaysNode As System.Windows.Forms.ContextMenu
-    Friend WithEvents MenuItem26 As System.Windows.Forms.MenuItem
+    Friend WithEvents cmNewHolidaySet As System.Windows.Forms.MenuItem
 End Class

@@ -615,7 +615,7 @@ Partial Public Class dlgConsole
     ''' Shared by five menu items. It acts only when the context-menu node is a PanelNode whose
     ''' panel is a consoleGenericObjectList, and otherwise does nothing.
     ''' </summary>
-    Private Sub NewGenericObject(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem26.Click, MenuItem29.Click, MenuItem33.Click, MenuItem36.Click, MenuItem39.Click
+    Private Sub NewGenericObject(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmNewHolidaySet.Click, cmNewSharedSchedule.Click, cmNewSharedScript.Click, cmNewScriptLibrary.Click, cmNewRemoteAgent.Click
         If consoleTree.ContextMenuSource Is Nothing Then Return
 
         If Not TypeOf consoleTree.ContextMenuSource Is PanelNode Then Return

@@ -10,7 +10,7 @@ Partial Class dlgConsole
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(dlgConsole))
         Me.mnuMain = New System.Windows.Forms.MainMenu(Me.components)
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem()
+        Me.mnuFile = New System.Windows.Forms.MenuItem()
         Me.mnuConnectServer = New System.Windows.Forms.MenuItem()
         Me.mnuExit = New System.Windows.Forms.MenuItem()
         Me.mnuTools = New System.Windows.Forms.MenuItem()
@@ -29,16 +29,16 @@ Partial Class dlgConsole
         Me.mnuGeneralOptions = New System.Windows.Forms.MenuItem()
         Me.mnuNotificationSetup = New System.Windows.Forms.MenuItem()
         Me.mnuConsoleOptions = New System.Windows.Forms.MenuItem()
-        Me.MenuItem8 = New System.Windows.Forms.MenuItem()
+        Me.mnuView = New System.Windows.Forms.MenuItem()
         Me.mnuRefresh = New System.Windows.Forms.MenuItem()
         Me.mnuTesting = New System.Windows.Forms.MenuItem()
-        Me.MenuItem3 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem12 = New System.Windows.Forms.MenuItem()
+        Me.mnuBrowserDialog = New System.Windows.Forms.MenuItem()
+        Me.mnuConsoleRefresh = New System.Windows.Forms.MenuItem()
         Me.mnuCacheContents = New System.Windows.Forms.MenuItem()
-        Me.MenuItem18 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem42 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem43 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem4 = New System.Windows.Forms.MenuItem()
+        Me.mnuServerCacheContents = New System.Windows.Forms.MenuItem()
+        Me.mnuDataFetch = New System.Windows.Forms.MenuItem()
+        Me.mnuToggleTimeLocalize = New System.Windows.Forms.MenuItem()
+        Me.mnuHelp = New System.Windows.Forms.MenuItem()
         Me.mnuHelpContents = New System.Windows.Forms.MenuItem()
         Me.mnuHelpCurrentView = New System.Windows.Forms.MenuItem()
         Me.mnuCheckForUpdatesSeparator = New System.Windows.Forms.MenuItem()
@@ -94,27 +94,27 @@ Partial Class dlgConsole
         Me.cmReleaseAllInGroup = New System.Windows.Forms.MenuItem()
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.cmScriptsNode = New System.Windows.Forms.ContextMenu()
-        Me.MenuItem25 = New System.Windows.Forms.MenuItem()
+        Me.cmScriptsSecurity = New System.Windows.Forms.MenuItem()
         Me.cmHolidaysNode = New System.Windows.Forms.ContextMenu()
-        Me.MenuItem26 = New System.Windows.Forms.MenuItem()
+        Me.cmNewHolidaySet = New System.Windows.Forms.MenuItem()
         Me.MenuItem27 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem28 = New System.Windows.Forms.MenuItem()
+        Me.cmHolidaySecurity = New System.Windows.Forms.MenuItem()
         Me.cmSchedulesNode = New System.Windows.Forms.ContextMenu()
-        Me.MenuItem29 = New System.Windows.Forms.MenuItem()
+        Me.cmNewSharedSchedule = New System.Windows.Forms.MenuItem()
         Me.MenuItem30 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem31 = New System.Windows.Forms.MenuItem()
+        Me.cmSharedScheduleSecurity = New System.Windows.Forms.MenuItem()
         Me.cmScriptNode = New System.Windows.Forms.ContextMenu()
-        Me.MenuItem33 = New System.Windows.Forms.MenuItem()
+        Me.cmNewSharedScript = New System.Windows.Forms.MenuItem()
         Me.MenuItem34 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem35 = New System.Windows.Forms.MenuItem()
+        Me.cmSharedScriptSecurity = New System.Windows.Forms.MenuItem()
         Me.cmScriptLibraryNode = New System.Windows.Forms.ContextMenu()
-        Me.MenuItem36 = New System.Windows.Forms.MenuItem()
+        Me.cmNewScriptLibrary = New System.Windows.Forms.MenuItem()
         Me.MenuItem37 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem38 = New System.Windows.Forms.MenuItem()
+        Me.cmScriptLibrarySecurity = New System.Windows.Forms.MenuItem()
         Me.cmRemoteAgentsNode = New System.Windows.Forms.ContextMenu()
-        Me.MenuItem39 = New System.Windows.Forms.MenuItem()
+        Me.cmNewRemoteAgent = New System.Windows.Forms.MenuItem()
         Me.MenuItem40 = New System.Windows.Forms.MenuItem()
-        Me.MenuItem41 = New System.Windows.Forms.MenuItem()
+        Me.cmRemoteAgentSecurity = New System.Windows.Forms.MenuItem()
         Me.consoleTree = New ADTConsole.MainConsoleTree()
         CType(Me.sbLocalClock, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.sbServerClock, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -124,13 +124,13 @@ Partial Class dlgConsole
         '
         'mnuMain
         '
-        Me.mnuMain.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem1, Me.mnuTools, Me.MenuItem8, Me.mnuTesting, Me.MenuItem4})
+        Me.mnuMain.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuFile, Me.mnuTools, Me.mnuView, Me.mnuTesting, Me.mnuHelp})
         '
-        'MenuItem1
+        'mnuFile
         '
-        Me.MenuItem1.Index = 0
-        Me.MenuItem1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuConnectServer, Me.mnuExit})
-        Me.MenuItem1.Text = "&File"
+        Me.mnuFile.Index = 0
+        Me.mnuFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuConnectServer, Me.mnuExit})
+        Me.mnuFile.Text = "&File"
         '
         'mnuConnectServer
         '
@@ -229,11 +229,11 @@ Partial Class dlgConsole
         Me.mnuConsoleOptions.Index = 7
         Me.mnuConsoleOptions.Text = "&Console Options..."
         '
-        'MenuItem8
+        'mnuView
         '
-        Me.MenuItem8.Index = 2
-        Me.MenuItem8.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuRefresh})
-        Me.MenuItem8.Text = "&View"
+        Me.mnuView.Index = 2
+        Me.mnuView.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuRefresh})
+        Me.mnuView.Text = "&View"
         '
         'mnuRefresh
         '
@@ -244,44 +244,44 @@ Partial Class dlgConsole
         'mnuTesting
         '
         Me.mnuTesting.Index = 3
-        Me.mnuTesting.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem3, Me.MenuItem12, Me.mnuCacheContents, Me.MenuItem18, Me.MenuItem42, Me.MenuItem43})
+        Me.mnuTesting.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuBrowserDialog, Me.mnuConsoleRefresh, Me.mnuCacheContents, Me.mnuServerCacheContents, Me.mnuDataFetch, Me.mnuToggleTimeLocalize})
         Me.mnuTesting.Text = "Testing"
         '
-        'MenuItem3
+        'mnuBrowserDialog
         '
-        Me.MenuItem3.Index = 0
-        Me.MenuItem3.Text = "Browser Dialog"
+        Me.mnuBrowserDialog.Index = 0
+        Me.mnuBrowserDialog.Text = "Browser Dialog"
         '
-        'MenuItem12
+        'mnuConsoleRefresh
         '
-        Me.MenuItem12.Index = 1
-        Me.MenuItem12.Text = "Console Refresh"
+        Me.mnuConsoleRefresh.Index = 1
+        Me.mnuConsoleRefresh.Text = "Console Refresh"
         '
         'mnuCacheContents
         '
         Me.mnuCacheContents.Index = 2
         Me.mnuCacheContents.Text = "List Cache Contents"
         '
-        'MenuItem18
+        'mnuServerCacheContents
         '
-        Me.MenuItem18.Index = 3
-        Me.MenuItem18.Text = "List Server Cache Contents"
+        Me.mnuServerCacheContents.Index = 3
+        Me.mnuServerCacheContents.Text = "List Server Cache Contents"
         '
-        'MenuItem42
+        'mnuDataFetch
         '
-        Me.MenuItem42.Index = 4
-        Me.MenuItem42.Text = "Data Fetch"
+        Me.mnuDataFetch.Index = 4
+        Me.mnuDataFetch.Text = "Data Fetch"
         '
-        'MenuItem43
+        'mnuToggleTimeLocalize
         '
-        Me.MenuItem43.Index = 5
-        Me.MenuItem43.Text = "Toggle Time Localize"
+        Me.mnuToggleTimeLocalize.Index = 5
+        Me.mnuToggleTimeLocalize.Text = "Toggle Time Localize"
         '
-        'MenuItem4
+        'mnuHelp
         '
-        Me.MenuItem4.Index = 4
-        Me.MenuItem4.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuHelpContents, Me.mnuHelpCurrentView, Me.mnuCheckForUpdatesSeparator, Me.mnuCheckForUpdates, Me.MenuItem9, Me.mnuHelpAbout})
-        Me.MenuItem4.Text = "&Help"
+        Me.mnuHelp.Index = 4
+        Me.mnuHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuHelpContents, Me.mnuHelpCurrentView, Me.mnuCheckForUpdatesSeparator, Me.mnuCheckForUpdates, Me.MenuItem9, Me.mnuHelpAbout})
+        Me.mnuHelp.Text = "&Help"
         '
         'mnuHelpContents
         '
@@ -612,107 +612,107 @@ Partial Class dlgConsole
         '
         'cmScriptsNode
         '
-        Me.cmScriptsNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem25})
+        Me.cmScriptsNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cmScriptsSecurity})
         '
-        'MenuItem25
+        'cmScriptsSecurity
         '
-        Me.MenuItem25.Index = 0
-        Me.MenuItem25.Text = "Script &Security..."
+        Me.cmScriptsSecurity.Index = 0
+        Me.cmScriptsSecurity.Text = "Script &Security..."
         '
         'cmHolidaysNode
         '
-        Me.cmHolidaysNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem26, Me.MenuItem27, Me.MenuItem28})
+        Me.cmHolidaysNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cmNewHolidaySet, Me.MenuItem27, Me.cmHolidaySecurity})
         '
-        'MenuItem26
+        'cmNewHolidaySet
         '
-        Me.MenuItem26.Index = 0
-        Me.MenuItem26.Text = "&New Holiday Set..."
+        Me.cmNewHolidaySet.Index = 0
+        Me.cmNewHolidaySet.Text = "&New Holiday Set..."
         '
         'MenuItem27
         '
         Me.MenuItem27.Index = 1
         Me.MenuItem27.Text = "-"
         '
-        'MenuItem28
+        'cmHolidaySecurity
         '
-        Me.MenuItem28.Index = 2
-        Me.MenuItem28.Text = "Holiday &Security"
+        Me.cmHolidaySecurity.Index = 2
+        Me.cmHolidaySecurity.Text = "Holiday &Security"
         '
         'cmSchedulesNode
         '
-        Me.cmSchedulesNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem29, Me.MenuItem30, Me.MenuItem31})
+        Me.cmSchedulesNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cmNewSharedSchedule, Me.MenuItem30, Me.cmSharedScheduleSecurity})
         '
-        'MenuItem29
+        'cmNewSharedSchedule
         '
-        Me.MenuItem29.Index = 0
-        Me.MenuItem29.Text = "&New Shared Schedule..."
+        Me.cmNewSharedSchedule.Index = 0
+        Me.cmNewSharedSchedule.Text = "&New Shared Schedule..."
         '
         'MenuItem30
         '
         Me.MenuItem30.Index = 1
         Me.MenuItem30.Text = "-"
         '
-        'MenuItem31
+        'cmSharedScheduleSecurity
         '
-        Me.MenuItem31.Index = 2
-        Me.MenuItem31.Text = "Shared Schedule &Security"
+        Me.cmSharedScheduleSecurity.Index = 2
+        Me.cmSharedScheduleSecurity.Text = "Shared Schedule &Security"
         '
         'cmScriptNode
         '
-        Me.cmScriptNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem33, Me.MenuItem34, Me.MenuItem35})
+        Me.cmScriptNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cmNewSharedScript, Me.MenuItem34, Me.cmSharedScriptSecurity})
         '
-        'MenuItem33
+        'cmNewSharedScript
         '
-        Me.MenuItem33.Index = 0
-        Me.MenuItem33.Text = "&New Shared Script..."
+        Me.cmNewSharedScript.Index = 0
+        Me.cmNewSharedScript.Text = "&New Shared Script..."
         '
         'MenuItem34
         '
         Me.MenuItem34.Index = 1
         Me.MenuItem34.Text = "-"
         '
-        'MenuItem35
+        'cmSharedScriptSecurity
         '
-        Me.MenuItem35.Index = 2
-        Me.MenuItem35.Text = "Script &Security..."
+        Me.cmSharedScriptSecurity.Index = 2
+        Me.cmSharedScriptSecurity.Text = "Script &Security..."
         '
         'cmScriptLibraryNode
         '
-        Me.cmScriptLibraryNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem36, Me.MenuItem37, Me.MenuItem38})
+        Me.cmScriptLibraryNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cmNewScriptLibrary, Me.MenuItem37, Me.cmScriptLibrarySecurity})
         '
-        'MenuItem36
+        'cmNewScriptLibrary
         '
-        Me.MenuItem36.Index = 0
-        Me.MenuItem36.Text = "&New Script Library..."
+        Me.cmNewScriptLibrary.Index = 0
+        Me.cmNewScriptLibrary.Text = "&New Script Library..."
         '
         'MenuItem37
         '
         Me.MenuItem37.Index = 1
         Me.MenuItem37.Text = "-"
         '
-        'MenuItem38
+        'cmScriptLibrarySecurity
         '
-        Me.MenuItem38.Index = 2
-        Me.MenuItem38.Text = "Script Library &Security..."
+        Me.cmScriptLibrarySecurity.Index = 2
+        Me.cmScriptLibrarySecurity.Text = "Script Library &Security..."
         '
         'cmRemoteAgentsNode
         '
-        Me.cmRemoteAgentsNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem39, Me.MenuItem40, Me.MenuItem41})
+        Me.cmRemoteAgentsNode.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.cmNewRemoteAgent, Me.MenuItem40, Me.cmRemoteAgentSecurity})
         '
-        'MenuItem39
+        'cmNewRemoteAgent
         '
-        Me.MenuItem39.Index = 0
-        Me.MenuItem39.Text = "&New Remote Agent..."
+        Me.cmNewRemoteAgent.Index = 0
+        Me.cmNewRemoteAgent.Text = "&New Remote Agent..."
         '
         'MenuItem40
         '
         Me.MenuItem40.Index = 1
         Me.MenuItem40.Text = "-"
         '
-        'MenuItem41
+        'cmRemoteAgentSecurity
         '
-        Me.MenuItem41.Index = 2
-        Me.MenuItem41.Text = "Remote Agent &Security..."
+        Me.cmRemoteAgentSecurity.Index = 2
+        Me.cmRemoteAgentSecurity.Text = "Remote Agent &Security..."
         '
         'consoleTree
         '

@@ -422,7 +422,7 @@ Partial Public Class dlgConsole
 
     End Sub
 
-    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
+    Private Sub mnuConsoleRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuConsoleRefresh.Click
         ' Refreshes every connected server without forcing.
         RefreshConsole(False)
     End Sub

@@ -207,7 +207,7 @@ Partial Public Class dlgConsole
 
     End Sub
 
-    Private Sub MenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem18.Click
+    Private Sub mnuServerCacheContents_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuServerCacheContents.Click
 
         'Get the currently selected server node
         Dim n As ServerConnection = GetSelectedServer()

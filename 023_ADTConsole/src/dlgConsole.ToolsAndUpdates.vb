@@ -34,7 +34,7 @@ Partial Public Class dlgConsole
     Inherits System.Windows.Forms.Form
     Implements RenroTia.adTempus.UI.Host
 
-    Private Sub MenuItem25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem25.Click, MenuItem35.Click, MenuItem38.Click
+    Private Sub cmScriptsSecurity_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmScriptsSecurity.Click, cmSharedScriptSecurity.Click, cmScriptLibrarySecurity.Click
         Dim oLock As Client.ILock = Nothing
 
         If consoleTree.ContextMenuSource Is Nothing Then Exit Sub
@@ -71,7 +71,7 @@ Partial Public Class dlgConsole
 
     End Sub
 
-    Private Sub SchedulesSecurity_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem28.Click, MenuItem31.Click
+    Private Sub SchedulesSecurity_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmHolidaySecurity.Click, cmSharedScheduleSecurity.Click
         Dim oLock As Client.ILock = Nothing
         If consoleTree.ContextMenuSource Is Nothing Then Exit Sub
         Dim sc As UI.ServerConnection
@@ -103,7 +103,7 @@ Partial Public Class dlgConsole
 
     End Sub
 
-    Private Sub MenuItem41_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem41.Click
+    Private Sub cmRemoteAgentSecurity_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmRemoteAgentSecurity.Click
         Dim oLock As Client.ILock = Nothing
         If consoleTree.ContextMenuSource Is Nothing Then Exit Sub
         Dim sc As UI.ServerConnection
@@ -169,7 +169,7 @@ Partial Public Class dlgConsole
         End Try
     End Sub
 
-    Private Sub MenuItem42_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem42.Click
+    Private Sub mnuDataFetch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDataFetch.Click
         Dim sc = GetSelectedServer()
         If sc Is Nothing Then Exit Sub
         Dim xml As String
@@ -185,7 +185,7 @@ Partial Public Class dlgConsole
 
     End Sub
 
-    Private Sub MenuItem43_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem43.Click
+    Private Sub mnuToggleTimeLocalize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuToggleTimeLocalize.Click
         ' LocalizeTimes defaults to False, so the first use turns it on.
         If Settings.GetBooleanOption("LocalizeTimes", False) Then
             Settings.SetOption("LocalizeTimes", False)

@@ -47,9 +47,9 @@ Partial Public Class dlgConsole
     Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
     Friend WithEvents rightPanel As System.Windows.Forms.Panel
     Friend WithEvents mnuMain As System.Windows.Forms.MainMenu
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFile As System.Windows.Forms.MenuItem
     Friend WithEvents mnuTools As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.MenuItem
     Friend WithEvents mnuConnectServer As System.Windows.Forms.MenuItem
     Friend WithEvents mnuExit As System.Windows.Forms.MenuItem
     Friend WithEvents mnuServerOptions As System.Windows.Forms.MenuItem
@@ -63,7 +63,7 @@ Partial Public Class dlgConsole
     Friend WithEvents mnuSearchReplace As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem17 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuGotoJob As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem18 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuServerCacheContents As System.Windows.Forms.MenuItem
     Friend WithEvents cmNewJobTemplate As System.Windows.Forms.MenuItem
     Friend WithEvents cmNewJobFromTemplate As System.Windows.Forms.MenuItem
     Friend WithEvents cmCreateTemplate As System.Windows.Forms.MenuItem
@@ -89,8 +89,8 @@ Partial Public Class dlgConsole
     Private serverDisconnectDelegate As DisconnectServerDelegate
 
     Friend WithEvents mnuCacheContents As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem42 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem43 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDataFetch As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuToggleTimeLocalize As System.Windows.Forms.MenuItem
     Friend WithEvents sbTimezone As System.Windows.Forms.StatusBarPanel
     Friend WithEvents mnuCheckForUpdatesSeparator As System.Windows.Forms.MenuItem
     Friend WithEvents mnuCheckForUpdates As System.Windows.Forms.MenuItem
