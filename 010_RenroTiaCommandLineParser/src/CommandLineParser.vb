@@ -453,6 +453,14 @@ Public Class CommandLineParser
    End Function
 
 
+   ' True when a token (the file name) follows the option flag; otherwise an error is reported.
+   Private Function FileNameFollows(ByVal flag As Token) As Boolean
+      If tokens.Count > 0 Then Return True
+      Me.Messages.Add(New ParserMessage("No file name given for """ & flag.sVal & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
+      Return False
+   End Function
+
+
    Private Function CaseSensitiveContains(ByVal collection As List(Of String), ByVal Value As String, ByVal caseSensitive As Boolean) As Boolean
       ' Each entry is compared with String.Compare, which applies caseSensitive.
       For Each entry As String In collection
@@ -666,10 +674,7 @@ Public Class CommandLineParser
                tokens.Dequeue()
                ' The file name must follow as the next token; without one an error is reported.
                ' Tokens after it are never matched, so syntax errors there go unreported.
-               If tokens.Count = 0 Then
-                  Me.Messages.Add(New ParserMessage("No file name given for """ & nextToken.sVal & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
-                  Return False
-               End If
+               If Not FileNameFollows(nextToken) Then Return False
                nextToken = tokens.Dequeue()
 
                WriteHTMLUsageSummary(nextToken.sVal)
@@ -711,10 +716,7 @@ Public Class CommandLineParser
                'Set a flag so command line reading knows to ignore errors
                'and write the parameter template before exiting
                'Nothing else is done.
-               If tokens.Count = 0 Then
-                  Me.Messages.Add(New ParserMessage("No file name given for """ & nextToken.sVal & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
-                  Return False
-               End If
+               If Not FileNameFollows(nextToken) Then Return False
                nextToken = tokens.Dequeue()
                ' The template is written with showActualValues False, so every argument shown in
                ' usage appears whether or not it was supplied. Tokens before this flag were
@@ -739,10 +741,7 @@ Public Class CommandLineParser
                'Set a flag so command line reading knows to ignore errors
                'and write the parameter template before exiting
                'Nothing else is done.
-               If tokens.Count = 0 Then
-                  Me.Messages.Add(New ParserMessage("No file name given for """ & nextToken.sVal & """", ParserMessage.MessageSeverityEnum.ErrorType, Nothing))
-                  Return False
-               End If
+               If Not FileNameFollows(nextToken) Then Return False
                nextToken = tokens.Dequeue()
                ' Only the name is recorded here and parsing continues. The file itself is written
                ' at the end of Parse, and only if the whole command line parsed without error.
