@@ -104,7 +104,7 @@ Public Class EnumArgument
     End Sub
 
     ''' <summary>
-    ''' FlagsAttribute is looked up on the field or property itself, not on the enum type.
+    ''' A flags enum type (FlagsAttribute sits on the enum type) turns on multiple values.
     ''' </summary>
     Public Sub New( _
             ByVal member As System.Reflection.MemberInfo, _
@@ -113,7 +113,7 @@ Public Class EnumArgument
         MyBase.New(member, attribute, target)
         enumType = CType(attribute, CommandLineEnumArgument).EnumType
         ParseValues(CType(attribute, CommandLineEnumArgument).ValueFlags)
-        For Each a As Attribute In member.GetCustomAttributes(False)
+        For Each a As Attribute In enumType.GetCustomAttributes(False)
             If TypeOf (a) Is FlagsAttribute Then
                 AllowMultipleValues = True
                 Exit For

@@ -17,7 +17,7 @@ Public Class CommandLineParserTests
     End Class
 
     ' Set up the way adtExec and adtdbconfig set up their parsers.
-    Private Shared Function NewParser(o As Options, ParamArray args() As String) As CommandLineParser
+    Private Shared Function NewParser(o As Object, ParamArray args() As String) As CommandLineParser
         Dim p As New CommandLineParser(args)
         p.AllowMultiCharacterFlags = True
         p.AllowUnflaggedArguments = True
@@ -77,6 +77,29 @@ Public Class CommandLineParserTests
         Assert.Equal({"x", "y"}, o.agents)
         Assert.Equal(ModeEnum.Slow, o.mode)
         Assert.Equal(9, o.count)
+    End Sub
+
+    <Flags> Public Enum ColorsEnum
+        Red = 1
+        Blue = 2
+    End Enum
+
+    Public Class FlagsOptions
+        <CommandLineEnumArgument("colors", False, GetType(ColorsEnum), "r|Red|b|Blue", "Colors.")> Public colors As ColorsEnum = ColorsEnum.Red
+    End Class
+
+    ' A flags enum's combined value is written to the parameter file as its flags, and reads back.
+    <Fact>
+    Public Sub AFlagsEnumValueIsWrittenToTheParameterFileAsItsFlags()
+        Dim f = "colors.xml"
+        Dim p = NewParser(New FlagsOptions, "-colors:rb", "-!xmlparameterfile", f)
+        Assert.True(p.Parse(), p.GetAllMessages())
+        Assert.Contains("<colors>rb</colors>", File.ReadAllText(f))
+        Dim o As New FlagsOptions
+        p = NewParser(o, "@" & f)
+        Assert.True(p.Parse(), p.GetAllMessages())
+        File.Delete(f)
+        Assert.Equal(ColorsEnum.Red Or ColorsEnum.Blue, o.colors)
     End Sub
 
     <Fact>
