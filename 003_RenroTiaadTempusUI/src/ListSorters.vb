@@ -24,8 +24,8 @@ Public Class HistoryListSorter
     Protected isortDescending As Boolean = True
     ''' <summary>
     ''' This holds the direction used for job and agent name comparisons. It changes only while the
-    ''' sort type is job name, so when names break ties under other keys they keep the direction
-    ''' last chosen for a name sort.
+    ''' sort type is job or agent name, so when names break ties under other keys they keep the
+    ''' direction last chosen for a name sort.
     ''' </summary>
     Protected nameSortDescending As Boolean = True
 
@@ -37,7 +37,7 @@ Public Class HistoryListSorter
             isortDescending = Value
             ' Set SortType before SortDescending; otherwise the name direction is not updated for
             ' the new sort.
-            If isortType = HLSortTypeEnum.jobName Then
+            If isortType = HLSortTypeEnum.jobName OrElse isortType = HLSortTypeEnum.agentName Then
                 nameSortDescending = isortDescending
             End If
         End Set

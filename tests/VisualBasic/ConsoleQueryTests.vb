@@ -41,7 +41,7 @@ Partial Public Class ConsoleTests
     ' log query without informational messages and the alerts (with the error icon on their node) show that run.
     <Fact>
     Public Sub TheQueryPanelsShowTheRunsAndAcknowledgeTheFailure()
-        SaveJob("Good", "/bin/true", Nothing, True)
+        Dim good As Job = SaveJob("Good", "/bin/true", Nothing, True)
         Dim bad As Job = SaveJob("Bad", "/bin/false", Nothing, True)
         Dim failed, acknowledged, history, log, alerts As String()
         Dim server As ADTConsole.ServerNode = Nothing
@@ -91,6 +91,14 @@ Partial Public Class ConsoleTests
         Assert.Equal({"Failed"}, history)
         Assert.Equal({"Job ""Bad"" ended with status ADT_STATUS_ERROR.", "Step 1 failed."}, log)
         Assert.Equal(log, alerts)
+
+        ' Sorted by agent name, a second click on the column reverses the order.
+        Dim context = Connection().Context
+        Dim rows = {good, bad}.Select(Function(j, i) New ListViewJobHistoryItem(CType(j.GetExecutionHistory(0, 0)(0), ExecutionHistoryItem), True, context) With {.agentName = "agent" & i}).ToArray()
+        Dim sorter As New HistoryListSorter With {.SortType = HistoryListSorter.HLSortTypeEnum.agentName, .SortDescending = False}
+        Assert.Equal(-1, sorter.Compare(rows(0), rows(1)))
+        sorter.SortDescending = True
+        Assert.Equal(1, sorter.Compare(rows(0), rows(1)))
     End Sub
 
     ' Reports, when reporting is installed: the built-in providers are listed, and the Job Accounting report, run from
