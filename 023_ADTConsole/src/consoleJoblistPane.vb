@@ -394,6 +394,7 @@ Public Class consoleJoblistPane
             Next
             ClearDisplay()
             RefreshList(False)
+            If errors.Count > 0 Then ShowErrors(errors, TheConsole)
         Catch ex As Exception
             ShowError(ex, Nothing)
         Finally
