@@ -33,7 +33,7 @@ Namespace My.Resources
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     ' The base name must match the embedded resource name in this assembly, or
                     ' string lookups fail at run time with MissingManifestResourceException.
-                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("RenroTia.adTempus.NetworkAddins.Resources", GetType(Resources).Assembly)
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("RenroTia.adTempus.NetworkAddins.WebPageRequest.Resources", GetType(Resources).Assembly)
                     resourceMan = temp
                 End If
                 Return resourceMan
