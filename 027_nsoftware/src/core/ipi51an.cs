@@ -390,7 +390,7 @@ internal class ipi51an  : ipi51as {
     {
       name = b(index);
       value = j(index);
-      fieldsXml.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a("    <"), name), FValue.a(">")), value), FValue.a("</")), name), FValue.a(">\r\n"))));
+      fieldsXml.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a("    <"), name), FValue.a(">")), XmlEscape(value)), FValue.a("</")), name), FValue.a(">\r\n"))));
     }
     FValue request = FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a("<iq type='set' to='"), server), FValue.a("' id='")), i()), FValue.a("'>\r\n")), FValue.a("  <query xmlns='jabber:iq:register'>\r\n")), fieldsXml.h()), FValue.a("  </query>\r\n")), FValue.a("</iq>"));
     SendAndWait(request);
@@ -415,11 +415,19 @@ internal class ipi51an  : ipi51as {
   public void z()  {
     FValue getPrefix = FValue.a("<iq type='get' ");
     FValue setPrefix = FValue.a("<iq type='set' ");
-    FValue query = FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a("id='"), i()), FValue.a("'>\r\n")), FValue.a("  <query xmlns='jabber:iq:auth'>\r\n")), FValue.a("    <username>")), _user), FValue.a("</username>\r\n"));
-    FValue credentials = FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a("    <password>"), _password), FValue.a("</password>\r\n")), FValue.a("    <digest>")), a()), FValue.a("</digest>\r\n")), FValue.a("    <resource>")), _resource), FValue.a("</resource>\r\n"));
+    FValue query = FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a("id='"), i()), FValue.a("'>\r\n")), FValue.a("  <query xmlns='jabber:iq:auth'>\r\n")), FValue.a("    <username>")), XmlEscape(_user)), FValue.a("</username>\r\n"));
+    FValue secret = FValue.a(FValue.a(FValue.a("    <password>"), XmlEscape(_password)), FValue.a("</password>\r\n"));
+    FValue credentials = FValue.a(FValue.a(FValue.a("    <resource>"), _resource), FValue.a("</resource>\r\n"));
     FValue end = FValue.a("  </query>\r\n</iq>");
     SendAndWait(FValue.a(FValue.a(getPrefix, query), end));
-    SendAndWait(FValue.a(FValue.a(FValue.a(setPrefix, query), credentials), end));
+    // The get reply lists the fields the server accepts: the digest goes instead of the plaintext
+    // password when it is offered, the password only otherwise.
+    try {
+      _xml.n(FValue.a("/iq/query/digest"));
+      secret = FValue.a(FValue.a(FValue.a("    <digest>"), a()), FValue.a("</digest>\r\n"));
+    }
+     catch (ipi51aa) {}
+    SendAndWait(FValue.a(FValue.a(FValue.a(FValue.a(setPrefix, query), secret), credentials), end));
   }
 
   public void t()  {
@@ -444,10 +452,10 @@ internal class ipi51an  : ipi51as {
     FValue thread = FValue.a("");
     FValue subject = FValue.a("");
     if (_messageThread.d() > 0) 
-      thread = FValue.a(FValue.a(FValue.a("  <thread>"), _messageThread), FValue.a("</thread>\r\n"));
+      thread = FValue.a(FValue.a(FValue.a("  <thread>"), XmlEscape(_messageThread)), FValue.a("</thread>\r\n"));
     if (_messageSubject.d() > 0) 
-      subject = FValue.a(FValue.a(FValue.a("  <subject>"), _messageSubject), FValue.a("</subject>\r\n"));
-    text = FValue.a(FValue.a(FValue.a("  <body>"), text), FValue.a("</body>\r\n"));
+      subject = FValue.a(FValue.a(FValue.a("  <subject>"), XmlEscape(_messageSubject)), FValue.a("</subject>\r\n"));
+    text = FValue.a(FValue.a(FValue.a("  <body>"), XmlEscape(text)), FValue.a("</body>\r\n"));
     FValue message = FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a("<message"), to), from), type), FValue.a(">\r\n")), thread), subject), text), _messageExtra.h()), FValue.a("</message>"));
     _messageExtra.c(0);
     if (!(connected)) {
@@ -578,6 +586,7 @@ internal class ipi51an  : ipi51as {
   }
 
   private void SendAndWait(FValue request)  {
+    _pendingId = FValue.a(System.Text.RegularExpressions.Regex.Match(FValue.a(request), "^\\s*<[^>]*?\\sid\\s*=\\s*(['\"])(.*?)\\1").Groups[2].Value);
     BeginWaitForReply();
     Send(request);
     WaitForReply();
@@ -588,6 +597,10 @@ internal class ipi51an  : ipi51as {
     _outStream.m(data);
     c(1, data);
     base.d(data.f());
+  }
+
+  private static FValue XmlEscape(FValue text)  {
+    return FValue.a(FValue.a(text).Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("'", "&apos;").Replace("\"", "&quot;"));
   }
 
   private void SendPresence()  {
@@ -658,7 +671,7 @@ internal class ipi51an  : ipi51as {
           show = 0;
         else 
           show = 1;
-        FValue status = _showDescriptions[show];
+        FValue status = FValue.a("");
         int childCount = _xml.n();
         for (int childIndex = 1; childIndex <= childCount; childIndex++)
         {
@@ -673,8 +686,10 @@ internal class ipi51an  : ipi51as {
           }
           else if (_xml.t().e("status")) 
             status = _xml.s();
-          a(from, show, status);
         }
+        if (status.d() == 0) 
+          status = _showDescriptions[show];
+        a(from, show, status);
       }
     }
   }
@@ -774,7 +789,7 @@ internal class ipi51an  : ipi51as {
     else 
       throw new ipi51ah(626);
     if (type.e("set")) 
-      Send(FValue.a(FValue.a(FValue.a("<iq type='result' id='"), id), FValue.a("'>")));
+      Send(FValue.a(FValue.a(FValue.a("<iq type='result' id='"), id), FValue.a("'/>")));
   }
 
   private FValue ElementToXml()  {
@@ -859,7 +874,11 @@ internal class ipi51an  : ipi51as {
       else if (name.e("message")) 
         HandleMessage();
       else if (name.e("iq")) {
-        _xml.n(FValue.a("/iq/query"));
+        try {
+          _xml.n(FValue.a("/iq/query"));
+          ns = _xml.aa();
+        }
+         catch (ipi51aa) {}
         if (ns.e("jabber:iq:roster")) 
           HandleRoster();
         else 
