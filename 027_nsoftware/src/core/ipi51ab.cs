@@ -129,7 +129,13 @@ internal class ipi51ab : ipi51as {
 
   public void l(ipi51f newValue) {
     if (u() && newValue != null) {
-      SendCommand(ipi51f.a(ipi51f.a(ipi51f.a(ipi51f.a(ipi51f.a(ipi51f.a("REA "), NextTransactionId()), ipi51f.a(" ")), user), ipi51f.a(" ")), newValue));
+      // Names are sent URL-encoded, with spaces as %20.
+      ipi51o encoder = new ipi51o(null, new object());
+      encoder.a(newValue.f());
+      encoder.g(3);
+      encoder.e();
+      ipi51f encoded = ipi51f.a(ipi51f.a(new ipi51f(encoder.w())).Replace("+", "%20"));
+      SendCommand(ipi51f.a(ipi51f.a(ipi51f.a(ipi51f.a(ipi51f.a(ipi51f.a("REA "), NextTransactionId()), ipi51f.a(" ")), user), ipi51f.a(" ")), encoded));
     }
   }
 

@@ -145,7 +145,7 @@ namespace nsoftware.core
 		{
 			int index = declaredPrefixes.b(prefix);
 			ipi51f uri;
-			if (index > 0)
+			if (index >= 0)
 			{
 				uri = (ipi51f)declaredUris.d(index);
 			}
@@ -877,7 +877,7 @@ namespace nsoftware.core
 		}
 		private void EndAttribute()
 		{
-			if (xmlMode && attributeName.g(""))
+			if (xmlMode && attributeName.g("xmlns"))
 			{
 				int start = 5;
 				try
@@ -1391,7 +1391,7 @@ namespace nsoftware.core
 						}
 						else
 						{
-							state = c == '=' ? StateBeforeAttributeValue : StateAfterAttributeName;
+							state = c == '=' ? StateBeforeAttributeValue : StateInTag;
 						}
 					}
 					else

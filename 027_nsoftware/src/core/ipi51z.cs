@@ -644,7 +644,7 @@ namespace nsoftware.core
 					if (s1.e("m"))
 					{
 						int mode = Int32.Parse(j2cs.ipi51f.a(s2));
-						this.pdMode = (0 < mode && mode < 6) ? mode : this.pdMode;
+						this.pdMode = (0 < mode && mode < 6) ? mode - 1 : this.pdMode;
 					}
 					else if (s1.e("p"))
 					{
