@@ -1338,7 +1338,7 @@ namespace nsoftware.core
 
 				case StateInTag:
 				{
-					if (f(c) && false)
+					if (IsNameStartChar(c) && false)
 					{
 					}
 					if (IsWhitespace(c) || c == '/')
@@ -1624,7 +1624,7 @@ namespace nsoftware.core
 
 				case StateAfterEndTagName:
 				{
-					if (xmlMode)
+					if (xmlMode && !IsWhitespace(c) && c != '>')
 					{
 						throw new ipi51aa(204);
 					}

@@ -800,10 +800,10 @@ internal class ipi51an  : ipi51as {
     FValue text = _xml.s();
     FValue ns = _xml.aa();
     if (ns.d() > 0) 
-      ns = FValue.a(FValue.a(FValue.a(" "), ns), FValue.a("'"));
+      ns = FValue.a(FValue.a(FValue.a(" xmlns='"), XmlEscape(ns)), FValue.a("'"));
     for (int attributeIndex = 1; attributeIndex <= _xml.l(); attributeIndex++)
     {
-      attributes.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(" "), _xml.h(attributeIndex)), FValue.a("='")), _xml.b(attributeIndex)), FValue.a("'"))));
+      attributes.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(FValue.a(" "), _xml.h(attributeIndex)), FValue.a("='")), XmlEscape(_xml.b(attributeIndex))), FValue.a("'"))));
     }
     int childCount = _xml.n();
     for (int childIndex = 1; childIndex <= childCount; childIndex++)
@@ -811,7 +811,7 @@ internal class ipi51an  : ipi51as {
       _xml.n(FValue.a(string.Concat(FValue.a(FValue.a(path, FValue.a("/["))), childIndex, "]")));
       children.a(FValue.a(ElementToXml()));
     }
-    FValue content = FValue.a(children.h(), text);
+    FValue content = FValue.a(children.h(), XmlEscape(text));
     FValue open = FValue.a(FValue.a(FValue.a(FValue.a(FValue.a("<"), name), ns), attributes.h()), FValue.a(content.d() > 0 ? ">" : "/>"));
     FValue close = content.d() > 0 ? FValue.a(FValue.a(FValue.a("</"), name), FValue.a(">")) : FValue.a("");
     _xml.n(path);
